@@ -1,0 +1,6 @@
+Imports System.Windows.Forms
+
+Partial Class CustomScrollbar
+    Inherits UserControl
+
+End Class

@@ -1,0 +1,3 @@
+Partial Class FrmBuyBook
+
+End Class

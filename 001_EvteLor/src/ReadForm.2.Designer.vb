@@ -1,0 +1,50 @@
+Partial Class ReadForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DeleteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BookmarkButton As System.Windows.Forms.Label
+    Friend WithEvents RecordPanel As System.Windows.Forms.Panel
+    Friend WithEvents MediaCloseButton As System.Windows.Forms.Button
+    Friend WithEvents HeaderPanel As System.Windows.Forms.Panel
+    Friend WithEvents BlackLabel As System.Windows.Forms.Label
+    Friend WithEvents BookNameLabel As System.Windows.Forms.Label
+    Friend WithEvents CopyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RightLabel As System.Windows.Forms.Label
+    Friend WithEvents LeftLabel As System.Windows.Forms.Label
+    Friend WithEvents ListBlackLabel As System.Windows.Forms.Label
+    Friend WithEvents ListPicPanel As System.Windows.Forms.Panel
+    Friend WithEvents ImagePanel As System.Windows.Forms.Panel
+    Friend WithEvents BarValueLabel As System.Windows.Forms.Label
+    Friend WithEvents trackBar As EvteLor.CustomControls.TrackBar
+    Friend WithEvents NoteListScroll As EvteLor.CustomControls.CustomScrollbar
+    Friend WithEvents NoteScroll As EvteLor.CustomControls.CustomScrollbar
+    Friend WithEvents DictionaryToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomInButton As System.Windows.Forms.Button
+    Friend WithEvents ZoomOutButton As System.Windows.Forms.Button
+    Friend WithEvents LogoPicture As System.Windows.Forms.PictureBox
+    Friend WithEvents PrevBtn As System.Windows.Forms.Label
+    Friend WithEvents NextBtn As System.Windows.Forms.Label
+    Friend WithEvents ChapterBtn As System.Windows.Forms.Label
+    Friend WithEvents ZoomInBtn As System.Windows.Forms.Label
+    Friend WithEvents ZoomOutBtn As System.Windows.Forms.Label
+    Friend WithEvents NoteListBtn As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ResourcesBtn As System.Windows.Forms.Label
+    Friend WithEvents NoteSyncTimer As System.Windows.Forms.Timer
+    Friend WithEvents SyncCloudrNoteWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents ContentBrowserContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents HighlightToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ExtendHighlightToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents NoteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BaikeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyChapterWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents ResourceFocusPanel As EvteLor.PanelNoScrollOnFocus
+    Friend WithEvents CloseButton As System.Windows.Forms.Label
+    Friend WithEvents chapterScroll As EvteLor.CustomControls.CustomScrollbar
+    Friend WithEvents ShadeDisplayPanel As System.Windows.Forms.Panel
+    Friend WithEvents SearchBtn As System.Windows.Forms.Label
+    Friend WithEvents SearchScroll As EvteLor.CustomControls.CustomScrollbar
+End Class
