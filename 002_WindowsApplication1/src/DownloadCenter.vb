@@ -15,7 +15,22 @@ Public Class DownloadCenter
         _tasks = New List(Of DownloadTaskInfo)
         _downloadingTasks = New List(Of DownloadTaskInfo)
         _workers = New List(Of Thread)
+        For i As Integer = 1 To MAX_WORKERS
+            Dim worker As New Thread(AddressOf DoWork)
+            worker.IsBackground = True
+            _workers.Add(worker)
+            worker.Start()
+        Next
     End Sub
+
+    Public Shared ReadOnly Property Instance() As DownloadCenter
+        Get
+            SyncLock _theLock
+                If _instance Is Nothing Then _instance = New DownloadCenter
+                Return _instance
+            End SyncLock
+        End Get
+    End Property
 
     Public Event DownloadStatusChangeEvent(sender As Object, ByRef task As DownloadTaskInfo)
     ''' <summary>
