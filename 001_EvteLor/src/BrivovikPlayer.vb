@@ -277,6 +277,11 @@ Public Class BrivovikPlayer
     Dim bFormDragging As Boolean = False        ' is it dragging?   
     Dim oPointClicked As Point                  ' holds point clicked
 
+    Private Sub Panel1_MouseDown(sender As Object, e As MouseEventArgs)
+        bFormDragging = True
+        oPointClicked = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub Panel1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Pan_Head.MouseMove
         If bFormDragging Then
             Dim oPointMovedTo As Point = Me.PointToScreen(New Point(e.X, e.Y))

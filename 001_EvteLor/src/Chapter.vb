@@ -16,6 +16,7 @@ Public Class Chapter
         UnzipCompleted = 5              '解压完成
         Fail = 5                        '失败
         Ready = 6                       '可以阅读
+        DownloadPreparing = 7           '准备下载
     End Enum
 
 
@@ -1029,6 +1030,11 @@ loopEnd:
             pDownloadLength = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' 暂停时已下载的字节数 (kept in memory only).
+    ''' </summary>
+    Public Property DownloadByte As Long
 
     Public Property TotalLength As Long
         Get

@@ -1,3 +1,4 @@
+Namespace CustomControls
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class CustomScrollbar
     Inherits System.Windows.Forms.UserControl
@@ -33,3 +34,4 @@ Partial Class CustomScrollbar
 
     End Sub
 End Class
+End Namespace

@@ -29,6 +29,38 @@ Public Class DownloadCenter
         _tasks = New List(Of DownloadTaskInfo)
         _downloadingTasks = New List(Of DownloadTaskInfo)
         _workers = New List(Of System.Threading.Thread)
+        For i As Integer = 1 To MAX_WORKERS
+            Dim worker As New System.Threading.Thread(AddressOf DoWork) With {.IsBackground = True}
+            _workers.Add(worker)
+            worker.Start()
+        Next
+    End Sub
+
+    Public Shared ReadOnly Property Instance As DownloadCenter
+        Get
+            SyncLock _theLock
+                If _instance Is Nothing Then
+                    _instance = New DownloadCenter()
+                End If
+                Return _instance
+            End SyncLock
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The chapter's task, downloading or queued, or Nothing.
+    ''' </summary>
+    Public Function GetTaskStatusAt_old(chapterId As String) As DownloadTaskInfo
+        SyncLock _tasks
+            Return _downloadingTasks.Concat(_tasks).FirstOrDefault(Function(t) t.ChapterId = chapterId)
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' Stops the task as CancelTask does; a later AddTask resumes from the bytes already cached.
+    ''' </summary>
+    Public Sub PauseATask(task As DownloadTaskInfo)
+        CancelTask(task.TaskType, task.ChapterId)
     End Sub
 
     ''' <summary>

@@ -202,6 +202,15 @@ Public Class DownloadTaskInfo
         End Set
     End Property
 
+    ''' <summary>
+    ''' 已下载的字节数 (the same count as DownloadedLength).
+    ''' </summary>
+    Public ReadOnly Property DownloadedByte As Long
+        Get
+            Return Me.pDownloadedLength
+        End Get
+    End Property
+
     Public Property Status As StatusCode
         Get
             Return Me.pStatus

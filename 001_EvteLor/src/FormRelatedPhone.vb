@@ -62,6 +62,11 @@ Public Class FormRelatedPhone
 
     Dim bFormDragging As Boolean = False
     Dim oPointClicked As Point
+    Private Sub Panel_Head_MouseDown(sender As Object, e As MouseEventArgs)
+        bFormDragging = True
+        oPointClicked = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub Panel_Head_MouseMove(sender As Object, e As MouseEventArgs) Handles Panel_Head.MouseMove, Lab_Head.MouseMove
         If bFormDragging Then
             Dim pPoint As Point = Me.PointToScreen(New Point(e.X, e.Y))

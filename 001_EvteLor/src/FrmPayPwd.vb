@@ -18,6 +18,11 @@ Public Class FrmPayPwd
 
     End Sub
 
+    Private Sub Pan_Head_MouseDown(sender As Object, e As MouseEventArgs)
+        bFormDragging = True
+        oPointClicked = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub Pan_Head_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Pan_Head.MouseMove
         ' Moves happen only while bFormDragging is set; MouseUp clears it.
         If bFormDragging Then

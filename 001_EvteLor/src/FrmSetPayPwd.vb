@@ -14,6 +14,11 @@ Partial Public Class FrmSetPayPwd
         Me.Close()
     End Sub
 
+    Private Sub Pan_Head_MouseDown(sender As Object, e As MouseEventArgs)
+        bFormDragging = True
+        oPointClicked = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub Pan_Head_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Pan_Head.MouseMove
 
         If bFormDragging Then

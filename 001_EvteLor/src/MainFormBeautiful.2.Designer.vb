@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MainFormBeautiful
     Inherits System.Windows.Forms.Form
 

@@ -40,7 +40,7 @@ Partial Public Class MainFormBeautiful
     Private localBooksForSelect As New List(Of Book)
     Private cloudBooksForSelect As New List(Of Book)
     Private localBooksForCheck As New List(Of Book)
-    Private selectbook As String = ""
+    Friend selectbook As String = ""
 
     Private picBoxNoBooks As New PictureBox
     Private labNoBooks As New Label
@@ -123,10 +123,6 @@ Partial Public Class MainFormBeautiful
         MARKCOLOR.Add("Green", "#c1ed72")
         MARKCOLOR.Add("Pink", "#ffb1cb")
         MARKCOLOR.Add("Purple", "#d8b2ff")
-    End Sub
-
-    Private Async Sub MainFormBeautiful_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
     End Sub
 
     Public Sub InitUI()
@@ -272,7 +268,7 @@ Partial Public Class MainFormBeautiful
     Private Sub CalibrateData()
         Dim strSQL As String = ""
         strSQL = "UPDATE T_CHAPTER SET STATUS = 2 WHERE STATUS = 1"
-        OMCS.DBM.DBUpdate(DBM.GetConnection("DS_MBP"), strSQL, Nothing)
+        DBM.DBUpdate(DBM.GetConnection("DS_MBP"), strSQL, Nothing)
     End Sub
 
 #End Region

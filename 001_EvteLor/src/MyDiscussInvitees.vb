@@ -166,7 +166,7 @@ Public Class MyDiscussInvitees
 
     Private Sub MyDiscussInvitees_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
         If isClassmateType Then
-            For Each data In postionXY
+            For Each data As KeyValuePair(Of Rectangle, Invitees) In postionXY
                 If data.Key.Contains(e.X, e.Y) Then
                     ' At the nine-person limit, a click on a selected invitee first removes it, so
                     ' the branch below can still uncheck it. A click on anyone else reaches the
@@ -223,7 +223,7 @@ Public Class MyDiscussInvitees
             Next
         Else
             ' Removes the invitee under the delete link from the selection.
-            For Each data In postionXY
+            For Each data As KeyValuePair(Of Rectangle, Invitees) In postionXY
                 If data.Key.Contains(e.X, e.Y) Then
                     selectedList.Remove(data.Value)
                     RaiseEvent ChangSelectCount(selectedList.Count)

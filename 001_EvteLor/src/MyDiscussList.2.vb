@@ -110,7 +110,7 @@ Partial Public Class MyDiscussList
         End If
     End Sub
 
-    Public Event CommentEvent As CommentEventEventHandler
+    Public Event CommentEvent()
     ''' <summary>
     ''' The wheel moves a fixed 20 px per notch whatever the Delta size, clamped to Minimum and
     ''' Maximum. Code may set Value to Maximum, which lies past the point where dragging the thumb
@@ -266,7 +266,7 @@ Partial Public Class MyDiscussList
         Next
     End Sub
 
-    Public Event ReplyPostForDetial As ReplyPostForDetialEventHandler
+    Public Event ReplyPostForDetial(str As String)
 
     Private Sub PictureBox4_Click(sender As Object, e As EventArgs)
         Panel_MainFormReply.Visible = False
@@ -372,7 +372,7 @@ Partial Public Class MyDiscussList
     End Sub
 
     Private forum As BookForum
-    Public Event HaveNewMsgEvent As HaveNewMsgEventEventHandler
+    Public Event HaveNewMsgEvent(list As List(Of MyDiscussNewMessage))
 
     Dim newMsg As List(Of MyDiscussNewMessage)
     Private Sub PicBox_NewMsg_Click(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -20,7 +20,7 @@ Partial Public Class MyDiscussList
     Public READANOPOST As Integer
     Private fromIndex As Integer
     Private toIndex As Integer
-    Public Event ChangeImg As ChangeImgEventHandler
+    Public Event ChangeImg()
     Private isRePaint As Boolean
     Public bookId As String
     Private itemsLabel As List(Of LinkLabel)
@@ -382,7 +382,7 @@ Partial Public Class MyDiscussList
         End If
 
     End Sub
-    Public Event NeedGetMoreDate As NeedGetMoreDateEventHandler
+    Public Event NeedGetMoreDate()
     Private Sub MyVScrollBar_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         isRePaint = True
         DiscussPanel.Invalidate()

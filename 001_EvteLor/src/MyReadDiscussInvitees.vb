@@ -191,7 +191,7 @@ Public Class MyReadDiscussInvitees
     End Sub
     Private Sub MyDiscussInvitees_MouseUp(sender As Object, e As MouseEventArgs) Handles Me.MouseUp
         If isClassmateType Then
-            For Each data In postionXY
+            For Each data As KeyValuePair(Of Rectangle, Invitees) In postionXY
                 If data.Key.Contains(e.X, e.Y) Then
                     ' Nine is the cap on selectedList.
                     If selectedList.Count >= 9 Then
@@ -232,7 +232,7 @@ Public Class MyReadDiscussInvitees
                 End If
             Next
         Else
-            For Each data In postionXY
+            For Each data As KeyValuePair(Of Rectangle, Invitees) In postionXY
                 If data.Key.Contains(e.X, e.Y) Then   '点击删除
                     ' data.Value is the selectedList entry drawn in this row.
                     selectedList.Remove(data.Value)

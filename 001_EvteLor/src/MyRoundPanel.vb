@@ -404,7 +404,7 @@ Public Class MyRoundPanel
                                     If Not Directory.Exists(fileName) Then
                                         Directory.CreateDirectory(fileName)
                                     End If
-                                    Dim newFileName As String = "IMAGE_" & Guid.NewGuid().ToString().ToUpper()
+                                    Dim newFileName As String = "IMAGE_" & System.Guid.NewGuid().ToString().ToUpper()
                                     Dim att As New Attachment
                                     att.AttachmentId = newFileName
                                     att.AttachmentType = "image"
@@ -451,7 +451,7 @@ Public Class MyRoundPanel
 
             Dim attchmentOk As New Attachment
             Dim newFileName As String
-            newFileName = "AUDIO_" & Guid.NewGuid().ToString().ToUpper()
+            newFileName = "AUDIO_" & System.Guid.NewGuid().ToString().ToUpper()
             attchmentOk.MarkId = _note.MarkId
             attchmentOk.AttachmentId = newFileName
             attchmentOk.AttachmentTitle = DateTime.Parse(DateTime.Now).ToString("yyyyMMdd-HHmmss")

@@ -1,4 +1,5 @@
 Public Class MySearchPanel
+    Public tmpChapter As Chapter
     ''' <summary>
     ''' Raised with the zero-based position in the current-page list of the row that was
     ''' double-clicked.

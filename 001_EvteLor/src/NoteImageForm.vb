@@ -187,6 +187,63 @@ Public Class NoteImageForm
         End If
     End Sub
 
+    Private Sub NoteImageForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' The picture area fills the form, under the close button and the zoom bar.
+        picturePanel.Dock = DockStyle.Fill
+        zoomPanel.BringToFront()
+        CloseButton.BringToFront()
+        zoomtime = 0
+        ZoomPicture()
+    End Sub
+
+    Private Sub ZoomInBtn_Click(sender As Object, e As EventArgs)
+        zoomtime += 1
+        ZoomPicture()
+    End Sub
+
+    Private Sub ZoomOutBtn_Click(sender As Object, e As EventArgs)
+        zoomtime -= 1
+        ZoomPicture()
+    End Sub
+
+    ''' <summary>
+    ''' Each zoom step adds a fifth of the fitted size, kept centred in the panel.
+    ''' </summary>
+    Private Sub ZoomPicture()
+        If img_ori IsNot Nothing Then
+            pictureBox.Image = img_ori
+            OperateClass.SetSuitPictureBox(pictureBox, picturePanel)
+            Dim w As Integer = CInt(pictureBox.Width * (1 + zoomtime * 0.2))
+            Dim h As Integer = CInt(pictureBox.Height * (1 + zoomtime * 0.2))
+            pictureBox.Bounds = New Rectangle((picturePanel.Width - w) \ 2, (picturePanel.Height - h) \ 2, w, h)
+        End If
+        CheckZoomBtn()
+    End Sub
+
+    ''' <summary>
+    ''' A click on the left half (PanWest cursor) shows the previous image, on the right half
+    ''' (PanEast) the next one.
+    ''' </summary>
+    Private Sub pictureBox_Click(sender As Object, e As EventArgs)
+        Dim index As Integer = CInt(pictureBox.Tag)
+        If pictureBox.Cursor = Cursors.PanWest Then
+            index -= 1
+        ElseIf pictureBox.Cursor = Cursors.PanEast Then
+            index += 1
+        Else
+            Return
+        End If
+        img_ori = Image.FromFile(IO.Path.Combine(GM.userDataPath, Me.currentBook.BookId, "imagefile", "IMAGE", uuidArray(index) + ".jpg"))
+        pictureBox.Tag = index.ToString()
+        Me.pageLabel.Text = (index + 1) & "/" & uuidArray.Count
+        zoomtime = 0
+        ZoomPicture()
+    End Sub
+
+    Private Sub pictureBox_MouseUp(sender As Object, e As MouseEventArgs)
+        isSelected = False
+    End Sub
+
     Private Sub pictureBox_MouseEnter(sender As Object, e As EventArgs) Handles pictureBox.MouseEnter
         pictureBox.Focus()
         OperateClass.resetPic(pictureBox)

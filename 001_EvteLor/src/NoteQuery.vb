@@ -30,8 +30,8 @@ Public Class NoteQuery
     Public Enum PageFlag
         First = 0
         Prev = 1
-        [Next] = 2
-        [End] = 3
+        _Next = 2
+        _End = 3
     End Enum
     Private pSearchContent As String
 

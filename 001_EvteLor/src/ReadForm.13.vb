@@ -47,7 +47,7 @@ Partial Public Class ReadForm
                 End If
                 Dim ff As New Attachment
                 Dim sfname As String = "AUDIO_"
-                Dim recordGuid As System.Guid = Guid.NewGuid()
+                Dim recordGuid As System.Guid = System.Guid.NewGuid()
                 Dim guidString As String = sfname + recordGuid.ToString().ToUpper()
                 ff.MarkId = "222222"
                 ff.AttachmentId = contentid

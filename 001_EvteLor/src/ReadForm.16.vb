@@ -60,7 +60,7 @@ Partial Public Class ReadForm
         End Try
     End Function
 
-    Private Async Sub LoadNoteList()
+    Private Async Sub LoadNotes()
         Dim creators As String = ""
         Select Case nQuery.MineOrOurs
             Case NoteQuery.MineOrOursFlag.Mine

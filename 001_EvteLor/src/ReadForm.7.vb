@@ -326,7 +326,7 @@ Partial Public Class ReadForm
             isActivity = queryString("isActivity").ToString.ToUpper
 
             If isActivity = "YES" Then
-                userActivity.ActivityUuid = Guid.NewGuid.ToString
+                userActivity.ActivityUuid = System.Guid.NewGuid.ToString
                 userActivity.BeginTime = DateTime.Now.ToString()
             End If
         Catch ex As Exception

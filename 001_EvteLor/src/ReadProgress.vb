@@ -244,7 +244,7 @@ Public Class ReadProgress
     ''' throws.
     ''' </summary>
     Public Shared Function CreateFromJSONArrayString(jstring As String) As IList(Of ReadProgress)
-        Dim jarray = JArray.Parse(jstring)
+        Dim jarray As JArray = JArray.Parse(jstring)
         Dim result As IList(Of ReadProgress) = Nothing
         If Not jarray Is Nothing AndAlso jarray.Count > 0 Then
             result = New List(Of ReadProgress)

@@ -237,7 +237,7 @@ Public Class ReadTime
     ''' throw.
     ''' </summary>
     Public Shared Function CreateFromJSONArrayString(jstring As String) As IList(Of ReadTime)
-        Dim jarray = JArray.Parse(jstring)
+        Dim jarray As JArray = JArray.Parse(jstring)
         Dim result As IList(Of ReadTime) = Nothing
         If Not jarray Is Nothing AndAlso jarray.Count > 0 Then
             result = New List(Of ReadTime)

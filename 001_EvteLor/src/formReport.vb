@@ -84,6 +84,11 @@ Public Class FormReport
         mh.SetHook()
     End Sub
 
+    Private Sub pane_Head_MouseDown(sender As Object, e As MouseEventArgs)
+        bFormDragging = True
+        oPointClicked = New Point(e.X, e.Y)
+    End Sub
+
     Private Sub pane_Head_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles pane_Head.MouseMove, lab_Report.MouseMove
         If bFormDragging Then
             Dim newPoint As Point = Me.PointToScreen(New Point(e.X, e.Y))

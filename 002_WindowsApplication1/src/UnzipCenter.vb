@@ -160,4 +160,14 @@ Public Class UnzipTaskInfo
         OK
         Fail
     End Enum
+
+    ''''''''解压任务的种类（EvteLor 用：书的 META-INF 或章节）
+    Public Property TaskType() As TaskTypeEnum
+    Public Property BookId() As String
+    Public Property ChapterId() As String
+
+    Public Enum TaskTypeEnum
+        META_INF
+        Chapter
+    End Enum
 End Class

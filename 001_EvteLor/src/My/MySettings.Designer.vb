@@ -135,6 +135,18 @@ Namespace My
                 Me("markDefaultColor") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/mssvc")>  _
+        Public Property MssvcUrl() As String
+            Get
+                Return CType(Me("MssvcUrl"),String)
+            End Get
+            Set
+                Me("MssvcUrl") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

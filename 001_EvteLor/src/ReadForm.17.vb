@@ -1,0 +1,73 @@
+Partial Public Class ReadForm
+
+    ''' <summary>
+    ''' The note editor's save button.
+    ''' </summary>
+    Friend WithEvents plButtonNoteSave As Panel
+
+    ''' <summary>
+    ''' Notes are listed grouped by chapter; a note ("N") row is 142 px high, a highlight ("H") 70
+    ''' and a bookmark ("B") 60, as MyNotePanel draws them.
+    ''' </summary>
+    Private Function NoteGroupKey(n As Note) As String
+        Return n.ChapterUuid
+    End Function
+
+    Private Function IsTallNote(n As Note) As Boolean
+        Return n.NoteType = "N"
+    End Function
+
+    Private Function IsMediumNote(n As Note) As Boolean
+        Return n.NoteType = "H"
+    End Function
+
+    Private Function IsShortNote(n As Note) As Boolean
+        Return n.NoteType = "B"
+    End Function
+
+    ''' <summary>
+    ''' Sends the marks deleted here, then the unsynced attachments and notes, to the server.
+    ''' </summary>
+    Private Sub SyncNote()
+        Dim deletedNotes As IList(Of Note) = Note.GetDeleteStatusNotes()
+        If deletedNotes IsNot Nothing Then
+            For Each n In deletedNotes
+                MssvcClient.DeleteNote(n.MarkId)
+            Next
+        End If
+        Dim asyncAttachments As IList(Of Attachment) = Attachment.GetAsyncAttachments()
+        If asyncAttachments IsNot Nothing Then
+            For Each a In asyncAttachments
+                MssvcClient.SaveAttachment(a, Note.GetBookId(a.MarkId))
+            Next
+        End If
+        Dim asyncNotes As IList(Of Note) = Note.GetAsyncNotes()
+        If asyncNotes IsNot Nothing Then
+            For Each n In asyncNotes
+                MssvcClient.SaveNote(n)
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The page reported its activity (save_activity_notification): save it and start the upload,
+    ''' as closing the activity does.
+    ''' </summary>
+    Private Sub cm()
+        SaveUserActivity()
+        Try
+            If Not GM.theMainFormBeautiful.UploadUserActivityWorker.IsBusy AndAlso GM.currentUser IsNot Nothing Then
+                GM.theMainFormBeautiful.UploadUserActivityWorker.RunWorkerAsync()
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs after a search jump has loaded the other page. What it shows there is left for the
+    ''' search job; for now it does nothing.
+    ''' </summary>
+    Private Sub Chapter_StateChangedOnClick(book As Book, chapter As Chapter, text As String)
+    End Sub
+
+End Class
