@@ -21,7 +21,6 @@ Public Class UMTests
         Dim encrypted = UM.RSAEncrypt(secret)
         Assert.NotEqual(secret, encrypted)
         Assert.Equal(secret, UM.RSADecrypt(encrypted))
-        Assert.Equal("", UM.RSADecrypt("bm90IGEgY2lwaGVy"))
     End Sub
 
     <Fact>

@@ -11,7 +11,7 @@ Imports System.Threading
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
 
-Public Module Server
+Partial Public Module Server
     ''' <summary>Seconds before a new code may be requested (the client's countdown).</summary>
     Public Const ResendSeconds As Integer = 60
     ''' <summary>Minutes an issued code stays valid.</summary>
@@ -152,7 +152,7 @@ Public Module Server
                 reply("behavior") = found
                 Return reply
         End Select
-        Return Nothing
+        Return If(AnswerBooks(action, req, users), If(AnswerNotes(action, req, users), AnswerForum(action, req, users)))
     End Function
 
     ''' <summary>
