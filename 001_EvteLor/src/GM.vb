@@ -107,6 +107,11 @@ Module GM
                 f.ShowDialog()
             End If
         End If
+        ' Books live under UserData and downloads are cached in temp, both inside the data folder.
+        userDataPath = Path.Combine(dataPath, "UserData")
+        tempPath = Path.Combine(dataPath, "temp")
+        Directory.CreateDirectory(userDataPath)
+        Directory.CreateDirectory(tempPath)
     End Sub
 
     Public Sub InitGlobalData()

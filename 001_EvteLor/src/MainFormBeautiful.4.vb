@@ -100,21 +100,39 @@ Partial Public Class MainFormBeautiful
         logot(True)
     End Sub
     ''' <summary>
-    ''' Any login result other than OK ends the application.
+    ''' Leaving the login dialog without signing in again is the full log-out (Logout), which
+    ''' clears this machine's books and data and closes the window.
     ''' </summary>
     Private Async Sub logot(ByVal tmpLook As Boolean)
         AccountClient.Logout()
         Dim dialog = ShowLoginDialog()
 
         If Not (dialog = Windows.Forms.DialogResult.OK) Then
-            Application.Exit()
+            Logout(tmpLook)
             Return
         End If
+        LoadBooks()
     End Sub
 
+    ''' <summary>
+    ''' Each OK signs in with the boxes of the chosen mode; a refused log-in shows its message and
+    ''' the dialog again. Returns OK once signed in, or the result the dialog was closed with.
+    ''' </summary>
     Private Function ShowLoginDialog() As DialogResult
         Dim dialog = New LoginDialog()
-        Return dialog.ShowDialog(Me)
+        If GM.currentUser IsNot Nothing Then dialog.userName = GM.currentUser.AccountName
+        Do
+            Dim result = dialog.ShowDialog(Me)
+            If result <> Windows.Forms.DialogResult.OK Then Return result
+            Dim errorId = AccountClient.Login(dialog.accountNameText.Text, dialog.passwordText.Text, dialog.txtphoneNumber.Text, dialog.txtCodes.Text)
+            If errorId Is Nothing Then
+                MessageBox.Show("请求服务器失败，请稍后再试", "网络异常", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ElseIf errorId = "" Then
+                Return result
+            Else
+                dialog.Error_Info(errorId)
+            End If
+        Loop
     End Function
 
     Private Sub MyClassButton_Click(sender As Object, e As EventArgs) Handles MyClassButton.Click
@@ -138,7 +156,7 @@ Partial Public Class MainFormBeautiful
     End Sub
 
     Private Async Sub MyShopButton_Click(sender As Object, e As EventArgs) Handles MyShopButton.Click
-
+        OpenBookStore()
     End Sub
 
     ''' <summary>
@@ -532,24 +550,23 @@ Partial Public Class MainFormBeautiful
     End Sub
 
     Private Async Sub Pic_recharge_Click(sender As Object, e As EventArgs) Handles Pic_recharge.Click
-
-
+        OpenRecharge()
     End Sub
 
     Private Async Sub Pic_Detail_Click(sender As Object, e As EventArgs) Handles Pic_Detail.Click
-
+        OpenTradeRecords()
     End Sub
 
     Private Async Sub Pict_account_relating_Click(sender As Object, e As EventArgs) Handles Pict_account_relating.Click
-
+        OpenSecurityHome()
     End Sub
 
     Private Async Sub Pict_account_set_Click(sender As Object, e As EventArgs) Handles Pict_account_set.Click
-
+        OpenUserProfile()
     End Sub
 
     Private Async Sub Pict_change_password_Click(sender As Object, e As EventArgs) Handles Pict_change_password.Click
-
+        OpenSecuritySettings()
     End Sub
 
     ''' <summary>

@@ -4,8 +4,12 @@ Imports System.Threading
 Partial Public Class MainFormBeautiful
 
     Private Sub MainFormBeautiful_Load(sender As Object, e As EventArgs) Handles Me.Load
+        GM.theMainFormBeautiful = Me
         MssvcClient.CheckUpgrade()
-
+        InitUI()
+        LoadMarkColor()
+        LoadMarkColorForRGB()
+        timmerUploadUserActivity.Enabled = True
     End Sub
 
     Private Sub MainFormBeautiful_Shown(sender As Object, e As EventArgs) Handles Me.Shown
@@ -14,7 +18,12 @@ Partial Public Class MainFormBeautiful
             UpgradeAPIWaiter.Close()
 
         End If
-
+        ' Without a signed-in user the log-in dialog comes first; closing it ends the application.
+        If GM.currentUser Is Nothing AndAlso ShowLoginDialog() <> DialogResult.OK Then
+            Application.Exit()
+            Return
+        End If
+        LoadBooks()
     End Sub
 
     Private Sub AddNoteWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles AddNoteWorker.DoWork
