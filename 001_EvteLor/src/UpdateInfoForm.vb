@@ -13,7 +13,7 @@ Public Class UpdateInfoForm
             If newUrl IsNot Nothing Then
                 '启动升级的子进程
                 Dim info As ProcessStartInfo = New ProcessStartInfo()
-                info.FileName = Application.StartupPath & "\\WinAutoUodate.exe"
+                info.FileName = IO.Path.Combine(Application.StartupPath, "WinAutoUodate.exe")
                 info.Verb = "RunAs"
                 info.LoadUserProfile = True
                 ' The updater gets a single argument: the download address and the version name
