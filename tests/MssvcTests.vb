@@ -9,6 +9,7 @@ Imports EvteLor
 ''' MssvcClient against the stand-in server (stubs/Mssvc) started in-process on a free 127.0.0.1
 ''' port, with its own data folder.
 ''' </summary>
+<Collection("Mssvc")>
 Public Class MssvcTests
     Implements IDisposable
 
@@ -62,12 +63,18 @@ Public Class MssvcTests
         GM.dataPath = dataDir
         File.WriteAllBytes(Path.Combine(dataDir, "mbp.db3"), New Byte() {})
         DBM.DBUpdate(DBM.GetConnection("DS_MBP"), "create table T_READ_TIME (ID VARCHAR(36) PRIMARY KEY not null,BOOK_ID VARCHAR(36) ,CHAPTER_ID VARCHAR(36),SECTION_ID VARCHAR(36),FILE_ID VARCHAR(36),FILE_URL  VARCHAR(200),ENTER_TIME TEXT,EXIT_TIME REXT,SYNC_FLAG CHAR(1), SYNC_TIME TEXT)")
+        DBM.DBUpdate(DBM.GetConnection("DS_MBP"), "CREATE TABLE T_READ_PROGRESS (ID VARCHAR(36) PRIMARY KEY not null,BOOK_ID VARCHAR(36),CHAPTER_ID VARCHAR(36),SECTION_ID VARCHAR(36),FILE_ID VARCHAR(36),FILE_URL  VARCHAR(200),LAST_EXIT_PERCENT INTEGER,SYNC_FLAG CHAR(1), SYNC_TIME TEXT)")
         DBM.DBUpdate(DBM.GetConnection("DS_MBP"), "CREATE TABLE T_USER_BEHAVIOR(ID INTEGER PRIMARY KEY AUTOINCREMENT,USER_ID VARCHAR,BOOK_ID VARCHAR,CHAPTER_ID VARCHAR,SECTION_ID VARCHAR,FILE_ID VARCHAR ,DEVICE_CODE VARCHAR,DATA_TYPE VARCHAR,DATA_CONTENT TEXT,ACTIVITY_TYPE VARCHAR,ACTIVITY_TITLE TEXT,ACTIVITY_SCORE INT,IS_SYNC CHAR(1),IS_DELETE CHAR(1),SYNC_FLAG CHAR(1),PROGRESS INTEGER,DURATION INTEGER,BEHAVIOR_TYPE VARCHAR,ENTER_TIME TEXT,EXIT_TIME TEXT,CREATE_TIME TEXT,LAST_UPDATE_TIME TEXT,FILE_URL TEXT,RESERVED_FLAG CHAR(1),RESERVED_TYPE VARCHAR)")
         Try
             Dim t As New ReadTime With {.Id = "t1", .BookId = "b1", .FileId = "f1", .EnterTime = "1", .ExitTime = "2", .SyncFlag = "0"}
             t.Save()
             Dim b As New UserBehavior With {.UserId = "u1", .BookId = "b1", .FileId = "f1", .BehaviorType = "ANSWER", .DataContent = "42", .SyncFlag = "N"}
             b.Save()
+            DBM.DBUpdateV(DBM.GetConnection("DS_MBP"), "INSERT INTO T_READ_PROGRESS(ID,BOOK_ID,FILE_ID,LAST_EXIT_PERCENT,SYNC_FLAG) VALUES('f1','b1','f1',40,'0')")
+            For Each pending In ReadProgress.GetAsyncProgress()
+                MssvcClient.saveReadProgress(pending, GM.currentUser)
+            Next
+            Assert.Null(ReadProgress.GetAsyncProgress())
             Assert.NotNull(ReadTime.GetAsyncTime())
             Assert.NotNull(UserBehavior.GetAsyncBehavior())
             For Each pending In ReadTime.GetAsyncTime()
