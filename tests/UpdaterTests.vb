@@ -5,6 +5,8 @@ Imports ICSharpCode.SharpZipLib.Zip
 Imports WindowsApplication1
 Imports Xunit
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' The updater's job through its own classes: DownloadCenter fetches the zip from a server on
 ' this machine, UnzipCenter unpacks it beside the target folder.
 Public Class UpdaterTests
