@@ -14,6 +14,8 @@ Public Class RESTfulClient
     Private Const RESTful_Get_Book_Info = "/product/books"
     Private Const RESTful_Pay_OrderId = "/trade/orders"
     Private Const X_APP_ID As String = "YOUR_APP_ID"
+    ''' <summary>"Y" when the user has a pay password (number_pwd_flag of GetUserMoneyInfo).</summary>
+    Public Shared NumberPwdFlag As String = ""
 
     Public Shared Function PayOrderId(ByVal orderId As String, ByVal pwd As String, ByVal redeem_code As String)
         Dim httpWebRequest As HttpWebRequest = Nothing
@@ -180,7 +182,7 @@ Public Class RESTfulClient
                 If obj0.Item("status").ToString() = "True" Then
                     Dim billStr As String = obj0.Item("row").ToString()
                     Dim mmmoney As String = JObject.Parse(billStr).Item("amount").ToString()
-                    Dim couponStr As String = JObject.Parse(billStr).Item("number_pwd_flag").ToString()
+                    NumberPwdFlag = JObject.Parse(billStr).Item("number_pwd_flag").ToString()
 
                     Return mmmoney
                 End If
@@ -325,7 +327,8 @@ Public Class RESTfulClient
 
     Private Shared Function PostServiceUri(ByVal service As String) As String
         Dim calledUrl As String = ""
-        calledUrl = RESTful_VERSION + service
+        ' The address is the RESTfulUrl setting (this machine); RESTful_VERSION only when it is empty.
+        calledUrl = If(My.Settings.RESTfulUrl <> "", My.Settings.RESTfulUrl, RESTful_VERSION) + service
         Return calledUrl
     End Function
 

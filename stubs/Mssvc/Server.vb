@@ -40,6 +40,7 @@ Partial Public Module Server
         Dim loopThread As New Thread(AddressOf Listen)
         loopThread.IsBackground = True
         loopThread.Start(listener)
+        StartBilling(prefix)
     End Sub
 
     Public Sub [Stop]()

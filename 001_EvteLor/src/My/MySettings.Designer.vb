@@ -147,6 +147,18 @@ Namespace My
                 Me("MssvcUrl") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/ss/index.php")>  _
+        Public Property RESTfulUrl() As String
+            Get
+                Return CType(Me("RESTfulUrl"),String)
+            End Get
+            Set
+                Me("RESTfulUrl") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
