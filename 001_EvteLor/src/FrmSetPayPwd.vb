@@ -16,7 +16,8 @@ Partial Public Class FrmSetPayPwd
 
     Private Sub Pan_Head_MouseDown(sender As Object, e As MouseEventArgs)
         bFormDragging = True
-        oPointClicked = New Point(e.X, e.Y)
+        ' Measured so that MouseMove's caption and border offset cancels out: the form has neither.
+        oPointClicked = New Point(e.X, e.Y - SystemInformation.CaptionHeight - SystemInformation.BorderSize.Height)
     End Sub
 
     Private Sub Pan_Head_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Pan_Head.MouseMove
@@ -48,6 +49,30 @@ Partial Public Class FrmSetPayPwd
     End Sub
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
+        Dim ret As String = SetPwd(Txt_key.Text.Trim, TextBox1.Text.Trim)
+        If ret = "" Then
+            mh.UnHook()
+            Me.DialogResult = DialogResult.OK
+        Else
+            MessageBox.Show(ret, "提示", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End If
+    End Sub
 
+    ''' <summary>Sets the pay password: "" when set, else the message to show.</summary>
+    Friend Function SetPwd(ByVal pwd As String, ByVal confirm As String) As String
+        If pwd = "" Then
+            Return "请输入蓝豆消费密码"
+        ElseIf pwd <> confirm Then
+            Return "两次输入的蓝豆消费密码不一致"
+        ElseIf RESTfulClient.SetPayPassword(pwd) Is Nothing Then
+            Return "设置蓝豆消费密码失败，请输入6位数字"
+        End If
+        RESTfulClient.NumberPwdFlag = "Y"
+        Return ""
+    End Function
+
+    Private Sub Btn_UP_Click(sender As Object, e As EventArgs) Handles Btn_UP.Click
+        mh.UnHook()
+        Me.Close()
     End Sub
 End Class
