@@ -64,7 +64,8 @@ Public Class FormRelatedPhone
     Dim oPointClicked As Point
     Private Sub Panel_Head_MouseDown(sender As Object, e As MouseEventArgs)
         bFormDragging = True
-        oPointClicked = New Point(e.X, e.Y)
+        '窗体无边框：抵消MouseMove中减去的标题栏和边框高度
+        oPointClicked = New Point(e.X, e.Y - SystemInformation.CaptionHeight - SystemInformation.BorderSize.Height)
     End Sub
 
     Private Sub Panel_Head_MouseMove(sender As Object, e As MouseEventArgs) Handles Panel_Head.MouseMove, Lab_Head.MouseMove

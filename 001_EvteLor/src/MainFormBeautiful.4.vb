@@ -434,7 +434,7 @@ Partial Public Class MainFormBeautiful
         ' on the current user.
         UserMoney = RESTfulClient.GetUserMoneyInfo()
         If Not UserMoney = "" Then
-            users.SaveUserBalance(UserMoney)
+            GM.currentUser.SaveUserBalance(UserMoney)
 
             GM.currentUser.Balance = UserMoney
 
