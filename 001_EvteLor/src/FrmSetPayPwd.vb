@@ -60,9 +60,7 @@ Partial Public Class FrmSetPayPwd
 
     ''' <summary>Sets the pay password: "" when set, else the message to show.</summary>
     Friend Function SetPwd(ByVal pwd As String, ByVal confirm As String) As String
-        If pwd = "" Then
-            Return "请输入蓝豆消费密码"
-        ElseIf pwd <> confirm Then
+        If pwd <> confirm Then
             Return "两次输入的蓝豆消费密码不一致"
         ElseIf RESTfulClient.SetPayPassword(pwd) Is Nothing Then
             Return "设置蓝豆消费密码失败，请输入6位数字"
