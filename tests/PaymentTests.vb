@@ -7,10 +7,6 @@ Imports Newtonsoft.Json.Linq
 Imports Xunit
 Imports EvteLor
 
-' The server replacement, GM, DBM and My.Settings are process-wide, so test classes that start the
-' server must not run side by side (the lead may move this line to a file of its own).
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Full edition, balance, phone relation and the dialogs' drag, against the server replacement
 ''' (stubs/Mssvc, with its billing stand-in) started in-process on a free 127.0.0.1 port, with the
