@@ -320,7 +320,7 @@ Partial Public Class MainFormBeautiful
     End Sub
 
     Private Sub ListNotesWorker_DoWork(sender As Object, e As ComponentModel.DoWorkEventArgs) Handles ListNotesWorker.DoWork
-
+        DownloadNotesWorker_DoWork(sender, e)
     End Sub
 
 

@@ -75,6 +75,96 @@ Public Class MyNotePanel
         g.FillPie(back, x, y + height - 11, 11, 11, 90, 90)
     End Sub
     ''' <summary>
+    ''' Draws the rows in the walk MouseMove, Click and DoubleClick repeat, then the pager in the
+    ''' bottom 50 px for the lists the server pages (all but "mine").
+    ''' </summary>
+    Protected Overrides Sub OnPaint(e As PaintEventArgs)
+        MyBase.OnPaint(e)
+        Dim g As Graphics = e.Graphics
+        g.Clear(BackColor)
+        Dim sFormat As New StringFormat()
+        sFormat.Trimming = StringTrimming.EllipsisCharacter
+        Dim aFont As New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel)
+        Dim grey As New SolidBrush(Color.FromArgb(200, 200, 200))
+        Dim brown As New SolidBrush(Color.FromArgb(117, 91, 43))
+        Dim orange As New SolidBrush(Color.FromArgb(244, 125, 49))
+        Dim dark As New SolidBrush(Color.FromArgb(100, 100, 100))
+        Dim linePen As New Pen(Color.FromArgb(222, 214, 195))
+        Dim textWidth As Integer = Math.Max(Me.Width - 100, 100)
+        If _notes.Count = 0 Then
+            g.DrawString("暂无标注", aFont, dark, New Rectangle(0, 40, Me.Width, 20), New StringFormat With {.Alignment = StringAlignment.Center})
+            Return
+        End If
+        Dim tmpChapter As Chapter = New Chapter
+        Dim topPadding As Integer = 0
+        For i As Integer = 0 To _notes.Count - 1
+            Dim tmp As Note = _notes(i)
+            If tmpChapter IsNot Nothing AndAlso tmpChapter.ChapterId <> tmp.ChapterUuid Then
+                tmpChapter = Chapter.GetById(tmp.ChapterUuid)
+                If tmpChapter IsNot Nothing Then
+                    '章节标题
+                    g.DrawString(tmpChapter.Title, New Font("微软雅黑", 16, FontStyle.Bold, GraphicsUnit.Pixel), brown, New Rectangle(20, topPadding + 25, Me.Width - 40, 25), sFormat)
+                    g.DrawLine(linePen, 20, topPadding + 55, Me.Width - 20, topPadding + 55)
+                    topPadding += 60
+                End If
+            End If
+            Dim rowHeight As Integer = 0
+            Select Case tmp.NoteType
+                Case "N"
+                    rowHeight = 142
+                Case "H"
+                    rowHeight = 70
+                Case "B"
+                    rowHeight = 60
+            End Select
+            If rowHeight = 0 Then Continue For
+            If _NoteHoverIndex = i OrElse _HighlightHoverIndex = i OrElse _BookmarkHoverIndex = i Then
+                FillRoundRectangle(g, 75, topPadding + 3, Me.Width - 85, rowHeight - 6, Color.FromArgb(244, 241, 236))
+            End If
+            g.DrawImage(If(tmp.NoteType = "N", My.Resources.ReadNotes, If(tmp.NoteType = "H", My.Resources.ReadHighLight, My.Resources.ReadBookMarks)), New Rectangle(35, topPadding + 12, 24, 24))
+            '日期与作者
+            Dim who As String = If(tmp.CreatorId <> "" AndAlso GM.currentUser IsNot Nothing AndAlso tmp.CreatorId <> GM.currentUser.UserId, tmp.CreatorNickName & "  ", "")
+            g.DrawString(who & Strings.Left(tmp.SaveDate, 10), aFont, grey, New Rectangle(80, topPadding + 12, 220, 20), sFormat)
+            ' Only the reader's own stored marks (Id <> -1) can be deleted; Click tests this box.
+            If tmp.Id <> -1 Then
+                g.DrawString("删除", aFont, If(_DeleteHoverIndex = i, orange, dark), New Rectangle(310, topPadding + 12, 40, 20))
+            End If
+            Select Case tmp.NoteType
+                Case "N"
+                    g.DrawString(tmp.SelectionContent, aFont, brown, New Rectangle(80, topPadding + 35, textWidth, 40), sFormat)
+                    DrawRoundRectange(g, 80, topPadding + 80, textWidth, 52)
+                    g.DrawString(tmp.Content, aFont, dark, New Rectangle(88, topPadding + 85, textWidth - 16, 20), sFormat)
+                    g.DrawImage(My.Resources.ReadAttachmentIco, New Rectangle(90, topPadding + 110, 20, 15))
+                    g.DrawString(tmp.ImageCount, aFont, dark, New Rectangle(114, topPadding + 108, 40, 20))
+                    g.DrawImage(My.Resources.ReadAttachmentVoiceDisable, New Rectangle(150, topPadding + 108, 12, 20))
+                    g.DrawString(tmp.AudioCount, aFont, dark, New Rectangle(168, topPadding + 108, 40, 20))
+                    g.DrawString(If(tmp.IsPublic = Note.IsPublicFlag.Yes, "公开", "私有"), aFont, dark, New Rectangle(220, topPadding + 108, 50, 20))
+                Case "H"
+                    Dim markBrush As Brush = New SolidBrush(Color.FromArgb(254, 235, 107))
+                    Try
+                        markBrush = New SolidBrush(ColorTranslator.FromHtml(tmp.MarkColor))
+                    Catch ex As Exception
+                    End Try
+                    g.FillRectangle(markBrush, New Rectangle(80, topPadding + 36, 4, 24))
+                    g.DrawString(tmp.SelectionContent, aFont, brown, New Rectangle(90, topPadding + 35, textWidth - 10, 30), sFormat)
+                Case "B"
+                    g.DrawString(tmp.SelectionContent, aFont, brown, New Rectangle(80, topPadding + 33, textWidth, 22), sFormat)
+            End Select
+            topPadding += rowHeight
+            g.DrawLine(linePen, 20, topPadding - 1, Me.Width - 20, topPadding - 1)
+        Next
+        '翻页
+        If infoOfQuery IsNot Nothing AndAlso infoOfQuery.MineOrOurs <> NoteQuery.MineOrOursFlag.Mine Then
+            Dim y As Integer = Me.Height - 50 + 15
+            g.DrawString("首页", aFont, If(_FirstHoverIndex = 1, orange, dark), New Rectangle(70, y, 35, 20))
+            g.DrawString("上页", aFont, If(_PrevHoverIndex = 1, orange, dark), New Rectangle(130, y, 50, 20))
+            g.DrawString("下页", aFont, If(_NextHoverIndex = 1, orange, dark), New Rectangle(190, y, 50, 20))
+            g.DrawString("尾页", aFont, If(_EndHoverIndex = 1, orange, dark), New Rectangle(260, y, 35, 20))
+            g.DrawString(infoOfQuery.PageIndex & "/" & infoOfQuery.PageCount, aFont, grey, New Rectangle(300, y, 50, 20))
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Appends to the current list rather than replacing it, so call ClearAllNotes first for a
     ''' fresh page. A Nothing list returns early and leaves the book and query untouched.
     ''' </summary>

@@ -389,7 +389,7 @@ Partial Public Class ReadForm
     '必须异步三个步骤（笔记保存到数据库，笔记保存到服务器，笔记保存到云端）
     Private Sub saveNote(ByVal tmpNote As Note)
         Me.Invoke(New MyInvoke(Sub()
-
+                                   plButtonNoteSave_Click_1(Me, EventArgs.Empty)
                                End Sub))
     End Sub
     Private Sub NoteCreateFinishOnClick(ByVal sender As Object, ByVal tmpNote As Note) Handles _noteCreatePanel.NoteCreateFinishOnClick

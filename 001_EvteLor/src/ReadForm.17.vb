@@ -1,7 +1,8 @@
 Partial Public Class ReadForm
 
     ''' <summary>
-    ''' The note editor's save button.
+    ''' The note editor's save button. Nothing creates it: the editor's 完成 (MyRoundPanel) runs its
+    ''' handler through saveNote.
     ''' </summary>
     Friend WithEvents plButtonNoteSave As Panel
 
@@ -26,19 +27,26 @@ Partial Public Class ReadForm
     End Function
 
     ''' <summary>
-    ''' Sends the marks deleted here, then the unsynced attachments and notes, to the server.
+    ''' Sends the marks deleted here, then the unsynced attachments and notes, to the server. A
+    ''' deletion the server took is dropped from T_NOTE; SaveNote and SaveAttachment mark theirs synced.
     ''' </summary>
     Private Sub SyncNote()
         Dim deletedNotes As IList(Of Note) = Note.GetDeleteStatusNotes()
         If deletedNotes IsNot Nothing Then
             For Each n In deletedNotes
-                MssvcClient.DeleteNote(n.MarkId)
+                If MssvcClient.DeleteNote(n.MarkId) Then
+                    Note.DeleteById(n.MarkId)
+                End If
             Next
         End If
         Dim asyncAttachments As IList(Of Attachment) = Attachment.GetAsyncAttachments()
         If asyncAttachments IsNot Nothing Then
             For Each a In asyncAttachments
-                MssvcClient.SaveAttachment(a, Note.GetBookId(a.MarkId))
+                If a.DeleteFlag <> "Y" Then
+                    MssvcClient.SaveAttachment(a, Note.GetBookId(a.MarkId))
+                ElseIf MssvcClient.DeleteAttachment(a.MarkId, a.AttachmentId) Then
+                    Attachment.SycnAttachmentInAsyncStatus(a.AttachmentId)
+                End If
             Next
         End If
         Dim asyncNotes As IList(Of Note) = Note.GetAsyncNotes()
