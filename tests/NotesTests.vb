@@ -6,6 +6,10 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports EvteLor
 
+' The server module, GM and DBM are shared by every class that starts Mssvc.Server, so such
+' classes must not run side by side (one such attribute for the whole assembly).
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Marks and notes, their list, attachments and sync, through Note, Attachment, MssvcClient and
 ''' ReadForm against the server replacement (stubs/Mssvc) started in-process, with a fresh mbp.db3.
@@ -156,6 +160,105 @@ Public Class NotesTests
         Finally
             ReadForm.nQuery = New NoteQuery()
             form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Deleting_a_mark_removes_it_here_and_on_the_server()
+        Dim mark = SaveMark("h1", "H", True)
+        Dim form As New ReadForm With {.currentBook = New Book With {.BookId = "b1"}}
+        Try
+            CType(Member(form, "Panel_Delect"), Panel).Tag = mark
+            CallPrivate(form, "Panel_Delect_Click", Nothing, EventArgs.Empty)
+            Assert.Empty(Note.GetAllType("b1", ""))
+            Assert.Empty(List("u2", "classmate"))
+            ' The row waits, flagged deleted, until the sync drops it.
+            Assert.Single(Note.GetDeleteStatusNotes())
+            CallPrivate(form, "SyncNote")
+            Assert.Null(Note.GetDeleteStatusNotes())
+            Assert.Null(Note.GetById("h1"))
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Sync_timer_sends_what_was_saved_offline()
+        SaveMark("kept", "H", True)
+        SaveMark("gone", "H", True)
+        Dim form As New ReadForm With {.currentBook = New Book With {.BookId = "b1"}}
+        Try
+            Global.EvteLor.My.MySettings.Default.MssvcUrl = "http://127.0.0.1:1/mssvc"
+            SaveMark("new", "N", True)
+            Note.UpdatMarkColor("kept", "#a0e0a0")
+            Dim imageDir = Path.Combine(dataDir, "b1", "imagefile", "IMAGE")
+            Directory.CreateDirectory(imageDir)
+            File.WriteAllBytes(Path.Combine(imageDir, "IMAGE_1.jpg"), New Byte() {1, 2, 3})
+            Dim att As New Attachment With {.AttachmentId = "IMAGE_1", .MarkId = "new", .AttachmentType = "image", .CreateTime = "2024-01-01 00:00:00"}
+            att.Save()
+            MssvcClient.SaveAttachment(att, "b1")
+            CType(Member(form, "Panel_Delect"), Panel).Tag = Note.GetById("gone")
+            CallPrivate(form, "Panel_Delect_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(2, Note.GetAsyncNotes().Count)
+            Assert.Single(Attachment.GetAsyncAttachments())
+            Assert.Single(Note.GetDeleteStatusNotes())
+
+            Global.EvteLor.My.MySettings.Default.MssvcUrl = serverUrl
+            CallPrivate(form, "NoteSyncTimer_Tick", Nothing, EventArgs.Empty)
+            Dim worker = CType(Member(form, "SyncCloudrNoteWorker"), System.ComponentModel.BackgroundWorker)
+            WaitFor(Function() Not worker.IsBusy)
+            Assert.Null(Note.GetAsyncNotes())
+            Assert.Null(Attachment.GetAsyncAttachments())
+            Assert.Null(Note.GetDeleteStatusNotes())
+            Dim seen = List("u2", "classmate")
+            Assert.Equal({"kept", "new"}, seen.Select(Function(n) n.MarkId).OrderBy(Function(x) x))
+            Assert.Equal("#a0e0a0", seen.First(Function(n) n.MarkId = "kept").MarkColor)
+            Assert.Equal("1", seen.First(Function(n) n.MarkId = "new").ImageCount.ToString)
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Attachment_file_is_served_to_the_class_until_deleted()
+        SaveMark("n1", "N", True)
+        Dim audioDir = Path.Combine(dataDir, "b1", "imagefile", "AUDIO")
+        Directory.CreateDirectory(audioDir)
+        File.WriteAllBytes(Path.Combine(audioDir, "AUDIO_1.mp4"), New Byte() {9, 8, 7, 6})
+        Assert.True(MssvcClient.SaveAttachment(New Attachment With {.AttachmentId = "AUDIO_1", .MarkId = "n1", .AttachmentType = "audio", .AttachmentTitle = "t", .AttachmentAudioDuration = 4}, "b1"))
+
+        GM.currentUser = users("u2")
+        Dim url = MssvcClient.GetAttachmentInfo("AUDIO_1")
+        Assert.StartsWith(serverUrl, url)
+        Using web As New WebClient()
+            Assert.Equal(New Byte() {9, 8, 7, 6}, web.DownloadData(url))
+        End Using
+        Assert.False(MssvcClient.DeleteAttachment("n1", "AUDIO_1"))
+        Assert.Equal("1", List("u2", "classmate").Single().AudioCount.ToString)
+
+        GM.currentUser = users("u1")
+        Assert.True(MssvcClient.DeleteAttachment("n1", "AUDIO_1"))
+        Assert.Null(MssvcClient.GetAttachmentInfo("AUDIO_1"))
+        Assert.Equal("0", List("u2", "classmate").Single().AudioCount.ToString)
+    End Sub
+
+    <Fact>
+    Public Sub Opening_a_book_downloads_the_users_notes_page_by_page()
+        For i = 1 To 12
+            SaveMark("d" & i, "H", False)
+        Next
+        MssvcClient.SaveAttachment(New Attachment With {.AttachmentId = "IMAGE_D", .MarkId = "d1", .AttachmentType = "image"}, "b1")
+        DBM.DBUpdateV(DBM.GetConnection("DS_MBP"), "DELETE FROM T_NOTE")
+        DBM.DBUpdateV(DBM.GetConnection("DS_MBP"), "DELETE FROM T_MARK_ATTACHMENT")
+        Dim main As New MainFormBeautiful()
+        Try
+            main.ListNotesWorker.RunWorkerAsync("b1")
+            WaitFor(Function() Note.GetAllType("b1", "").Count = 12)
+            Assert.Equal(12, Note.GetAllType("b1", "").Count)
+            Assert.Null(Note.GetAsyncNotes())
+            Assert.Equal("Y", Attachment.GetById("IMAGE_D").SyncFlag)
+        Finally
+            main.Dispose()
         End Try
     End Sub
 End Class
