@@ -171,6 +171,7 @@ Public Class NotesTests
             CType(Member(form, "Panel_Delect"), Panel).Tag = mark
             CallPrivate(form, "Panel_Delect_Click", Nothing, EventArgs.Empty)
             Assert.Empty(Note.GetAllType("b1", ""))
+            Assert.Empty(Note.ListByFileId("f1"))
             Assert.Empty(List("u2", "classmate"))
             ' The row waits, flagged deleted, until the sync drops it.
             Assert.Single(Note.GetDeleteStatusNotes())

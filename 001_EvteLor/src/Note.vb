@@ -284,14 +284,14 @@ Public Class Note
     ''返回:标记列表
     Public Shared Function ListByFileId(ByVal fileId As String) As IList(Of Note)
         ' Returns Nothing only for an empty id; no matches give an empty list. Rows flagged
-        ' deleted are included.
+        ' deleted wait only for the sync and are left out, so the page does not draw them again.
         If String.IsNullOrEmpty(fileId) Then
             Return Nothing
         End If
 
         Dim results As IList(Of Note)
         Dim dicts As IList(Of IDictionary(Of String, Object)) = New List(Of IDictionary(Of String, Object))
-        Dim sql As String = String.Format("SELECT * FROM T_NOTE WHERE FILE_UUID = ?")
+        Dim sql As String = String.Format("SELECT * FROM T_NOTE WHERE FILE_UUID = ? AND IS_DELETE = 0")
 
 
         dicts = DBM.DBQueryV(DBM.GetConnection("DS_MBP"), sql, fileId)
