@@ -6,10 +6,6 @@ Imports System.Windows.Forms
 Imports Xunit
 Imports EvteLor
 
-' The server module, GM and DBM are shared by every class that starts Mssvc.Server, so such
-' classes must not run side by side (one such attribute for the whole assembly).
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' Marks and notes, their list, attachments and sync, through Note, Attachment, MssvcClient and
 ''' ReadForm against the server replacement (stubs/Mssvc) started in-process, with a fresh mbp.db3.

@@ -5,6 +5,7 @@ Imports ICSharpCode.SharpZipLib.Zip
 Imports WindowsApplication1
 Imports Xunit
 
+' The server module, GM, DBM and My.Settings are process-wide: test classes run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' The updater's job through its own classes: DownloadCenter fetches the zip from a server on
