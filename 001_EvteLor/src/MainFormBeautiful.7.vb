@@ -23,6 +23,8 @@ Partial Public Class MainFormBeautiful
             Application.Exit()
             Return
         End If
+        ' A user kept from the last start has no organisation keys yet: RESTfulClient signs with them.
+        If String.IsNullOrEmpty(ORG.ACCESS_ID) Then ORG = MssvcClient.GetOrjSecret()
         LoadBooks()
     End Sub
 
