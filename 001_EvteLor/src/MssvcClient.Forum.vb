@@ -120,9 +120,15 @@ Partial Public Class MssvcClient
         Return ""
     End Function
 
-    ''' <summary>kind "teacher" or "classmate"; a JSON array text.</summary>
+    ''' <summary>
+    ''' kind "teacher" or "classmate"; a JSON array text ("" on failure). For classmates,
+    ''' MainFormBeautiful.inviteeChangeFlag tells whether there is another batch ("Y").
+    ''' </summary>
     Public Shared Function GetInviteeNames(ByVal bookId As String, ByVal kind As String) As String
-        Return PostData("/invitee_names", New JObject From {{"user_id", CurrentUserId()}, {"book_id", bookId}, {"kind", kind}})
+        Dim reply = PostJson("/invitee_names", New JObject From {{"user_id", CurrentUserId()}, {"book_id", bookId}, {"kind", kind}})
+        If reply Is Nothing OrElse reply("code") Is Nothing OrElse reply("code").ToString <> "0" Then Return ""
+        If kind = "classmate" Then MainFormBeautiful.inviteeChangeFlag = reply("more").ToString
+        Return reply("data").ToString(Formatting.None)
     End Function
 
     Public Shared Function InviteClassmate(ByVal bookId As String) As List(Of Invitees)

@@ -1,10 +1,10 @@
 Public Class MyDiscussBookCatalog
 
-    Dim booklist As List(Of BookCatalog)
+    Dim booklist As New List(Of BookCatalog)
 
-    Dim postionChapter As Dictionary(Of Rectangle, String)
+    Dim postionChapter As New Dictionary(Of Rectangle, String)
 
-    Dim postionSecion As Dictionary(Of Rectangle, String)
+    Dim postionSecion As New Dictionary(Of Rectangle, String)
 
     Private Const CONTENTHEIGHT As Integer = 25
 
