@@ -62,6 +62,7 @@ Partial Public Module Server
     Private Sub Handle(ByVal state As Object)
         Dim ctx = CType(state, HttpListenerContext)
         Try
+            If ctx.Request.HttpMethod = "GET" AndAlso ServeFile(ctx) Then Return
             Dim text = New StreamReader(ctx.Request.InputStream, Encoding.UTF8).ReadToEnd()
             Dim req = If(text.Trim() = "", New JObject(), JObject.Parse(text))
             Dim path = ctx.Request.Url.AbsolutePath.TrimEnd("/"c)
