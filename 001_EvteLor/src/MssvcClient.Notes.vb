@@ -58,7 +58,7 @@ Partial Public Class MssvcClient
     End Function
 
     Public Shared Function GetAttachmentUrl(ByVal id As String) As String
-        Return GetAttachmentInfo(id)
+        Return If(GetAttachmentInfo(id), "").Trim(""""c)
     End Function
 
     ''' <summary>Sends the unsynced attachments, then the unsynced notes.</summary>
