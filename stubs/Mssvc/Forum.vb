@@ -77,7 +77,9 @@ Partial Public Module Server
                 Next
                 Return ForumData(list)
             Case "post_save"
+                ' A reply needs some text, a new post at least five characters.
                 If Str(req, "content").Trim() = "" OrElse Str(req, "book_id") = "" Then Return Code("1")
+                If Str(req, "reply_to_id") = "" AndAlso Str(req, "content").Trim().Length < 5 Then Return Code("1")
                 Dim row As New JObject From {{"id", NextForumId()}, {"book_id", Str(req, "book_id")}, {"chapter_id", Str(req, "chapter_id")},
                     {"section_id", Str(req, "section_id")}, {"file_id", Str(req, "file_id")}, {"creater_id", uid},
                     {"content", Str(req, "content")}, {"ref_content", Str(req, "ref_content")}, {"level", "0"},
