@@ -134,7 +134,7 @@ Partial Public Class MyDiscussList
         MyBase.OnMouseWheel(e)
     End Sub
 
-    Private Sub DiscussPanel_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub DiscussPanel_MouseUp(sender As Object, e As MouseEventArgs) Handles DiscussPanel.MouseUp
         ' Images are tested before action links. The first image hit returns, so one click never
         ' opens a picture and also runs an action. If showing the picture throws, the form is
         ' closed and hit testing carries on.
@@ -268,14 +268,14 @@ Partial Public Class MyDiscussList
 
     Public Event ReplyPostForDetial(str As String)
 
-    Private Sub PictureBox4_Click(sender As Object, e As EventArgs)
+    Private Sub PictureBox4_Click(sender As Object, e As EventArgs) Handles PictureBox4.Click
         Panel_MainFormReply.Visible = False
         ' Closing the panel always raises CancleReSavePost, the counterpart of ReSavePost.
         RaiseEvent CancleReSavePost()
         RePaint()
     End Sub
 
-    Private Sub PictureBox3_Click(sender As Object, e As EventArgs)
+    Private Sub PictureBox3_Click(sender As Object, e As EventArgs) Handles PictureBox3.Click
         ' Rejects both empty input and the untouched placeholder. Either would otherwise be sent
         ' as a reply.
         If TextBox1.Text.Trim() = "" Or TextBox1.Text.Trim() = TextBox1.Tag.Split("|")(0) Then
@@ -314,12 +314,11 @@ Partial Public Class MyDiscussList
                         If i < _postRows.Count - 1 Then
                             If _postRows.Item(i).PostData IsNot Nothing Then
                                 If _postRows.Item(i).PostData.DiscussListId = disList.ReplyPostId Then
-                                    For n As Integer = i + 1 To _postRows.Count - 1
+                                    For n As Integer = i + 1 To _postRows.Count
                                         ' This reads PostData without a null check. If every row
-                                        ' after the post belongs to the same post, nothing is
-                                        ' inserted here, and the code falls through to only
-                                        ' closing the panel.
-                                        If _postRows.Item(n).PostData.ReplyPostId <> disList.ReplyPostId Then
+                                        ' after the post belongs to the same post, the reply goes
+                                        ' at the end of the list.
+                                        If n = _postRows.Count OrElse _postRows.Item(n).PostData.ReplyPostId <> disList.ReplyPostId Then
                                             _postRows.Insert(n, m)
                                             RaiseEvent CancleReSavePost()
                                             Panel_MainFormReply.Visible = False
@@ -375,7 +374,7 @@ Partial Public Class MyDiscussList
     Public Event HaveNewMsgEvent(list As List(Of MyDiscussNewMessage))
 
     Dim newMsg As List(Of MyDiscussNewMessage)
-    Private Sub PicBox_NewMsg_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PicBox_NewMsg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles But_NewMsg.Click
         ' New messages are fetched on each click. The text panel is hidden before the host is
         ' told.
         newMsg = GetNewMessage(bookId)
@@ -383,13 +382,13 @@ Partial Public Class MyDiscussList
         RaiseEvent HaveNewMsgEvent(newMsg)
     End Sub
 
-    Private Sub PictureBox1_Click(sender As Object, e As EventArgs)
+    Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
         Panel_ReadFormReply.Visible = False
         RaiseEvent CancleReSavePost()
         RePaint()
     End Sub
 
-    Private Sub PictureBox5_Click(sender As Object, e As EventArgs)
+    Private Sub PictureBox5_Click(sender As Object, e As EventArgs) Handles PictureBox5.Click
         If TextBox2.Text.Trim() = "" Or TextBox2.Text.Trim() = TextBox2.Tag.Split("|")(0) Then
             MessageBox.Show("请输入要回复的内容！", "提示")
             Exit Sub
@@ -414,13 +413,13 @@ Partial Public Class MyDiscussList
                 m.PostData.Content = TextBox2.Text
                 If disList.ReplyCommentId = "0" Then
                     For i As Integer = 0 To _postRows.Count - 1
-                        ' Here the run search is used only while i + 1 < Count - 1. For the last
-                        ' two rows the reply goes directly after the matching post.
-                        If i + 1 < _postRows.Count - 1 Then
+                        ' As in PictureBox3_Click: after the post's run of replies, or after the
+                        ' post when it is the last row.
+                        If i < _postRows.Count - 1 Then
                             If _postRows.Item(i).PostData IsNot Nothing Then
                                 If _postRows.Item(i).PostData.DiscussListId = disList.ReplyPostId Then
-                                    For n As Integer = i + 1 To _postRows.Count - 1
-                                        If _postRows.Item(n).PostData.ReplyPostId <> disList.ReplyPostId Then
+                                    For n As Integer = i + 1 To _postRows.Count
+                                        If n = _postRows.Count OrElse _postRows.Item(n).PostData.ReplyPostId <> disList.ReplyPostId Then
                                             _postRows.Insert(n, m)
                                             RaiseEvent CancleReSavePost()
                                             Panel_ReadFormReply.Visible = False
@@ -462,6 +461,7 @@ Partial Public Class MyDiscussList
                     Next
                 End If
                 Panel_ReadFormReply.Visible = False
+                RaiseEvent CancleReSavePost()
             Catch ex As Exception
                 Panel_ReadFormReply.Visible = False
                 isRePaint = True
@@ -506,21 +506,21 @@ Partial Public Class MyDiscussList
     ''' Restores the grey placeholder when the box is left empty. TextBox2_Enter clears it again
     ''' only if the text still equals the placeholder.
     ''' </summary>
-    Private Sub TextBox2_Leave(sender As Object, e As EventArgs)
+    Private Sub TextBox2_Leave(sender As Object, e As EventArgs) Handles TextBox2.Leave
         If TextBox2.Text = "" Then
             TextBox2.Text = TextBox2.Tag.Split("|")(0)
             TextBox2.ForeColor = Color.FromArgb(153, 153, 153)
         End If
     End Sub
 
-    Private Sub TextBox2_Enter(sender As Object, e As EventArgs)
+    Private Sub TextBox2_Enter(sender As Object, e As EventArgs) Handles TextBox2.Enter
         If TextBox2.Text = TextBox2.Tag.Split("|")(0) Then
             TextBox2.Text = ""
             TextBox2.ForeColor = Color.Black
         End If
     End Sub
 
-    Private Sub TextBox1_Enter(sender As Object, e As EventArgs)
+    Private Sub TextBox1_Enter(sender As Object, e As EventArgs) Handles TextBox1.Enter
         If TextBox1.Text = TextBox1.Tag.Split("|")(0) Then
             TextBox1.Text = ""
             TextBox1.ForeColor = Color.Black

@@ -28,7 +28,7 @@ Partial Public Class MyDiscussList
     Private itemsRichtext As List(Of RichTextBox)
     Private isDetialForm As Boolean
     Private invalidateDouble As Boolean
-    Private Sub MyDiscussList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MyDiscussList_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         _postRows = New List(Of ForumPostRow)
         Dim lbfont As New Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel)
         ' LinkLabel1..39 and RichTextBox1..20 must exist in DiscussPanel under exactly these
@@ -383,7 +383,7 @@ Partial Public Class MyDiscussList
 
     End Sub
     Public Event NeedGetMoreDate()
-    Private Sub MyVScrollBar_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MyVScrollBar_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyVScrollBar.ValueChanged
         isRePaint = True
         DiscussPanel.Invalidate()
         ' Past 80% of the scroll range, more posts are requested. This fires on every change while
