@@ -344,22 +344,23 @@ Public Class FormPicture
         Try
             Dim array() As String = Me.imgId.Split("|")(1).Split(",")
             Dim firstId As String = Me.imgId.Split("|")(0)
-            ' The preview is fetched from firstId directly, not taken from strUrl.
-            MaxPicBox.Image = Image.FromStream(Net.WebRequest.Create(MssvcClient.GetAttachmentUrl(firstId)).GetResponse.GetResponseStream)
+            ' The preview is fetched from firstId directly, not taken from strUrl. Each download is
+            ' read whole, so no response is left holding one of the few connections to the server.
+            MaxPicBox.Image = Image.FromStream(New MemoryStream(New Net.WebClient().DownloadData(MssvcClient.GetAttachmentUrl(firstId))))
             ' Downloads fill the same slots that Load made visible: with two images, list index 1
             ' goes to slot 2.
             If Me.strUrl.Count = 1 Then
 
-                PictureBox1.Image = Image.FromStream(Net.WebRequest.Create(Me.strUrl(0)).GetResponse.GetResponseStream)
+                PictureBox1.Image = Image.FromStream(New MemoryStream(New Net.WebClient().DownloadData(Me.strUrl(0))))
                 Exit Sub
             ElseIf Me.strUrl.Count = 2 Then
-                PictureBox0.Image = Image.FromStream(Net.WebRequest.Create(Me.strUrl(0)).GetResponse.GetResponseStream)
-                PictureBox2.Image = Image.FromStream(Net.WebRequest.Create(Me.strUrl(1)).GetResponse.GetResponseStream)
+                PictureBox0.Image = Image.FromStream(New MemoryStream(New Net.WebClient().DownloadData(Me.strUrl(0))))
+                PictureBox2.Image = Image.FromStream(New MemoryStream(New Net.WebClient().DownloadData(Me.strUrl(1))))
                 Exit Sub
             ElseIf Me.strUrl.Count = 3 Then
                 For i As Integer = 0 To Me.strUrl.Count - 1
                     Dim picConTemp As PictureBox = Me.Controls.Item("PictureBox" + i.ToString)
-                    picConTemp.Image = Image.FromStream(Net.WebRequest.Create(Me.strUrl(i)).GetResponse.GetResponseStream)
+                    picConTemp.Image = Image.FromStream(New MemoryStream(New Net.WebClient().DownloadData(Me.strUrl(i))))
                 Next
                 Exit Sub
             End If
