@@ -100,7 +100,8 @@ Public Class ImageCacheCenter
             Dim request = System.Net.WebRequest.CreateHttp(surl)
             Dim response As HttpWebResponse = request.GetResponse()
             If response.StatusCode = HttpStatusCode.OK Then
-                Dim img = Image.FromStream(response.GetResponseStream())
+                Dim img = New Bitmap(Image.FromStream(response.GetResponseStream()))
+                response.Close()
 
                 SyncLock _images
                     If Not _images.ContainsKey(surl) Then
