@@ -9,6 +9,7 @@ Imports EvteLor
 ''' MssvcClient against the stand-in server (stubs/Mssvc) started in-process on a free 127.0.0.1
 ''' port, with its own data folder.
 ''' </summary>
+<Collection("Mssvc")>
 Public Class MssvcTests
     Implements IDisposable
 
