@@ -299,7 +299,9 @@ Partial Public Class ReadForm
             Dim jsResult As JSValue = ContentBrowser.ExecuteJavascriptWithResult(String.Format("MIFinder.find('{0}')", searchString.Replace("\", "\\").Replace("'", "\'")))
             ' The finder returns a JSON array of objects, and each one contributes its
             ' contextText.
-            Dim objArr As JArray = CType(JArray.Parse(jsResult), JArray)
+            ' A page without the finder answers "undefined": it has no in-page results, and the
+            ' other files are still searched below.
+            Dim objArr As JArray = If(jsResult.ToString = "undefined", Nothing, CType(JArray.Parse(jsResult), JArray))
             If Not objArr Is Nothing AndAlso objArr.Count > 0 Then
                 Dim i As Integer = 0
                 For Each jo As JObject In objArr
@@ -398,7 +400,7 @@ Partial Public Class ReadForm
 
     End Sub
 
-    Private Sub HistorySearchOnClick(ByVal sender As Object, ByVal tmpDict As IDictionary)
+    Private Sub HistorySearchOnClick(ByVal sender As Object, ByVal tmpDict As IDictionary(Of String, Object)) Handles _SearchPanel.HistorySearchOnClick
         ' Re-runs the search with the history text and puts that text in the header box.
         LoadSearch(tmpDict.Item("SEARCH_TEXT"))
         _headSearchPanel.AutoSearchText(tmpDict.Item("SEARCH_TEXT"))
@@ -425,6 +427,7 @@ Partial Public Class ReadForm
             NoteListBtn.Tag = Nothing
             Return
         Else
+            _SearchPanel.tmpChapter = tmpChapter
             LoadURL(tmpurl)
             GetPageNo("", tmpDict.Item("FILE_ID"))
             ' A background thread is used so the UI thread stays free while the new chapter loads.
@@ -444,7 +447,7 @@ Partial Public Class ReadForm
             If JSObjectReady = True Then
                 Me.Invoke(New Threading.ThreadStart(
                     Sub()
-                        Chapter_StateChangedOnClick(currentBook, _SearchPanel.tmpChapter, tmpDict.Item("TEXT_CONTENT").ToString)
+                        Chapter_StateChangedOnClick(currentBook, _SearchPanel.tmpChapter, tmpDict.Item("SEARCH_TEXT").ToString)
                     End Sub))
                 Exit While
             Else

@@ -282,7 +282,7 @@ Partial Public Class ReadForm
     ''' <summary>
     ''' 取消和完成按钮
     ''' </summary>
-    Private Sub RecordPanel_Click(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub RecordPanel_Click(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles RecordPanel.MouseClick
 
         ' This area covers the icon and label in both states, so clicking it starts or finishes a
         ' recording.

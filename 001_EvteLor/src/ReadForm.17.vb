@@ -64,10 +64,13 @@ Partial Public Class ReadForm
     End Sub
 
     ''' <summary>
-    ''' Runs after a search jump has loaded the other page. What it shows there is left for the
-    ''' search job; for now it does nothing.
+    ''' Runs after a search jump has loaded the other page: the result's chapter becomes the
+    ''' current one and the search runs again on that page, its text back in the search box.
     ''' </summary>
     Private Sub Chapter_StateChangedOnClick(book As Book, chapter As Chapter, text As String)
+        currentChapter = chapter
+        LoadSearch(text)
+        _headSearchPanel.AutoSearchText(text)
     End Sub
 
 End Class

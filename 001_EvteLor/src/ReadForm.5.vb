@@ -69,7 +69,7 @@ Partial Public Class ReadForm
                 ' pageValues changes only after the check passes, so it always names the last page
                 ' this method loaded.
                 pageValues = CInt(moValue)
-                Me.Anchor = "#p_" & moValue
+                Me.Anchor = "p_" & moValue
                 LoadURL(theFileUrl)
                 Dim ss As String() = BarValueLabel.Text.Split("/"c)
                 BarValueLabel.Text = moValue & " /" & ss(1)

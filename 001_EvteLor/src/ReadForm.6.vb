@@ -359,7 +359,7 @@ Partial Public Class ReadForm
         End If
 
         ' A signed URL equal to the one already shown is not reloaded.
-        If ContentBrowser.Source.ToString <> tmpUrl Then
+        If ContentBrowser.Source Is Nothing OrElse ContentBrowser.Source.ToString <> tmpUrl Then
             ContentBrowser.Source = New Uri(tmpUrl)
         End If
         HeaderPanel.Show()

@@ -302,8 +302,8 @@ Partial Public Class ReadForm
     Private Sub OnMIBActionGalleryCallback(ByVal urlstring As String)
         Dim realUrl As String = CombineRealUrl(urlstring)
         Dim frm As New GalleryForm
-        frm.LoadGallery(realUrl)
         frm.currentBook = currentBook
+        frm.LoadGallery(realUrl)
         ' The dialog is modal, so the reader waits here until the gallery closes.
         frm.ShowDialog()
     End Sub
