@@ -34,12 +34,15 @@ Public Class ForumTests
         probe.Stop()
         Mssvc.Server.Start(String.Format("http://127.0.0.1:{0}/mssvc/", port), dataDir)
         Global.EvteLor.My.MySettings.Default.MssvcUrl = String.Format("http://127.0.0.1:{0}/mssvc", port)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "mbp.db3"), Path.Combine(dataDir, "mbp.db3"))
         GM.dataPath = dataDir
+        GM.CheckEdition()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         host.Dispose()
         Mssvc.Server.Stop()
+        DBM.Cleanup()
         Directory.Delete(dataDir, True)
     End Sub
 

@@ -108,7 +108,9 @@ Partial Public Module Server
                 Return Code("0")
             Case "attachment_url"
                 Dim a = ByKey(attachments, "attachment_id", Str(req, "attachment_id"))
-                If a Is Nothing OrElse Not File.Exists(Path.Combine(dataDir, "attachments", Str(a, "file"))) Then Return Code("1")
+                ' An id that is no note attachment may be a forum picture: the forum answers it.
+                If a Is Nothing Then Return Nothing
+                If Not File.Exists(Path.Combine(dataDir, "attachments", Str(a, "file"))) Then Return Code("1")
                 Dim reply = Code("0")
                 reply("data") = FilePrefix() & Str(a, "file")
                 Return reply

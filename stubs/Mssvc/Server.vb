@@ -154,7 +154,7 @@ Partial Public Module Server
                 reply("behavior") = found
                 Return reply
         End Select
-        Return If(AnswerBooks(action, req, users), If(AnswerNotes(action, req, users), AnswerForum(action, req, users)))
+        Return If(AnswerBooks(action, req, users), If(AnswerNotes(action, req, users), If(AnswerReader(action, req, users), AnswerForum(action, req, users))))
     End Function
 
     ''' <summary>
