@@ -37,6 +37,7 @@ Partial Public Module Server
         listener = New HttpListener()
         listener.Prefixes.Add(If(prefix.EndsWith("/"), prefix, prefix & "/"))
         listener.Start()
+        StartBookFiles(prefix)
         Dim loopThread As New Thread(AddressOf Listen)
         loopThread.IsBackground = True
         loopThread.Start(listener)
