@@ -301,8 +301,8 @@ Public Class Book
         Dim path As String = System.IO.Path.Combine(GetBookDirectory(), "META-INF/images/cover.jpg")
         If (System.IO.File.Exists(path)) Then
             Try
-                ' GetFileAsByte receives a rooted path here. Path.Combine returns a rooted
-                ' second part unchanged, so the book directory is not prefixed twice.
+                ' GetFileAsByte receives a full path inside the book directory here, which it
+                ' keeps, so the book directory is not prefixed twice.
                 Dim bytes As Byte() = GetFileAsByte(path)
                 If bytes IsNot Nothing Then
                     ' The MemoryStream stays open because a GDI+ image reads from its source
@@ -381,11 +381,11 @@ Public Class Book
     ''' </summary>
     Public Function CheckFilePath(ByVal fileName As String) As String
         Dim tempFileName As String = fileName
-        If Not String.IsNullOrEmpty(fileName) Then
+        If Not String.IsNullOrEmpty(fileName) AndAlso Not fileName.StartsWith(GetBookDirectory()) Then
             ' Using backslashes and dropping one leading separator stop Path.Combine from
             ' treating the name as rooted. For example, "/OEBPS/a.html" becomes "<book
             ' dir>\OEBPS\a.html". A name starting with "//" is still rooted after the single
-            ' strip.
+            ' strip. A full path already inside the book directory is kept as it is.
             tempFileName = fileName.Replace("/"c, "\"c)
             If tempFileName(0) = "\"c Then
                 tempFileName = tempFileName.Substring(1)
@@ -411,7 +411,7 @@ Public Class Book
     ''' </summary>
     Public Function GetFileAsByte(ByVal fileName As String) As Byte()
         Dim tempFileName As String = fileName
-        If Not String.IsNullOrEmpty(fileName) Then
+        If Not String.IsNullOrEmpty(fileName) AndAlso Not fileName.StartsWith(GetBookDirectory()) Then
             tempFileName = fileName.Replace("/"c, "\"c)
             If tempFileName(0) = "\"c Then
                 tempFileName = tempFileName.Substring(1)
@@ -432,7 +432,7 @@ Public Class Book
     ''' </summary>
     Public Function GetLocalFilePath(ByVal fileName As String) As String
         Dim tempFileName As String = fileName
-        If Not String.IsNullOrEmpty(fileName) Then
+        If Not String.IsNullOrEmpty(fileName) AndAlso Not fileName.StartsWith(GetBookDirectory()) Then
             tempFileName = fileName.Replace("/"c, "\"c)
             If tempFileName(0) = "\"c Then
                 tempFileName = tempFileName.Substring(1)

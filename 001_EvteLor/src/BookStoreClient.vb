@@ -4,9 +4,10 @@
 Public Class BookStoreClient
 
     ''' <summary>
-    ''' Called on a pool thread once a book's META-INF is unpacked (MainFormBeautiful.4.vb). Its job
-    ''' is not written yet.
+    ''' Called on a pool thread once a book's META-INF is unpacked (MainFormBeautiful.4.vb): the
+    ''' chapters' pay status is fetched and the free chapters are downloaded.
     ''' </summary>
     Public Shared Sub OnBookDownloadComplete(ByVal book As Book)
+        GM.theMainFormBeautiful.DownloadFreeChapters(book)
     End Sub
 End Class

@@ -27,7 +27,7 @@ Module DBM
                 ' Any name other than DS_MBP is taken as a book id, and its connection points at
                 ' that book's META-INF\text-content.db.
                 Dim b As Book = Book.GetById(dsName)
-                Dim conn As SQLiteConnection = New SQLiteConnection(String.Format("Data Source={0};Pooling=false;", IO.Path.Combine(b.GetBookDirectory(), "META-INF\text-content.db")))
+                Dim conn As SQLiteConnection = New SQLiteConnection(String.Format("Data Source={0};Pooling=false;", IO.Path.Combine(b.GetBookDirectory(), "META-INF", "text-content.db")))
 				conn.Open()
 				Dim r As Boolean = conn.State = System.Data.ConnectionState.Open
 				DSMap.Add(dsName, conn)

@@ -197,8 +197,6 @@ Public Class DownloadCenter
                     fileInf = New IO.FileInfo(fullCacheZipFileName)
                     currentLength = fileInf.Length
                     If currentLength = fullLength Then
-                        task.Status = DownloadTaskInfo.StatusCode.OK
-                        RaiseEvent DownloadStatusChangeEvent(Me, task)
                         task.Status = DownloadTaskInfo.StatusCode.CopyingFile
                         RaiseEvent DownloadStatusChangeEvent(Me, task)
                         ' The directory check and create run together under the shared path lock.
@@ -335,6 +333,10 @@ Public Class DownloadCenter
                 task.Status = DownloadTaskInfo.StatusCode.Fail
                 RaiseEvent DownloadStatusChangeEvent(Me, task)
             Finally
+                ' A failed or already cached task leaves the downloading list here too.
+                SyncLock _tasks
+                    _downloadingTasks.Remove(task)
+                End SyncLock
                 If fStream IsNot Nothing Then
                     fStream.Close()
                 End If

@@ -10,8 +10,7 @@ Public Class DownloadTaskInfo
     End Enum
 
     ''' <summary>
-    ''' OK is raised both before and after the copy to the library, so a handler cannot treat OK
-    ''' alone as finished.
+    ''' OK is raised once, after the file has been moved to TargetFileName.
     ''' </summary>
     Enum StatusCode
         Queued = 0

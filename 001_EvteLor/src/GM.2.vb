@@ -12,16 +12,18 @@ Partial Module GM
 
     ''' <summary>
     ''' Returns 1 when the chapter already has a download task (the caller then pauses and removes
-    ''' it), else records a new task for it and returns 0.
+    ''' it), else records a new task for it, starts the chapter's download (or copy) in the reader
+    ''' and returns 0.
     ''' </summary>
     Public Function AddDownloadChapterTask(chapterId As String, book As Book, sender As Object) As Integer
         SyncLock downloadChapterTasks
-            If downloadChapterTasks.Exists(Function(t) t.ChapterId = chapterId) Then
+            If downloadChapterTasks.Exists(Function(t) t.ChapterId = chapterId) OrElse DownloadCenter.Instance.GetTaskStatusAt_old(chapterId) IsNot Nothing Then
                 Return 1
             End If
             downloadChapterTasks.Add(New DownloadTaskInfo With {.BookId = book.BookId, .ChapterId = chapterId, .TaskType = DownloadTaskInfo.EnumTaskType.Chapter})
-            Return 0
         End SyncLock
+        theReadForm.HandleChapterClick(chapterId)
+        Return 0
     End Function
 
     Public Sub RemoveDownloadChapterTask(task As DownloadTaskInfo)

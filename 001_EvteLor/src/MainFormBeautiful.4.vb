@@ -293,6 +293,7 @@ Partial Public Class MainFormBeautiful
     ''' Called from background events, so the list reload goes through Invoke.
     ''' </summary>
     Private Sub OnBookDownloadFail(books As Book)
+        books.IsDownloading = False
         Book.DeleteById(books.BookId)
         Invoke(Sub() ReadLocal())
     End Sub

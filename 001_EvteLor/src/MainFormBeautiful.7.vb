@@ -84,7 +84,7 @@ Partial Public Class MainFormBeautiful
         newBook.SaveBook()
     End Sub
 
-    Private Async Sub DownloadFreeChapters(book As Book)
+    Friend Async Sub DownloadFreeChapters(book As Book)
         Dim payStatus As List(Of List(Of String)) = Await MssvcClient.CheckBookPayStatus(book.BookId)
         ' Only a reply of exactly two lists is used; the second holds paid chapter ids, and ids
         ' with no local chapter are skipped.

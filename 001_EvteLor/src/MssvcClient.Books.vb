@@ -40,7 +40,9 @@ Partial Public Class MssvcClient
     End Function
 
     Public Shared Function RequestBookKey(ByVal bookId As String) As Task(Of String)
-        Return Task.Run(Function() PostData("/book_key", BookBody(bookId)))
+        Dim body = BookBody(bookId)
+        body("public_key") = My.Settings.PublicKey
+        Return Task.Run(Function() PostData("/book_key", body))
     End Function
 
     ''' <summary>Two lists: [0] free chapter ids, [1] paid chapter ids.</summary>

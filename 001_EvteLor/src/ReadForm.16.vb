@@ -2,7 +2,7 @@ Imports Newtonsoft.Json
 Imports Awesomium.Core
 Partial Public Class ReadForm
 
-    Private Async Sub HandleChapterClick(chapterId As String)
+    Friend Async Sub HandleChapterClick(chapterId As String)
         Dim chapterItem = chaptersMap(chapterId)
         Dim chapterInfo As Chapter = Await MssvcClient.GetChapterInfo(chapterId)
         If chapterInfo IsNot Nothing Then
@@ -18,7 +18,7 @@ Partial Public Class ReadForm
                 Return
             End If
         End If
-        If chapterItem.Status = Chapter.ChapterStatus.DataInit Or chapterItem.Status = Chapter.ChapterStatus.DownloadPaused Then
+        If chapterItem.Status = Chapter.ChapterStatus.DataInit Or chapterItem.Status = Chapter.ChapterStatus.DownloadPaused Or chapterItem.Status = Chapter.ChapterStatus.DownloadPreparing Then
             Dim downloadTask As New DownloadTaskInfo()
             _chapterPanel.Invalidate()
             If chapterInfo Is Nothing Then

@@ -131,9 +131,8 @@ Partial Public Class ReadForm
             Dim sPercent As Single = task.Percent
             Dim tmpSpeed As Integer = task.DownloadSpeed
             Dim tmpFileName As String = task.TargetFileName
-            ' When this form has a chapter map, only lengths and percent are updated before
-            ' returning. The status changes and the unzip start below happen only while
-            ' chaptersMap is Nothing.
+            ' When this form has a chapter map, lengths and percent are updated first; the status
+            ' changes and the unzip start below follow in both cases.
             If Not chaptersMap Is Nothing Then
                 Select Case task.Status
                     Case DownloadTaskInfo.StatusCode.TotalLengthDetected
@@ -165,7 +164,6 @@ Partial Public Class ReadForm
                         Me.Invoke(Sub()
                                   End Sub)
                 End Select
-                Exit Sub
             End If
             Select Case task.Status
                 Case DownloadTaskInfo.StatusCode.TotalLengthDetected
@@ -197,6 +195,7 @@ Partial Public Class ReadForm
 
                     _unzipCenter.AddTask(utask)
                     tmpChapter.Save()
+                    GM.RemoveDownloadChapterTask(task)
                 Case DownloadTaskInfo.StatusCode.CopyingFile
 
                     tmpChapter.Status = Chapter.ChapterStatus.DownloadCompleted
@@ -211,6 +210,7 @@ Partial Public Class ReadForm
                     tmpChapter.DownloadLength = 0
                     tmpChapter.TotalLength = 0
                     tmpChapter.Status = Chapter.ChapterStatus.UnzipCompleted
+                    GM.RemoveDownloadChapterTask(task)
             End Select
         Catch ex As Exception
 
