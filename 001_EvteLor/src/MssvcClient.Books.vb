@@ -10,6 +10,7 @@ Partial Public Class MssvcClient
     Private Shared Function PostData(ByVal service As String, ByVal body As JObject) As String
         Dim reply = PostJson(service, body)
         If reply Is Nothing OrElse reply("code") Is Nothing OrElse reply("code").ToString <> "0" Then Return Nothing
+        If reply("data").Type = JTokenType.String Then Return reply("data").ToString()
         Return reply("data").ToString(Formatting.None)
     End Function
 

@@ -4,8 +4,8 @@
 ' the layout EvteLor reads: META-INF.zip (mibook.xml and the cover AES-encrypted with the book's
 ' key, text-content.db plain SQLite) and one <chapter_id>.zip per chapter (pages AES-encrypted).
 ' Data: shelf.json (user id -> book ids, seeded from MssvcBooks/shelf.json), bindings.json (books
-' whose key a user fetched), paid.json (paid chapters: billing answers unpaid, so only a test
-' writes it). Packages and covers are served under <prefix>files/ with HEAD and Range.
+' whose key a user fetched). A book's paid chapters are those of a paid order (order_status "2") in
+' the billing stand-in's billing.json, which answers unpaid: only a test writing that file pays. Packages and covers are served under <prefix>files/ with HEAD and Range.
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Net
@@ -109,8 +109,11 @@ Partial Public Module Server
     End Function
 
     Private Function PaidChapters(ByVal userId As String, ByVal bookId As String) As List(Of String)
-        Return LoadArray("paid.json").Children(Of JObject).Where(Function(x) Str(x, "user_id") = userId AndAlso Str(x, "book_id") = bookId).
-            Select(Function(x) Str(x, "chapter_id")).ToList()
+        Dim orders = TryCast(Load("billing.json")("orders"), JObject)
+        If orders Is Nothing OrElse Not orders.Properties().Any(Function(o) Str(o.Value, "user_id") = userId AndAlso Str(o.Value, "book_id") = bookId AndAlso Str(o.Value, "order_status") = "2") Then
+            Return New List(Of String)
+        End If
+        Return BookSource(bookId)("chapters").Where(Function(c) Not CBool(c("free"))).Select(Function(c) Str(c, "id")).ToList()
     End Function
 
     Private Function MayDownload(ByVal userId As String, ByVal bookId As String, ByVal chapterId As String) As Boolean
@@ -163,7 +166,7 @@ Partial Public Module Server
             Else
                 Dim chapterId = Path.GetFileNameWithoutExtension(name)
                 zip.CreateEntry(chapterId & "/")
-                For Each s In book("chapters").First(Function(c) Str(c, "id") = chapterId)("sections")
+                For Each s In book("chapters").FirstOrDefault(Function(c) Str(c, "id") = chapterId)("sections")
                     AddEntry(zip, chapterId & "/" & Str(s, "file"), AESEncrypt(IO.File.ReadAllBytes(Path.Combine(source, chapterId, Str(s, "file"))), key))
                 Next
             End If
