@@ -41,10 +41,19 @@ Public Class ShelfFixture
         If Global.EvteLor.My.MySettings.Default.PublicKey = "" Then UM.InitRSAKeysBC()
         GM.currentUser = New User With {.UserId = "u1001"}
 
+        ' Windows left by other test classes stay subscribed to the shared centres; a start has none.
+        For Each center As Object In {DownloadCenter.Instance, UnzipCenter.Instance, ImageCacheCenter.Instance}
+            For Each ev In center.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.Name.EndsWith("Event"))
+                ev.SetValue(center, Nothing)
+            Next
+        Next
         Dim ready As New ManualResetEvent(False)
         Dim failure As Exception = Nothing
         uiThread = New Thread(Sub()
                                   Try
+                                      ' The window's Load adds the mark colours again, as on a start.
+                                      MainFormBeautiful.MARKCOLOR.Clear()
+                                      MainFormBeautiful.MARKCOLORFORRGB.Clear()
                                       GM.theReadForm = New ReadForm()
                                       Form = New MainFormBeautiful()
                                       Form.Show()
@@ -69,7 +78,6 @@ Public Class ShelfFixture
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui(Sub() Application.ExitThread())
         Mssvc.Server.Stop()
-        DBM.Cleanup()
     End Sub
 End Class
 
