@@ -10,6 +10,7 @@ Partial Public Class MssvcClient
     Private Shared Function PostData(ByVal service As String, ByVal body As JObject) As String
         Dim reply = PostJson(service, body)
         If reply Is Nothing OrElse reply("code") Is Nothing OrElse reply("code").ToString <> "0" Then Return Nothing
+        If reply("data").Type = JTokenType.String Then Return reply("data").ToString()
         Return reply("data").ToString(Formatting.None)
     End Function
 
@@ -40,7 +41,9 @@ Partial Public Class MssvcClient
     End Function
 
     Public Shared Function RequestBookKey(ByVal bookId As String) As Task(Of String)
-        Return Task.Run(Function() PostData("/book_key", BookBody(bookId)))
+        Dim body = BookBody(bookId)
+        body("public_key") = My.Settings.PublicKey
+        Return Task.Run(Function() PostData("/book_key", body))
     End Function
 
     ''' <summary>Two lists: [0] free chapter ids, [1] paid chapter ids.</summary>
