@@ -163,7 +163,7 @@ Public Class BookshelfTests
         Dim plants = CloudBooks().First(Function(b) b.BookId = "b1001")
         Assert.Equal("Wang Fang  ", plants.Author)
         Assert.Equal("Sample Press", plants.Press)
-        Assert.EndsWith("/files/b1001/cover.png", plants.CoverImageURL)
+        Assert.EndsWith("/packages/b1001/cover.png", plants.CoverImageURL)
         Assert.Contains(New Book With {.BookId = "b1002"}, CType(Member(panel, "_books"), List(Of Book)))
         Assert.Equal("Li Ming  ", Book.GetById("b1002").Author)
     End Sub

@@ -5,7 +5,7 @@
 ' key, text-content.db plain SQLite) and one <chapter_id>.zip per chapter (pages AES-encrypted).
 ' Data: shelf.json (user id -> book ids, seeded from MssvcBooks/shelf.json), bindings.json (books
 ' whose key a user fetched). A book's paid chapters are those of a paid order (order_status "2") in
-' the billing stand-in's billing.json, which answers unpaid: only a test writing that file pays. Packages and covers are served under <prefix>files/ with HEAD and Range.
+' the billing stand-in's billing.json, which answers unpaid: only a test writing that file pays. Packages and covers are served under <prefix>packages/ with HEAD and Range.
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Net
@@ -227,10 +227,10 @@ Partial Public Module Server
 #End Region
 
 #Region "files"
-    ''' <summary>Serves covers and packages under prefix + "files/"; called from Start.</summary>
+    ''' <summary>Serves covers and packages under prefix + "packages/"; called from Start.</summary>
     Public Sub StartBookFiles(ByVal prefix As String)
         If filesListener IsNot Nothing Then filesListener.Close()
-        filesPrefix = If(prefix.EndsWith("/"), prefix, prefix & "/") & "files/"
+        filesPrefix = If(prefix.EndsWith("/"), prefix, prefix & "/") & "packages/"
         filesListener = New HttpListener()
         filesListener.Prefixes.Add(filesPrefix)
         filesListener.Start()
@@ -248,7 +248,7 @@ Partial Public Module Server
         loopThread.Start()
     End Sub
 
-    ''' <summary>files/<book_id>/cover.png to anyone; META-INF.zip to a user who has the book; a chapter zip only if free or paid.</summary>
+    ''' <summary>packages/<book_id>/cover.png to anyone; META-INF.zip to a user who has the book; a chapter zip only if free or paid.</summary>
     Private Sub SendFile(ByVal state As Object)
         Dim ctx = CType(state, HttpListenerContext)
         Try
