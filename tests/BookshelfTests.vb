@@ -116,6 +116,8 @@ Public Class BookshelfTests
 
     ''' <summary>Clicks the cloud book's download icon in the panel (where OnPaint put it).</summary>
     Private Sub ClickDownload(ByVal bookId As String)
+        ' A cloud load still running from the start would make this one return at once.
+        WaitFor(Function() Not f.Form.BackgroundWorker_LoadBooks.IsBusy)
         f.Ui(Sub()
                  f.Form.LoadCloudBook()
                  Dim panel As NewLocalPanel = Member(f.Form, "_localPanel")
