@@ -23,24 +23,7 @@ Partial Public Module Server
     ''' <summary>Listens on the mssvc prefix's host and port, under /ss/index.php/.</summary>
     Public Sub StartBilling(ByVal prefix As String)
         If billingListener IsNot Nothing Then billingListener.Close()
-        billingListener = New HttpListener()
-        billingListener.Prefixes.Add(New Uri(prefix).GetLeftPart(UriPartial.Authority) & "/ss/index.php/")
-        billingListener.Start()
-        Dim loopThread As New Thread(AddressOf ListenBilling)
-        loopThread.IsBackground = True
-        loopThread.Start(billingListener)
-    End Sub
-
-    Private Sub ListenBilling(ByVal state As Object)
-        Dim l = CType(state, HttpListener)
-        While l.IsListening
-            Try
-                Dim ctx = l.GetContext()
-                ThreadPool.QueueUserWorkItem(AddressOf HandleBilling, ctx)
-            Catch ex As Exception
-                Exit While
-            End Try
-        End While
+        billingListener = Listen(New Uri(prefix).GetLeftPart(UriPartial.Authority) & "/ss/index.php/", AddressOf HandleBilling)
     End Sub
 
     Private Sub HandleBilling(ByVal state As Object)

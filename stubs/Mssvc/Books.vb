@@ -231,21 +231,7 @@ Partial Public Module Server
     Public Sub StartBookFiles(ByVal prefix As String)
         If filesListener IsNot Nothing Then filesListener.Close()
         filesPrefix = If(prefix.EndsWith("/"), prefix, prefix & "/") & "packages/"
-        filesListener = New HttpListener()
-        filesListener.Prefixes.Add(filesPrefix)
-        filesListener.Start()
-        Dim l = filesListener
-        Dim loopThread As New Thread(Sub()
-                                         While l.IsListening
-                                             Try
-                                                 ThreadPool.QueueUserWorkItem(AddressOf SendFile, l.GetContext())
-                                             Catch ex As Exception
-                                                 Exit While
-                                             End Try
-                                         End While
-                                     End Sub)
-        loopThread.IsBackground = True
-        loopThread.Start()
+        filesListener = Listen(filesPrefix, AddressOf SendFile)
     End Sub
 
     ''' <summary>packages/<book_id>/cover.png to anyone; META-INF.zip to a user who has the book; a chapter zip only if free or paid.</summary>

@@ -146,33 +146,24 @@ Partial Public Module Server
         Dim prefix = listener.Prefixes.First() & "attachments/"
         If fileListener Is Nothing OrElse Not fileListener.IsListening OrElse Not fileListener.Prefixes.Contains(prefix) Then
             If fileListener IsNot Nothing Then fileListener.Close()
-            fileListener = New HttpListener()
-            fileListener.Prefixes.Add(prefix)
-            fileListener.Start()
-            Dim loopThread As New Thread(AddressOf ServeFiles)
-            loopThread.IsBackground = True
-            loopThread.Start(fileListener)
+            fileListener = Listen(prefix, AddressOf SendAttachment)
         End If
         Return prefix
     End Function
 
-    Private Sub ServeFiles(ByVal state As Object)
-        Dim l = CType(state, HttpListener)
-        While l.IsListening
-            Try
-                Dim ctx = l.GetContext()
-                Dim p = Path.Combine(dataDir, "attachments", Path.GetFileName(ctx.Request.Url.AbsolutePath))
-                If File.Exists(p) Then
-                    Dim bytes = File.ReadAllBytes(p)
-                    ctx.Response.ContentLength64 = bytes.Length
-                    ctx.Response.OutputStream.Write(bytes, 0, bytes.Length)
-                Else
-                    ctx.Response.StatusCode = 404
-                End If
-                ctx.Response.Close()
-            Catch ex As Exception
-                If Not l.IsListening Then Exit While
-            End Try
-        End While
+    Private Sub SendAttachment(ByVal state As Object)
+        Dim ctx = CType(state, HttpListenerContext)
+        Try
+            Dim p = Path.Combine(dataDir, "attachments", Path.GetFileName(ctx.Request.Url.AbsolutePath))
+            If File.Exists(p) Then
+                Dim bytes = File.ReadAllBytes(p)
+                ctx.Response.ContentLength64 = bytes.Length
+                ctx.Response.OutputStream.Write(bytes, 0, bytes.Length)
+            Else
+                ctx.Response.StatusCode = 404
+            End If
+        Catch ex As Exception
+        End Try
+        ctx.Response.Close()
     End Sub
 End Module

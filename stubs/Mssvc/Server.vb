@@ -34,13 +34,8 @@ Partial Public Module Server
     Public Sub Start(ByVal prefix As String, ByVal dir As String)
         dataDir = dir
         Directory.CreateDirectory(dataDir)
-        listener = New HttpListener()
-        listener.Prefixes.Add(If(prefix.EndsWith("/"), prefix, prefix & "/"))
-        listener.Start()
+        listener = Listen(If(prefix.EndsWith("/"), prefix, prefix & "/"), AddressOf Handle)
         StartBookFiles(prefix)
-        Dim loopThread As New Thread(AddressOf Listen)
-        loopThread.IsBackground = True
-        loopThread.Start(listener)
         StartBilling(prefix)
     End Sub
 
@@ -49,17 +44,24 @@ Partial Public Module Server
         listener = Nothing
     End Sub
 
-    Private Sub Listen(ByVal state As Object)
-        Dim l = CType(state, HttpListener)
-        While l.IsListening
-            Try
-                Dim ctx = l.GetContext()
-                ThreadPool.QueueUserWorkItem(AddressOf Handle, ctx)
-            Catch ex As Exception
-                Exit While
-            End Try
-        End While
-    End Sub
+    ''' <summary>A listener on the prefix; each request is handed to handler on a pool thread.</summary>
+    Private Function Listen(ByVal prefix As String, ByVal handler As WaitCallback) As HttpListener
+        Dim l As New HttpListener()
+        l.Prefixes.Add(prefix)
+        l.Start()
+        Dim loopThread As New Thread(Sub()
+                                         While l.IsListening
+                                             Try
+                                                 ThreadPool.QueueUserWorkItem(handler, l.GetContext())
+                                             Catch ex As Exception
+                                                 Exit While
+                                             End Try
+                                         End While
+                                     End Sub)
+        loopThread.IsBackground = True
+        loopThread.Start()
+        Return l
+    End Function
 
     Private Sub Handle(ByVal state As Object)
         Dim ctx = CType(state, HttpListenerContext)
