@@ -199,7 +199,11 @@ Public Class MyChapterPanel
                 totalHeight = lastChapterHeight + 60 + curChapter.Sections.Count * 60
             Next
 
-            Me.Height = totalHeight
+            ' Under Mono a resize during paint drops what was painted, so a changed height paints again.
+            If Me.Height <> totalHeight Then
+                Me.Height = totalHeight
+                Me.Invalidate()
+            End If
         End If
     End Sub
 

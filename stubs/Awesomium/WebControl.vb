@@ -99,6 +99,7 @@ Namespace Awesomium.Windows.Forms
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
+            e.Graphics.Clear(Color.White)
             Using font As New Font(Me.Font.FontFamily, Me.Font.Size * Zoom / 100.0F)
                 e.Graphics.DrawString(_text, font, Brushes.Black, ClientRectangle)
             End Using
