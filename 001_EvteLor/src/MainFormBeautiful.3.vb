@@ -472,6 +472,8 @@ Partial Public Class MainFormBeautiful
         DeleteBookWorker.RunWorkerAsync(bookId)
         pDialog.Label1.Text = "删除中..."
         pDialog.ShowDialog(Me)
+        ' Under Mono a modal dialog ended by Hide leaves its owner disabled.
+        Me.Enabled = True
 
 
     End Sub
