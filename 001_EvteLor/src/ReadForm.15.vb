@@ -59,13 +59,13 @@ Partial Public Class ReadForm
             If json IsNot Nothing AndAlso json.Count > 0 Then
                 '验证图片个数
                 '验证图片个数
-                Dim listPic = json.Where(Function(t) t("type") = "pic" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
+                Dim listPic = json.Where(Function(t) t("type") = "image" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
                 If listPic.Count > 20 Then
                     MessageBox.Show("笔记图片不能超过20张", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Return
                 End If
                 '验证音频个数
-                Dim listMp3 = json.Where(Function(t) t("type") = "mp3" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
+                Dim listMp3 = json.Where(Function(t) t("type") = "audio" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
                 If listMp3.Count > 20 Then
                     MessageBox.Show("笔记音频不能超过20个", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Return
