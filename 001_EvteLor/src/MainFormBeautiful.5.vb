@@ -172,6 +172,10 @@ Partial Public Class MainFormBeautiful
         DiscussPanel.Select()
         Pan_Setting.Visible = True
         DiscussPanel.Visible = True
+        ' Mono stacks the settings tiles, made while DiscussPanel was hidden, above it, and a
+        ' BringToFront of the first child is a no-op there: send it back, then to the front.
+        DiscussPanel.SendToBack()
+        DiscussPanel.BringToFront()
         _discussNewMsg.Visible = False
         _discussSavePost.Visible = False
         _discussBookCatalog.Visible = False
