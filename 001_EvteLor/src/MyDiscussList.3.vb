@@ -75,8 +75,10 @@ Partial Public Class MyDiscussList
     ''' hit boxes of the footer go to positionXY and those of the pictures to imgPositionXY.
     ''' </summary>
     Private Sub DiscussPanel_Paint(sender As Object, e As PaintEventArgs) Handles DiscussPanel.Paint
-        positionXY.Clear()
-        imgPositionXY.Clear()
+        ' New maps rather than Clear: DiscussPanel_MouseUp may still be walking the old ones while a
+        ' dialog it opened (举报, 删除) lets the panel paint.
+        positionXY = New Dictionary(Of Rectangle, String)
+        imgPositionXY = New Dictionary(Of Rectangle, String)
         Dim g As Graphics = e.Graphics
         g.Clear(Color.FromArgb(245, 245, 245))
         g.SmoothingMode = SmoothingMode.HighQuality
