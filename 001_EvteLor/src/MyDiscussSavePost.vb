@@ -275,7 +275,7 @@ Public Class MyDiscussSavePost
         Dim num As Integer
         num = Convert.ToInt32(sender.tag)
         Dim openFile As New OpenFileDialog
-        openFile.Filter = "图片|*.jpg|*.png|"
+        openFile.Filter = "图片|*.jpg;*.png"
         openFile.Multiselect = True
         If openFile.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim iLen As String() = openFile.FileNames

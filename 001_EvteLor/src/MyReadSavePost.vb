@@ -239,7 +239,7 @@ Public Class MyReadSavePost
         ' panel must stay in step.
         Dim ta As Integer = Convert.ToInt32(sender.tag)
         Dim o As New OpenFileDialog
-        o.Filter = "图片|*.jpg|*.png|"
+        o.Filter = "图片|*.jpg;*.png"
         o.Multiselect = True
         If o.ShowDialog = DialogResult.OK Then
             Dim p() As String = o.FileNames
