@@ -470,7 +470,8 @@ Public Class MyDiscussBookCatalog
                     ' Measured width minus 5 px trims the padding MeasureString adds around a
                     ' single glyph. For example, left 60 with a measured width of 19.4 gives
                     ' CInt(74.4) = 74. Full-width and ASCII spaces use fixed advances instead.
-                    left = CInt(left + currentsize.Width - 5)
+                    ' Under Mono, MeasureString adds no padding around a glyph, so none is trimmed.
+                    left = CInt(left + currentsize.Width - If(Type.GetType("Mono.Runtime") Is Nothing, 5, 0))
                 End If
 
             Else
