@@ -588,7 +588,8 @@ not_sub:
                 ElseIf chr = " " Then
                     iLeft = iLeft + 7
                 Else
-                    iLeft = iLeft + anysize.Width - 5
+                    ' Under Mono, MeasureString adds no padding around a glyph, so none is trimmed.
+                    iLeft = iLeft + anysize.Width - If(System.Type.GetType("Mono.Runtime") Is Nothing, 5, 0)
                 End If
             ElseIf jj = False Then
                 jj = True

@@ -336,7 +336,8 @@ Public Class MySearchPanel
                 ElseIf str = " " Then
                     x += 10
                 Else
-                    x = CInt(x + charSize.Width - 5)
+                    ' Under Mono, MeasureString adds no padding around a glyph, so none is trimmed.
+                    x = CInt(x + charSize.Width - If(Type.GetType("Mono.Runtime") Is Nothing, 5, 0))
                 End If
 
             Else
