@@ -45,10 +45,7 @@ Public Class StartupTests
 
     <Fact>
     Public Sub Start_up_derives_the_data_paths_and_lifts_the_database()
-        Assert.Equal(Path.Combine(dataDir, "UserData"), GM.userDataPath)
-        Assert.True(Directory.Exists(GM.userDataPath))
         Assert.True(Directory.Exists(Path.Combine(dataDir, "temp")))
-        Assert.Equal(Path.Combine(GM.userDataPath, "b1"), New Book With {.BookId = "b1"}.GetBookDirectory())
         Assert.Equal(13L, DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), "SELECT NUMBER FROM T_EDITION")("NUMBER"))
         ' A fresh database has no user, so the main window asks for a log-in.
         Assert.Null(GM.currentUser)
@@ -58,6 +55,8 @@ Public Class StartupTests
     Public Sub Log_in_by_account_or_phone_saves_the_current_user()
         Assert.Equal("", AccountClient.Login("anna", "pw-anna", "", ""))
         Assert.Equal("u1", GM.currentUser.UserId)
+        ' The user's books are in the data folder's folder of that user id.
+        Assert.Equal(Path.Combine(dataDir, "u1", "b1"), New Book With {.BookId = "b1"}.GetBookDirectory())
         Assert.Equal("s1", UM.RSADecrypt(GM.currentUser.AccessSecret))
         Assert.Equal("org1", MainFormBeautiful.ORG.OrganizationID)
         ' The next start finds the saved user.

@@ -31,6 +31,7 @@ Public Class AccountClient
         user.DeviceCode = GM.deviceCode
         user.Save()
         GM.currentUser = user
+        GM.userDataPath = IO.Path.Combine(GM.dataPath, user.UserId)
         Dim org As Organization = MssvcClient.GetOrjSecret()
         If org IsNot Nothing Then MainFormBeautiful.ORG = org
         Return ""

@@ -107,10 +107,9 @@ Module GM
                 f.ShowDialog()
             End If
         End If
-        ' Books live under UserData and downloads are cached in temp, both inside the data folder.
-        userDataPath = Path.Combine(dataPath, "UserData")
+        ' Downloads are cached in temp inside the data folder; each user's books are in a folder
+        ' named after the user id beside it (userDataPath, set with the current user).
         tempPath = Path.Combine(dataPath, "temp")
-        Directory.CreateDirectory(userDataPath)
         Directory.CreateDirectory(tempPath)
     End Sub
 
@@ -131,6 +130,7 @@ Module GM
 
             '获取用户
             currentUser = User.GetCurrentUser()
+            If currentUser IsNot Nothing Then userDataPath = Path.Combine(dataPath, currentUser.UserId)
 
             ' Init Hardware Information
             deviceCode = UM.GetDiskSerialNumber()
