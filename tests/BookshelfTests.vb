@@ -212,6 +212,24 @@ Public Class BookshelfTests
     End Sub
 
     <Fact>
+    Public Sub A_chapter_another_local_user_has_is_copied_not_downloaded()
+        Downloaded("b1001", "c1001")
+        ' Another user of this machine has a Roots chapter in the data folder's folder of that user id.
+        DBM.DBUpdateV(DBM.GetConnection("DS_MBP"), "INSERT INTO T_USER (UUID) VALUES (?)", "u1002")
+        Dim other = Directory.CreateDirectory(Path.Combine(GM.dataPath, "u1002", "b1001", "c1002")).FullName
+        For Each page In Directory.GetFiles(Path.Combine(GM.userDataPath, "b1001", "c1001"))
+            File.Copy(page, Path.Combine(other, Path.GetFileName(page)))
+        Next
+        f.Ui(Sub() CallPrivate(f.Form, "OnLocalBookOpenEvent", f.Form, "b1001"))
+        Dim reader = GM.theReadForm
+        f.Ui(Sub() CallPrivate(reader, "DownloadButtonOnClick", reader._chapterPanel, "c1002"))
+        Dim roots = CType(Member(reader, "chaptersMap"), IDictionary(Of String, Chapter))("c1002")
+        WaitFor(Function() roots.Status = Chapter.ChapterStatus.Ready AndAlso Not roots.IsUnzipping)
+        Assert.True(File.Exists(Path.Combine(GM.userDataPath, "b1001", "c1002", "s1.html")))
+        Assert.False(File.Exists(Path.Combine(GM.userDataPath, "b1001", "c1002.zip")))
+    End Sub
+
+    <Fact>
     Public Sub A_paid_chapter_is_refused_until_billing_records_the_book_as_paid()
         Downloaded("b1001", "c1001")
         Assert.Empty(MssvcClient.CheckBookPayStatus("b1001").Result(1))
