@@ -581,15 +581,14 @@ not_sub:
                     anysize = g.MeasureString(chr, f14, 50, sf)
                 End If
                 ' A full-width space advances 15 pixels and an ASCII space 7. Other characters
-                ' advance by their measured width minus 5, rounded to Integer: from 100, a width
+                ' advance by their measured width minus GM.glyphPadding (5), rounded to Integer: from 100, a width
                 ' of 18.6 gives 113.6, so the next character starts at 114.
                 If chr = "　" Then
                     iLeft = iLeft + 15
                 ElseIf chr = " " Then
                     iLeft = iLeft + 7
                 Else
-                    ' Under Mono, MeasureString adds no padding around a glyph, so none is trimmed.
-                    iLeft = iLeft + anysize.Width - If(System.Type.GetType("Mono.Runtime") Is Nothing, 5, 0)
+                    iLeft = iLeft + anysize.Width - GM.glyphPadding
                 End If
             ElseIf jj = False Then
                 jj = True

@@ -91,6 +91,12 @@ Module GM
     Public guid As String = System.Guid.NewGuid().ToString()
 
     ''' <summary>
+    ''' The padding MeasureString adds around a single glyph, which the title drawing trims: 5 px
+    ''' on Windows, none under Mono.
+    ''' </summary>
+    Public ReadOnly glyphPadding As Integer = If(Type.GetType("Mono.Runtime") Is Nothing, 5, 0)
+
+    ''' <summary>
     ''' 查询验证书籍
     ''' </summary>
     ''' <remarks></remarks>

@@ -467,11 +467,10 @@ Public Class MyDiscussBookCatalog
                 ElseIf s = " " Then
                     left = left + 7
                 Else
-                    ' Measured width minus 5 px trims the padding MeasureString adds around a
+                    ' Measured width minus GM.glyphPadding (5 px) trims the padding MeasureString adds around a
                     ' single glyph. For example, left 60 with a measured width of 19.4 gives
                     ' CInt(74.4) = 74. Full-width and ASCII spaces use fixed advances instead.
-                    ' Under Mono, MeasureString adds no padding around a glyph, so none is trimmed.
-                    left = CInt(left + currentsize.Width - If(Type.GetType("Mono.Runtime") Is Nothing, 5, 0))
+                    left = CInt(left + currentsize.Width - GM.glyphPadding)
                 End If
 
             Else

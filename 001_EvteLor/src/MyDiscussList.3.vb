@@ -215,25 +215,18 @@ Partial Public Class MyDiscussList
     End Sub
 
     ''' <summary>
-    ''' Send is enabled once the text differs from the placeholder, as in MyDiscussNewMsg.
+    ''' A reply box's send button (PictureBox3 for TextBox1, PictureBox5 for TextBox2) is enabled
+    ''' once the text differs from the placeholder, as in MyDiscussNewMsg.
     ''' </summary>
-    Private Sub TextBox1_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBox1.KeyUp
-        If TextBox1.Text.Trim = "" Or TextBox1.Text.Trim() = TextBox1.Tag.Split("|")(0) Then
-            PictureBox3.Image = My.Resources.send_unable
-            PictureBox3.Enabled = False
+    Private Sub TextBox_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBox1.KeyUp, TextBox2.KeyUp
+        Dim box As TextBox = sender
+        Dim send As PictureBox = If(box Is TextBox1, PictureBox3, PictureBox5)
+        If box.Text.Trim = "" Or box.Text.Trim() = box.Tag.Split("|")(0) Then
+            send.Image = My.Resources.send_unable
+            send.Enabled = False
         Else
-            PictureBox3.Enabled = True
-            PictureBox3.Image = My.Resources.Send
-        End If
-    End Sub
-
-    Private Sub TextBox2_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBox2.KeyUp
-        If TextBox2.Text.Trim = "" Or TextBox2.Text.Trim() = TextBox2.Tag.Split("|")(0) Then
-            PictureBox5.Image = My.Resources.send_unable
-            PictureBox5.Enabled = False
-        Else
-            PictureBox5.Enabled = True
-            PictureBox5.Image = My.Resources.Send
+            send.Enabled = True
+            send.Image = My.Resources.Send
         End If
     End Sub
 End Class

@@ -125,7 +125,7 @@ Public Class MySearchPanel
     ''' <summary>
     ''' Draws a title one character at a time, honouring &lt;sub&gt;, &lt;sup&gt;, &lt;span
     ''' style='...'&gt;, &lt;font face='...'&gt;, their closing tags and five entities. Each
-    ''' character advances x by its measured width minus 5.
+    ''' character advances x by its measured width minus GM.glyphPadding (5).
     ''' </summary>
     Public Sub DrawTitle(strtitle As String, strColor As Color, f14 As Font, sf As StringFormat, g As Graphics, x As Integer, y As Integer)
         Dim temp As String = strtitle
@@ -336,8 +336,7 @@ Public Class MySearchPanel
                 ElseIf str = " " Then
                     x += 10
                 Else
-                    ' Under Mono, MeasureString adds no padding around a glyph, so none is trimmed.
-                    x = CInt(x + charSize.Width - If(Type.GetType("Mono.Runtime") Is Nothing, 5, 0))
+                    x = CInt(x + charSize.Width - GM.glyphPadding)
                 End If
 
             Else
