@@ -94,7 +94,7 @@ Public Class CheckVersionForm
     End Sub
 
     Private Sub StartBtn_Click(sender As Object, e As EventArgs) Handles StartBtn.Click
-        System.Diagnostics.Process.Start(Application.StartupPath & "\EvteLor.exe")
+        System.Diagnostics.Process.Start(IO.Path.Combine(Application.StartupPath, "EvteLor.exe"))
         Me.Close()
     End Sub
 
