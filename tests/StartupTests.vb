@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Windows.Forms
 Imports Newtonsoft.Json.Linq
 Imports Xunit
 Imports EvteLor
@@ -78,6 +79,36 @@ Public Class StartupTests
         Assert.Null(User.GetCurrentUser())
         Mssvc.Server.Stop()
         Assert.Null(AccountClient.Login("anna", "pw-anna", "", ""))
+    End Sub
+
+    <Fact>
+    Public Sub The_log_in_dialog_back_after_a_refusal_signs_in_with_the_tab_it_shows()
+        ' As MainFormBeautiful's ShowLoginDialog: the same dialog comes back after each refused OK.
+        Dim dialog As New LoginDialog()
+        Dim click = GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim timer As New Timer With {.Interval = 200}
+        Dim typing As Action = Sub()
+                                   click.Invoke(dialog.Pan_Phone_Login, {EventArgs.Empty})
+                                   dialog.txtphoneNumber.Text = "13800000001"
+                                   dialog.txtCodes.Text = "000000"
+                               End Sub
+        AddHandler timer.Tick, Sub()
+                                   timer.Stop()
+                                   typing()
+                                   dialog.loginButton.PerformClick()
+                                   If dialog.DialogResult <> DialogResult.OK Then dialog.Close()
+                               End Sub
+        timer.Start()
+        Assert.Equal(DialogResult.OK, dialog.ShowDialog())
+        dialog.Error_Info(AccountClient.Login(dialog.accountNameText.Text, dialog.passwordText.Text, dialog.txtphoneNumber.Text, dialog.txtCodes.Text))
+        ' It comes back on the account tab.
+        typing = Sub()
+                     dialog.accountNameText.Text = "anna"
+                     dialog.passwordText.Text = "pw-anna"
+                 End Sub
+        timer.Start()
+        Assert.Equal(DialogResult.OK, dialog.ShowDialog())
+        Assert.Equal("", AccountClient.Login(dialog.accountNameText.Text, dialog.passwordText.Text, dialog.txtphoneNumber.Text, dialog.txtCodes.Text))
     End Sub
 
     <Fact>

@@ -123,6 +123,7 @@ Public Class LoginDialog
 
     Private Sub LoginDialog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = "云教材 v" + theVersion
+        IsPhoneOrAccountLogin = False
         Pan_PhoneLogin.Visible = False
         Pan_IDlogin.Visible = True
         Pan_Phone_Login.BackColor = Color.FromArgb(211, 211, 211)

@@ -46,7 +46,7 @@ Partial Public Module Server
             If owner Is Nothing Then Return Code("2")
             bookId = Str(owner, "book_id")
         End If
-        If Not ShelfOf(userId).Contains(bookId) Then Return Code("2")
+        If action <> "book_unbind" AndAlso Not ShelfOf(userId).Contains(bookId) Then Return Code("2")
         Dim book = BookSource(bookId)
         Select Case action
             Case "book_info"
@@ -75,7 +75,7 @@ Partial Public Module Server
                 If Not MayDownload(userId, bookId, chapterId) Then Return Code("3")
                 Return Data(New JObject From {{"book_id", bookId}, {"zip_file_name", chapterId & ".zip"},
                                               {"data_file_url", FileUrl(bookId, chapterId & ".zip", userId)}})
-            Case Else ' book_unbind: the user's binding of the book is released; the book stays on the shelf.
+            Case Else ' book_unbind: the user's binding of the book, where there is one, is released; the book stays on the shelf.
                 Dim bindings = LoadArray("bindings.json")
                 For Each x In bindings.Children(Of JObject).Where(Function(b) Str(b, "user_id") = userId AndAlso Str(b, "book_id") = bookId).ToList()
                     x.Remove()
