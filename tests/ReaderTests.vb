@@ -211,6 +211,23 @@ Public Class ReaderTests
     End Sub
 
     <Fact>
+    Public Sub The_wheel_over_a_note_list_moves_its_bar_with_it()
+        ' Six notes on one mark, as a click on it in the page opens them: more than the list shows.
+        Dim ids = Enumerable.Range(1, 6).Select(Function(i) "w" & i).ToArray()
+        For Each id In ids
+            Dim n As New Note With {.MarkId = id, .NoteType = "N", .SelectionContent = "光合作用", .UserUuid = "u1", .BookUuid = ReaderBook.BookId,
+                .ChapterUuid = "C1", .SectionUuid = "S1", .FileUuid = "F1", .SaveDate = DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss")}
+            n.Save()
+        Next
+        Run(form, "LoadNoteList", ids, Nothing)
+        Dim list = CType(Member(form, "NoteInfoListFocusPanel"), ScrollableControl)
+        ' A wheel turn scrolls the panel itself, then its handler moves the bar.
+        list.AutoScrollPosition = New Drawing.Point(0, 300)
+        Run(form, "NoteInfoListFocusPanel_MouseWheel", list, New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
+        Assert.Equal(300, form.NoteListScroll.Value)
+    End Sub
+
+    <Fact>
     Public Sub Page_actions_open_the_gallery_video_location_and_record_bar_and_keep_page_data()
         Dim interceptor = WebCore.ResourceInterceptor
         Dim prefix = GM.theServerPrefix

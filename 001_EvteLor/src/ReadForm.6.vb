@@ -29,21 +29,21 @@ Partial Public Class ReadForm
     End Sub
 
     Private Sub ChapterListFocusPanel_MouseWheel(sender As Object, e As MouseEventArgs)
-        ' The wheel scrolls the panel itself, so the custom bar is synced from the native scroll
+        ' The wheel scrolls the panel itself, so the custom bar is synced from the panel's scroll
         ' position.
-        chapterScroll.Value = GetScrollPos(ChapterListFocusPanel.Handle, GM.SB_VERT)
+        chapterScroll.Value = Math.Abs(ChapterListFocusPanel.AutoScrollPosition.Y)
     End Sub
 
     Private Sub NoteListFocusPanel_MouseWheel(sender As Object, e As MouseEventArgs)
-        NoteScroll.Value = GetScrollPos(NoteListFocusPanel.Handle, GM.SB_VERT)
+        NoteScroll.Value = Math.Abs(NoteListFocusPanel.AutoScrollPosition.Y)
     End Sub
 
     Private Sub NoteInfoListFocusPanel_MouseWheel(sender As Object, e As MouseEventArgs)
-        NoteListScroll.Value = GetScrollPos(NoteInfoListFocusPanel.Handle, GM.SB_VERT)
+        NoteListScroll.Value = Math.Abs(NoteInfoListFocusPanel.AutoScrollPosition.Y)
     End Sub
 
     Private Sub SearchListFocusPanel_MouseWheel(sender As Object, e As MouseEventArgs)
-        SearchScroll.Value = GetScrollPos(SearchListFocusPanel.Handle, GM.SB_VERT)
+        SearchScroll.Value = Math.Abs(SearchListFocusPanel.AutoScrollPosition.Y)
     End Sub
 
     ''' <summary>
