@@ -374,7 +374,7 @@ Public Class NewLocalPanel
         If index < 0 OrElse index > _books.Count - 1 Then
             Return New Rectangle(0, 0, Me.Width, Me.Height)
         Else
-            Return New Rectangle(index Mod 3 * COL_WIDTH, index \ 3 * ROW_HEIGHT + 38, COL_WIDTH, ROW_HEIGHT)
+            Return New Rectangle((index Mod 3) * COL_WIDTH, (index \ 3) * ROW_HEIGHT + 38, COL_WIDTH, ROW_HEIGHT)
         End If
     End Function
 
@@ -385,7 +385,7 @@ Public Class NewLocalPanel
         Else
             ' As in OnPaint, the cloud section starts at the top when there is no local book.
             Dim indexHeight = IIf(_books.Count > 0, ((_books.Count - 1) \ 3 + 1) * ROW_HEIGHT + 78, 0)
-            Return New Rectangle(index Mod 3 * COL_WIDTH, indexHeight + index \ 3 * ROW_HEIGHT + 38, COL_WIDTH, ROW_HEIGHT)
+            Return New Rectangle((index Mod 3) * COL_WIDTH, indexHeight + (index \ 3) * ROW_HEIGHT + 38, COL_WIDTH, ROW_HEIGHT)
         End If
     End Function
 
