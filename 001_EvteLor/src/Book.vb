@@ -402,7 +402,11 @@ Public Class Book
     ''' Decodes the decrypted bytes as UTF-8.
     ''' </summary>
     Public Function GetFileAsString(ByVal fileName As String) As String
-        Return System.Text.Encoding.UTF8.GetString(GetFileAsByte(fileName))
+        Dim bytes As Byte() = GetFileAsByte(fileName)
+        If bytes Is Nothing Then
+            Return Nothing
+        End If
+        Return System.Text.Encoding.UTF8.GetString(bytes)
     End Function
 
     ''' <summary>
