@@ -163,7 +163,7 @@ Public Class BrivovikPlayer
             Timer1.Start()
         ElseIf AxPlayer1.GetState = 0 AndAlso Not (path) = vbNullString Then
             AxPlayer1.Open(path)
-            Pic_Play.Image = My.Resources.movie_play_link
+            Pic_Play.Image = My.Resources.movie_paues_link
             Pic_Play.Tag = 0
             AxPlayer1.Play()
         End If
@@ -303,7 +303,7 @@ Public Class BrivovikPlayer
                 ' Positions are stored in player milliseconds. The form closes even if saving
                 ' throws.
                 vidioRecord.WatchTo = AxPlayer1.GetPosition
-                vidioRecord.Duration = BrivovikPlayerTrackBar1.Value
+                vidioRecord.Duration = AxPlayer1.GetDuration
                 MssvcClient.saveBookVideoRecord(vidioRecord)
             End If
         Catch ex As Exception
