@@ -343,6 +343,12 @@ Public Class Chapter
         Me.BookId, Me.ChapterId, Me.Title, Me.FreeFlag)
     End Function
 
+    Private Shared Sub ReplaceFont(ByRef target As Font, value As Font)
+        Dim old As Font = target
+        target = value
+        old.Dispose()
+    End Sub
+
 
     ''' <summary>
     ''' Draws strtitle one character at a time from (x, y) and interprets light markup along the
@@ -370,31 +376,31 @@ Public Class Chapter
 
             chr = strS.Substring(i, 1)
             Try
-                ' The fixed-length Substring checks throw when a '<' sits within the last few
-                ' characters. The catch below then lets that '<' be drawn as plain text.
-                If chr = "<" AndAlso strS.Substring(i, 5) = "<sub>" Then
+                ' StartsWith does not throw when a '<' sits within the last few characters, so a
+                ' short tag there, such as "</b>", is handled by the general tag branch below.
+                If chr = "<" AndAlso strS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
                     '检查是否有两组<sub>标签
-                    If strS.Split("<"c).Count = strS.Split("<"c).Count Then
+                    If strS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = strS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
                         isSub = True
                         i += 4
                         Continue For
                     Else
                         GoTo not_sub
                     End If
-                ElseIf chr = "<" AndAlso strS.Substring(i, 6) = "</sub>" Then
+                ElseIf chr = "<" AndAlso strS.Substring(i).StartsWith("</sub>", StringComparison.Ordinal) Then
                     isSub = False
                     i += 5
                     Continue For
-                ElseIf chr = "<" AndAlso strS.Substring(i, 5) = "<sup>" Then
+                ElseIf chr = "<" AndAlso strS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
                     '检查是否有两组<sup>标签
-                    If strS.Split("<"c).Count = strS.Split("<"c).Count Then
+                    If strS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = strS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
                         isSup = True
                         i += 4
                         Continue For
                     Else
                         GoTo not_sub
                     End If
-                ElseIf chr = "<" AndAlso strS.Substring(i, 6) = "</sup>" Then
+                ElseIf chr = "<" AndAlso strS.Substring(i).StartsWith("</sup>", StringComparison.Ordinal) Then
                     isSup = False
                     i += 5
                     Continue For
@@ -448,6 +454,8 @@ Public Class Chapter
                                                 Case "font-size"
                                                     ' For "font-size:30px" the size becomes "30", which
                                                     ' CSng later turns into 30.
+                                                    Dim sizeValue As Single
+                                                    If Not Single.TryParse(value.Replace("px", ""), sizeValue) Then Continue For
                                                     fontSize = value.Replace("px", "")
                                                     changingFormat = True
                                                 Case "color"
@@ -516,10 +524,14 @@ not_sub:
                 ' Sub and superscript take priority over font and span state. They always use f14
                 ' and are shifted 4 pixels down or up.
                 If isSub = True Then
-                    g.DrawString(chr, f14, New SolidBrush(fontColor), New Rectangle(iLeft, iTop + 4, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(chr, f14, br, New Rectangle(iLeft, iTop + 4, 30, 30), sf)
+                    End Using
                     anysize = g.MeasureString(chr, f14, 50, sf)
                 ElseIf isSup = True Then
-                    g.DrawString(chr, f14, New SolidBrush(fontColor), New Rectangle(iLeft, iTop - 4, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(chr, f14, br, New Rectangle(iLeft, iTop - 4, 30, 30), sf)
+                    End Using
                     anysize = g.MeasureString(chr, f14, 50, sf)
                 ElseIf isIns = True Then
                     Dim fontF As New Font("微软雅黑", CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel)
@@ -531,7 +543,7 @@ not_sub:
                         Try
                             Dim fc As New System.Drawing.Text.PrivateFontCollection()
                             fc.AddFontFile(str)
-                            fontF = New Font(fc.Families(0), CSng(fontSize))
+                            ReplaceFont(fontF, New Font(fc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
 
                         End Try
@@ -540,16 +552,19 @@ not_sub:
                         Try
                             Dim fc As New System.Drawing.Text.PrivateFontCollection()
                             fc.AddFontFile(str)
-                            fontF = New Font(fc.Families(0), CSng(fontSize))
+                            ReplaceFont(fontF, New Font(fc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
 
                         End Try
                     Else
-                        fontF = New Font(fontface, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel)
+                        ReplaceFont(fontF, New Font(fontface, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
 
-                    g.DrawString(chr, fontF, New SolidBrush(fontColor), New Rectangle(iLeft, iTop, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(chr, fontF, br, New Rectangle(iLeft, iTop, 30, 30), sf)
+                    End Using
                     anysize = g.MeasureString(chr, fontF, 50, sf)
+                    fontF.Dispose()
                 ElseIf changingFormat = True Then
                     Dim fontF As New Font(fontface, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel)
                     If fontface = "sjqy" Then
@@ -557,7 +572,7 @@ not_sub:
                         Try
                             Dim fc As New System.Drawing.Text.PrivateFontCollection()
                             fc.AddFontFile(str)
-                            fontF = New Font(fc.Families(0), CSng(fontSize))
+                            ReplaceFont(fontF, New Font(fc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
 
                         End Try
@@ -566,18 +581,23 @@ not_sub:
                         Try
                             Dim fc As New System.Drawing.Text.PrivateFontCollection()
                             fc.AddFontFile(str)
-                            fontF = New Font(fc.Families(0), CSng(fontSize))
+                            ReplaceFont(fontF, New Font(fc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
 
                         End Try
                     Else
-                        fontF = New Font(fontface, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel)
+                        ReplaceFont(fontF, New Font(fontface, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
 
-                    g.DrawString(chr, fontF, New SolidBrush(fontColor), New Rectangle(iLeft, iTop, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(chr, fontF, br, New Rectangle(iLeft, iTop, 30, 30), sf)
+                    End Using
                     anysize = g.MeasureString(chr, fontF, 50, sf)
+                    fontF.Dispose()
                 Else
-                    g.DrawString(chr, f14, New SolidBrush(fontColor), New Rectangle(iLeft, iTop, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(chr, f14, br, New Rectangle(iLeft, iTop, 30, 30), sf)
+                    End Using
                     anysize = g.MeasureString(chr, f14, 50, sf)
                 End If
                 ' A full-width space advances 15 pixels and an ASCII space 7. Other characters
@@ -592,7 +612,9 @@ not_sub:
                 End If
             ElseIf jj = False Then
                 jj = True
-                g.DrawString("...", f14, New SolidBrush(strColor), New Rectangle(iLeft, iTop, 30, 30), sf)
+                Using br As New SolidBrush(strColor)
+                    g.DrawString("...", f14, br, New Rectangle(iLeft, iTop, 30, 30), sf)
+                End Using
             End If
 loopEnd:
         Next
@@ -608,6 +630,8 @@ loopEnd:
         richText.Clear()
         Dim clr As Color = Color.White
         Dim ff As Font = New System.Drawing.Font("微软雅黑", 14)
+        richText.SelectionFont = ff
+        richText.SelectionColor = clr
         Dim i As Integer, xb As Boolean = False, ss As Boolean = False
         Dim fontface, fontSize As String, fontColor As Color
         Dim chr, strT As String
@@ -624,29 +648,29 @@ loopEnd:
             '定义当前读取的字符或标签
             chr = straS.Substring(i, 1)
             Try
-                If chr = "<" AndAlso straS.Substring(i, 5) = "<sub>" Then
+                If chr = "<" AndAlso straS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
                     '检查是否有两组<sub>标签
-                    If straS.Split("<"c).Count = straS.Split("<"c).Count Then
+                    If straS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
                         ss = True
                         i += 4
                         Continue For
                     Else
                         GoTo not_sub
                     End If
-                ElseIf chr = "<" AndAlso straS.Substring(i, 6) = "</sub>" Then
+                ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("</sub>", StringComparison.Ordinal) Then
                     ss = False
                     i += 5
                     Continue For
-                ElseIf chr = "<" AndAlso straS.Substring(i, 5) = "<sup>" Then
+                ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
                     '检查是否有两组<sup>标签
-                    If straS.Split("<"c).Count = straS.Split("<"c).Count Then
+                    If straS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
                         xb = True
                         i += 4
                         Continue For
                     Else
                         GoTo not_sub
                     End If
-                ElseIf chr = "<" AndAlso straS.Substring(i, 6) = "</sup>" Then
+                ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("</sup>", StringComparison.Ordinal) Then
                     xb = False
                     i += 5
                     Continue For
@@ -815,29 +839,29 @@ loopEnd:
 
             chr = straS.Substring(i, 1)
             Try
-                If chr = "<" AndAlso straS.Substring(i, 5) = "<sub>" Then
+                If chr = "<" AndAlso straS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
                     '检查是否有两组<sub>标签
-                    If straS.Split("<"c).Count = straS.Split("<"c).Count Then
+                    If straS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
                         ss = True
                         i += 4
                         Continue For
                     Else
                         GoTo not_sub
                     End If
-                ElseIf chr = "<" AndAlso straS.Substring(i, 6) = "</sub>" Then
+                ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("</sub>", StringComparison.Ordinal) Then
                     ss = False
                     i += 5
                     Continue For
-                ElseIf chr = "<" AndAlso straS.Substring(i, 5) = "<sup>" Then
+                ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
                     '检查是否有两组<sup>标签
-                    If straS.Split("<"c).Count = straS.Split("<"c).Count Then
+                    If straS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
                         xb = True
                         i += 4
                         Continue For
                     Else
                         GoTo not_sub
                     End If
-                ElseIf chr = "<" AndAlso straS.Substring(i, 6) = "</sup>" Then
+                ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("</sup>", StringComparison.Ordinal) Then
                     xb = False
                     i += 5
                     Continue For
