@@ -50,7 +50,7 @@ Public Class BrivovikPlayerTrackBar
 
     <System.ComponentModel.EditorBrowsable(EditorBrowsableState.Always), Browsable(True), Description("LargeChange")> _
     <Category("Behavior")> _
-    <System.ComponentModel.DefaultValue(False)> _
+    <System.ComponentModel.DefaultValue(0)> _
     Public Property LargeChange() As Integer
         Get
             Return moLargeChange
@@ -66,7 +66,7 @@ Public Class BrivovikPlayerTrackBar
 
     <System.ComponentModel.EditorBrowsable(EditorBrowsableState.Always), Browsable(True), Description("SmallChange")> _
     <Category("Behavior")> _
-    <System.ComponentModel.DefaultValue(False)> _
+    <System.ComponentModel.DefaultValue(1)> _
     Public Property SmallChange() As Integer
         Get
             Return moSmallChange
@@ -80,7 +80,7 @@ Public Class BrivovikPlayerTrackBar
 
     <System.ComponentModel.EditorBrowsable(EditorBrowsableState.Always), Browsable(True), Description("Minimum")> _
     <Category("Behavior")> _
-    <System.ComponentModel.DefaultValue(False)> _
+    <System.ComponentModel.DefaultValue(0)> _
     Public Property Minimum() As Integer
         Get
             Return moMinimum
@@ -94,7 +94,7 @@ Public Class BrivovikPlayerTrackBar
 
     <System.ComponentModel.EditorBrowsable(EditorBrowsableState.Always), Browsable(True), Description("Maximum")> _
     <Category("Behavior")> _
-    <System.ComponentModel.DefaultValue(False)> _
+    <System.ComponentModel.DefaultValue(100)> _
     Public Property Maximum() As Integer
         Get
             Return moMaximum
@@ -108,7 +108,7 @@ Public Class BrivovikPlayerTrackBar
 
     <System.ComponentModel.EditorBrowsable(EditorBrowsableState.Always), Browsable(True), Description("Value")> _
     <Category("Behavior")> _
-    <System.ComponentModel.DefaultValue(False)> _
+    <System.ComponentModel.DefaultValue(0)> _
     Public Property Value() As Integer
         Get
             Return moValue
@@ -128,7 +128,7 @@ Public Class BrivovikPlayerTrackBar
             ' A zero range leaves the knob at the left edge instead of dividing by zero. With
             ' Maximum 100, Minimum 0, LargeChange 0 and value 50 this gives 0.5 × 227 = 113.5,
             ' which CInt rounds to 114.
-            If intThumbSize <> 0 Then Temp = moValue / intThumbSize
+            If intThumbSize <> 0 Then Temp = (moValue - Minimum) / intThumbSize
             Dim MultByHeight As Single = Temp * intMaxThumbTop
             ' The position uses the width at this moment; resizing does not move the knob until
             ' Value is set again. No event is raised here.
@@ -151,14 +151,20 @@ Public Class BrivovikPlayerTrackBar
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         e.Graphics.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
         ' The track is 6 pixels high at y 4 and stops 16 pixels short of the right edge.
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(0, 0, 0)), New Rectangle(0, 4, Me.Width - 16, 6))
+        Using trackBrush As New SolidBrush(Color.FromArgb(0, 0, 0))
+            e.Graphics.FillRectangle(trackBrush, New Rectangle(0, 4, Me.Width - 16, 6))
+        End Using
         Dim intThumbTop As Integer = moThumbTop
         'Draw Custom Scrollbar Top
         Dim Thumbtop As Integer = intThumbTop + 0
         ' The filled part reaches 7 pixels past the knob's left edge, the middle of the 14-pixel
         ' knob, and is drawn before the knob so the knob covers it.
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(0, 120, 133)), New Rectangle(0, 4, intThumbTop + 7, 6))
-        e.Graphics.DrawImage(My.Resources.movie_spot_link, New Rectangle(intThumbTop, 0, 14, 14))
+        Using fillBrush As New SolidBrush(Color.FromArgb(0, 120, 133))
+            e.Graphics.FillRectangle(fillBrush, New Rectangle(0, 4, intThumbTop + 7, 6))
+        End Using
+        Using imgThumb As Image = My.Resources.movie_spot_link
+            e.Graphics.DrawImage(imgThumb, New Rectangle(intThumbTop, 0, 14, 14))
+        End Using
     End Sub
 
     Private Sub CustomScrollbar_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
@@ -213,10 +219,10 @@ Public Class BrivovikPlayerTrackBar
             End If
 
             Dim Temp As Single = moThumbTop / intMaxThumbTop
-            Dim MultByHeight As Single = Temp * (Maximum - LargeChange)
+            Dim MultByHeight As Single = Temp * (Maximum - Minimum - LargeChange)
             ' Truncated, e.g. top 113 of 227 with Maximum 100 and LargeChange 0 gives 49.78,
             ' reported as 49.
-            moValue = CInt(Math.Truncate(MultByHeight))
+            moValue = Minimum + CInt(Math.Truncate(MultByHeight))
 
             RaiseEvent TrackBarUpdateValue(Me, moValue)
             ' DoEvents runs pending messages, including further mouse moves, before the repaint is
