@@ -69,7 +69,7 @@ Public Class NoteTrackBar
         MyBase.MinimumSize = New System.Drawing.Size(GetThumbHeight(), 4)
     End Sub
 
-    <Category("Behavior"), Browsable(True), Description("LargeChange"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(False)> _
+    <Category("Behavior"), Browsable(True), Description("LargeChange"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(0)> _
     Public Property LargeChange() As Integer
         Get
             Return moLargeChange
@@ -80,7 +80,7 @@ Public Class NoteTrackBar
         End Set
     End Property
 
-    <Category("Behavior"), Browsable(True), Description("SmallChange"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(False)> _
+    <Category("Behavior"), Browsable(True), Description("SmallChange"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(1)> _
     Public Property SmallChange() As Integer
         Get
             Return moSmallChange
@@ -91,7 +91,7 @@ Public Class NoteTrackBar
         End Set
     End Property
 
-    <Category("Behavior"), Browsable(True), Description("Minimum"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(False)> _
+    <Category("Behavior"), Browsable(True), Description("Minimum"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(0)> _
     Public Property Minimum() As Integer
         Get
             Return moMinimum
@@ -102,7 +102,7 @@ Public Class NoteTrackBar
         End Set
     End Property
 
-    <Category("Behavior"), Browsable(True), Description("Maximum"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(False)> _
+    <Category("Behavior"), Browsable(True), Description("Maximum"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(100)> _
     Public Property Maximum() As Integer
         Get
             Return moMaximum
@@ -112,7 +112,7 @@ Public Class NoteTrackBar
             Invalidate()
         End Set
     End Property
-    <Category("Behavior"), Browsable(True), Description("Value"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(False)> _
+    <Category("Behavior"), Browsable(True), Description("Value"), EditorBrowsable(EditorBrowsableState.Always), DefaultValue(0)> _
     Public Property Value() As Integer
         Get
             Return moValue
@@ -151,7 +151,7 @@ Public Class NoteTrackBar
             thumbPercent = 0
 
             ' A zero range leaves the thumb at 0.
-            If maxValue <> 0 Then thumbPercent = moValue / maxValue
+            If maxValue <> 0 Then thumbPercent = (moValue - Minimum) / maxValue
 
             Dim thumbPos As Single
             thumbPos = thumbPercent * maxWidth
@@ -166,11 +166,17 @@ Public Class NoteTrackBar
     ''' </summary>
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         e.Graphics.InterpolationMode = InterpolationMode.NearestNeighbor
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(200, 200, 200)), New Rectangle(0, 3, Width, 4))
+        Using trackBrush As New SolidBrush(Color.FromArgb(200, 200, 200))
+            e.Graphics.FillRectangle(trackBrush, New Rectangle(0, 3, Width, 4))
+        End Using
         Dim tempTop As Int32 = moThumbTop
         tempTop += 0
-        e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(244, 125, 49)), New Rectangle(0, 3, tempTop + 7, 4))
-        e.Graphics.DrawImage(My.Resources.ReadNoteCreateSlipe, New Rectangle(tempTop, 0, 10, 10))
+        Using fillBrush As New SolidBrush(Color.FromArgb(244, 125, 49))
+            e.Graphics.FillRectangle(fillBrush, New Rectangle(0, 3, tempTop + 7, 4))
+        End Using
+        Using thumbImage As Image = My.Resources.ReadNoteCreateSlipe
+            e.Graphics.DrawImage(thumbImage, New Rectangle(tempTop, 0, 10, 10))
+        End Using
     End Sub
 
     ''' <summary>
@@ -225,7 +231,7 @@ Public Class NoteTrackBar
     End Sub
 
     ''' <summary>
-    ''' The inverse of the Value setter, but without Minimum: x 95 of maxWidth 190 with Maximum 100
+    ''' The inverse of the Value setter: x 95 of maxWidth 190 with Maximum 100 and Minimum 0
     ''' gives 50, truncated toward zero. Application.DoEvents runs queued messages, including
     ''' further mouse moves, before Invalidate.
     ''' </summary>
@@ -274,7 +280,7 @@ Public Class NoteTrackBar
             thumbPercent = moThumbTop / maxWidth
 
             Dim newValue As Single
-            newValue = thumbPercent * (Maximum - LargeChange)
+            newValue = Minimum + thumbPercent * (Maximum - Minimum - LargeChange)
 
             moValue = CInt(Math.Truncate(newValue))
             RaiseEvent TrackBarUpdateValue(Me, moValue)
