@@ -7,8 +7,8 @@ Namespace CustomControls
         Inherits UserControl
 
         ''' <summary>
-        ''' With LargeChange 0 the thumb is always the 30-pixel minimum, and dragging maps onto 0 to
-        ''' Maximum.
+        ''' With LargeChange 0 the thumb is always the 30-pixel minimum, and dragging maps onto Minimum
+        ''' to Maximum.
         ''' </summary>
         Protected moLargeChange As Integer = 0
         Protected moSmallChange As Integer = 1
@@ -63,7 +63,7 @@ Namespace CustomControls
             Me.MinimumSize = New Size(GetThumbHeight, 10)
         End Sub
 
-        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(False), Description("LargeChange")> _
+        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(0), Description("LargeChange")> _
         Public Property LargeChange() As Integer
             Get
                 Return moLargeChange
@@ -74,7 +74,7 @@ Namespace CustomControls
             End Set
         End Property
 
-        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(False), Description("SmallChange")> _
+        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(1), Description("SmallChange")> _
         Public Property SmallChange() As Integer
             Get
                 Return moSmallChange
@@ -85,7 +85,7 @@ Namespace CustomControls
             End Set
         End Property
 
-        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(False), Description("Minimum")> _
+        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(0), Description("Minimum")> _
         Public Property Minimum() As Integer
             Get
                 Return moMinimum
@@ -96,7 +96,7 @@ Namespace CustomControls
             End Set
         End Property
 
-        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(False), Description("Maximum")> _
+        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(100), Description("Maximum")> _
         Public Property Maximum() As Integer
             Get
                 Return moMaximum
@@ -107,7 +107,7 @@ Namespace CustomControls
             End Set
         End Property
 
-        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(False), Description("Value")> _
+        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always), Category("Behavior"), DefaultValue(0), Description("Value")> _
         Public Property Value() As Integer
             Get
                 Return moValue
@@ -139,7 +139,7 @@ Namespace CustomControls
                 t = 0 'calculated as a percentage so we can use scale it later
 
                 ' A zero range leaves the thumb at the left edge instead of dividing by zero.
-                If cRange <> 0 Then t = CSng(moValue) / cRange
+                If cRange <> 0 Then t = CSng(moValue - Me.Minimum) / cRange
                 track = t * pRange
                 moThumbTop = track
                 Me.Invalidate()
@@ -150,12 +150,18 @@ Namespace CustomControls
             ' moThumbTop holds the thumb's left edge; the filled part ends 7 pixels past it, under
             ' the 30x10 thumb image.
             e.Graphics.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(150, 150, 150)), New Rectangle(0, 0, Me.Width, 10))
+            Using backBrush As New SolidBrush(Color.FromArgb(150, 150, 150))
+                e.Graphics.FillRectangle(backBrush, New Rectangle(0, 0, Me.Width, 10))
+            End Using
             Dim s As Integer = 0
             s = moThumbTop
             s = s + 0
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(0, 120, 133)), New Rectangle(0, 0, s + 7, 10))
-            e.Graphics.DrawImage(My.Resources.ReadSlipe, New Rectangle(s, 0, 30, 10))
+            Using fillBrush As New SolidBrush(Color.FromArgb(0, 120, 133))
+                e.Graphics.FillRectangle(fillBrush, New Rectangle(0, 0, s + 7, 10))
+            End Using
+            Using thumbImage As Image = My.Resources.ReadSlipe
+                e.Graphics.DrawImage(thumbImage, New Rectangle(s, 0, 30, 10))
+            End Using
         End Sub
 
         Private Sub CustomScrollbar_MouseDown(sender As Object, e As MouseEventArgs)
@@ -194,9 +200,9 @@ Namespace CustomControls
         End Sub
 
         ''' <summary>
-        ''' The new left edge is x minus the grab offset, clamped to 0..pRange; the value is that
-        ''' fraction of Maximum minus LargeChange, truncated. Example: left 150 of pRange 300 with
-        ''' Maximum 100 gives 50.
+        ''' The new left edge is x minus the grab offset, clamped to 0..pRange; the value is Minimum
+        ''' plus that fraction of Maximum - Minimum - LargeChange, truncated. Example: left 150 of
+        ''' pRange 300 with Minimum 0 and Maximum 100 gives 50.
         ''' </summary>
         Private Sub MoveThumb(x As Integer)
             Dim cRange As Integer = Me.Maximum - Me.Minimum
@@ -232,7 +238,7 @@ Namespace CustomControls
                 t = CSng(moThumbTop) / pRange 'calculated as a percentage so we can use scale it later
 
                 Dim f As Single
-                f = t * ((Me.Maximum - Me.LargeChange))
+                f = Me.Minimum + t * ((Me.Maximum - Me.Minimum - Me.LargeChange))
                 moValue = Fix(f)
                 RaiseEvent TrackBarUpdateValue(Me, moValue)
                 ' Pending messages run here, so another mouse move can re-enter before the repaint
@@ -243,8 +249,8 @@ Namespace CustomControls
         End Sub
 
         ''' <summary>
-        ''' Same mapping as MoveThumb, but it needs no pressed thumb, raises no event and reuses the
-        ''' last grab offset.
+        ''' Like MoveThumb but without Minimum (a fraction of Maximum - LargeChange); it needs no
+        ''' pressed thumb, raises no event and reuses the last grab offset.
         ''' </summary>
         Public Sub ClickMoveThumb(x As Integer)
             Dim cRange As Integer = Me.Maximum - Me.Minimum
