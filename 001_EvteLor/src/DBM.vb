@@ -147,7 +147,7 @@ Module DBM
                             ElseIf "System.Int32".Equals(type.FullName) Then
                                 row(dr.GetName(i).ToUpper) = dr.GetInt32(i)
                             ElseIf "System.Decimal".Equals(type.FullName) Then
-                                row(dr.GetName(i).ToUpper) = dr.GetInt64(i)
+                                row(dr.GetName(i).ToUpper) = dr.GetDecimal(i)
                             ElseIf "System.Int64".Equals(type.FullName) Then
                                 row(dr.GetName(i).ToUpper) = dr.GetInt64(i)
                             End If
