@@ -121,18 +121,27 @@ Public Class DownloadCenter
             Next
         End SyncLock
 
+        ' The running tasks are copied under _tasks, the lock every change to the list takes.
+        Dim running As DownloadTaskInfo()
+        SyncLock _tasks
+            running = _downloadingTasks.ToArray()
+        End SyncLock
         SyncLock _downloadingTasks
-            For Each task In _downloadingTasks
+            For Each task In running
                 If task.TaskType = taskType Then
                     Select Case task.TaskType
                         Case DownloadTaskInfo.EnumTaskType.Chapter
                             If task.ChapterId = theId Then
-                                task.Status = DownloadTaskInfo.StatusCode.Cancelled
+                                SyncLock task
+                                    task.Status = DownloadTaskInfo.StatusCode.Cancelled
+                                End SyncLock
                                 RaiseEvent DownloadStatusChangeEvent(Me, task)
                             End If
                         Case DownloadTaskInfo.EnumTaskType.ClazzCourseFile
                             If task.ChapterId = theId Then
-                                task.Status = DownloadTaskInfo.StatusCode.Cancelled
+                                SyncLock task
+                                    task.Status = DownloadTaskInfo.StatusCode.Cancelled
+                                End SyncLock
                                 RaiseEvent DownloadStatusChangeEvent(Me, task)
                             End If
                     End Select
@@ -158,10 +167,10 @@ Public Class DownloadCenter
                 Exit Do
             End If
             SyncLock _tasks
-                If _tasks.Count = 0 Then
+                While _tasks.Count = 0 AndAlso _isRunning
                     ' Releases the lock until AddTask or StopAll pulses _tasks.
                     Monitor.Wait(_tasks)
-                End If
+                End While
                 ' After StopAll has pulsed, workers leave here instead of taking a task.
                 If _isRunning = False Then
                     Exit Do
@@ -183,7 +192,7 @@ Public Class DownloadCenter
             Dim currentLength As Long = 0
             Dim fileInf As IO.FileInfo
             Try
-                task.Status = DownloadTaskInfo.StatusCode.Init
+                SetStatusUnlessCancelled(task, DownloadTaskInfo.StatusCode.Init)
                 RaiseEvent DownloadStatusChangeEvent(Me, task)
 
                 currentLength = 0
@@ -219,14 +228,17 @@ Public Class DownloadCenter
                 End If
                 httpResp = httpReq.GetResponse()
                 If httpResp.StatusCode = Net.HttpStatusCode.OK Or httpResp.StatusCode = Net.HttpStatusCode.PartialContent Then
-                    task.Status = DownloadTaskInfo.StatusCode.TotalLengthDetected
+                    If httpResp.StatusCode = Net.HttpStatusCode.OK Then
+                        currentLength = 0
+                    End If
+                    SetStatusUnlessCancelled(task, DownloadTaskInfo.StatusCode.TotalLengthDetected)
                     ' For a range reply, ContentLength is the remaining length. For example, 300
                     ' bytes cached plus 700 sent gives a TotalLength of 1000.
                     task.TotalLength = httpResp.ContentLength + currentLength
                     task.DownloadedLength = currentLength
                     RaiseEvent DownloadStatusChangeEvent(Me, task)
                     fStream = httpResp.GetResponseStream()
-                    If IO.File.Exists(fullCacheZipFileName) = True Then
+                    If currentLength > 0 AndAlso IO.File.Exists(fullCacheZipFileName) = True Then
                         fileStream = IO.File.OpenWrite(fullCacheZipFileName)
                         fileStream.Seek(0, IO.SeekOrigin.End)
                     Else
@@ -240,7 +252,7 @@ Public Class DownloadCenter
                     Dim bytsRead As Integer = 0
                     Dim startTick As Long = My.Computer.Clock.TickCount
                     Dim endTick As Long = My.Computer.Clock.TickCount
-                    task.Status = DownloadTaskInfo.StatusCode.DownloadedLengthChanged
+                    SetStatusUnlessCancelled(task, DownloadTaskInfo.StatusCode.DownloadedLengthChanged)
                     Do
                         Application.DoEvents()
                         SyncLock task
@@ -285,6 +297,7 @@ Public Class DownloadCenter
                         task.Status = DownloadTaskInfo.StatusCode.OK
                     End If
                     '下载进程OK的时候，移动文件进原始的路径
+                    SyncLock _tasks
                     If (task.TaskType = DownloadTaskInfo.EnumTaskType.META_INF) Then
                         ' IndexOf uses DownloadTaskInfo.Equals. A listed task without a ChapterId
                         ' matches on BookId, and any other listed task matches on ChapterId.
@@ -298,6 +311,7 @@ Public Class DownloadCenter
                             _downloadingTasks.RemoveAt(index)
                         End If
                     End If
+                    End SyncLock
 
 
                     ' File.Move fails when the destination exists, so any old target is deleted
@@ -362,8 +376,9 @@ Public Class DownloadCenter
             httpReq.Method = "HEAD"
             httpResp = httpReq.GetResponse()
             If httpResp.StatusCode = Net.HttpStatusCode.OK Then
+                Dim length As Long = httpResp.ContentLength
                 httpResp.Close()
-                Return httpResp.ContentLength
+                Return length
             Else
                 httpResp.Close()
                 Return -1
@@ -373,4 +388,12 @@ Public Class DownloadCenter
         End Try
 
     End Function
+
+    Private Sub SetStatusUnlessCancelled(task As DownloadTaskInfo, status As DownloadTaskInfo.StatusCode)
+        SyncLock task
+            If task.Status <> DownloadTaskInfo.StatusCode.Cancelled Then
+                task.Status = status
+            End If
+        End SyncLock
+    End Sub
 End Class
