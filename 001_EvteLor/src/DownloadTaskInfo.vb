@@ -73,7 +73,7 @@ Public Class DownloadTaskInfo
         End If
         If TypeOf obj Is DownloadTaskInfo Then
             If String.IsNullOrEmpty(Me.ChapterId) Then
-                If Me.BookId.Equals(DirectCast(obj, DownloadTaskInfo).BookId) Then
+                If String.IsNullOrEmpty(DirectCast(obj, DownloadTaskInfo).ChapterId) AndAlso Me.BookId.Equals(DirectCast(obj, DownloadTaskInfo).BookId) Then
                     Return True
                 Else
                     Return False
