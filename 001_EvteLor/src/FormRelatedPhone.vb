@@ -191,6 +191,11 @@ Public Class FormRelatedPhone
     End Sub
 
     Private Sub Lab_Close_Click(sender As Object, e As EventArgs) Handles Panel_Close.Click, Lab_Close.Click
+        mh.UnHook()
         Me.Close()
+    End Sub
+
+    Private Sub FormRelatedPhone_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        mh.UnHook()
     End Sub
 End Class
