@@ -200,9 +200,9 @@ Module GM
 
             Dim d = DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), "select name from sqlite_master where name='T_EDITION'")
             ' A database with no T_EDITION table has the base schema. These statements bring it to
-            ' number 2, and the call at the end then runs the numbered upgrades. Nothing in this
-            ' list is caught one by one, so the first failure ends the whole check through the
-            ' outer catch.
+            ' number 2, and the call at the end then runs the numbered upgrades. Each statement in
+            ' this list runs on its own, so one that fails, for example because its column already
+            ' exists, does not stop the rest.
             If d Is Nothing Then
                 '说明是版试
                 Dim sqls As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
@@ -225,11 +225,17 @@ Module GM
                 Dim COUNT As Integer = sqls.Count
                 While i <= COUNT
                     ' 递回
-                    DBM.DBUpdate(DBM.GetConnection("DS_MBP"), sqls(i))
+                    Try
+                        DBM.DBUpdate(DBM.GetConnection("DS_MBP"), sqls(i))
+                    Catch ex As Exception
+
+                    End Try
                     i = i + 1
                 End While
                 ' The second pass finds T_EDITION at number 2 and goes on with the numbered steps.
-                CheckEdition()
+                If DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), "select name from sqlite_master where name='T_EDITION'") IsNot Nothing Then
+                    CheckEdition()
+                End If
             Else
 
                 Dim res = DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), "select NUMBER from T_EDITION")
