@@ -73,7 +73,7 @@ Public Class GalleryForm
                 gallery.Items.Add(img)
             Next
 
-            ShowGallery(gallery, s)
+            ShowGallery(gallery, gallery.DefaultIndex)
         End If
     End Sub
 
@@ -82,7 +82,7 @@ Public Class GalleryForm
         Me.Top = 30
         galleryCount = gallery
         ' While a load is running this only requests cancellation and returns. The new gallery is
-        ' stored but not laid out or shown.
+        ' stored and laid out once the running load completes.
         If GalleryImageLoaderWorker.IsBusy Then
             GalleryImageLoaderWorker.CancelAsync()
             Exit Sub
@@ -93,7 +93,7 @@ Public Class GalleryForm
             Me.GalleryTitle.Text = gallery.Title
             Me.RichTitle.SelectionAlignment = HorizontalAlignment.Center
             Chapter.AddRbText(RichTitle, gallery.Title)
-            Chapter.AddRbText(GalleryImageDescription, gallery.Items(gallery.DefaultIndex).Description)
+            If gallery.Items.Count > 0 Then Chapter.AddRbText(GalleryImageDescription, gallery.Items(gallery.DefaultIndex).Description)
 
             '先清空底下图片列表
             Dim idx As Integer = 0
@@ -101,7 +101,12 @@ Public Class GalleryForm
                 Dim pic As PictureBox = GalleryThumbnailContainer.Controls.Item(idx)
                 RemoveHandler pic.Click, AddressOf GalleryThumbnailOnClick
             Next
+            Dim oldThumbnails(GalleryThumbnailContainer.Controls.Count - 1) As Control
+            GalleryThumbnailContainer.Controls.CopyTo(oldThumbnails, 0)
             GalleryThumbnailContainer.Controls.Clear()
+            For Each oldThumbnail As Control In oldThumbnails
+                oldThumbnail.Dispose()
+            Next
 
             '等图片的底下动态生成当前小说画廊图片，包括底下的图片列表
             Dim startLeft As Integer = 0
@@ -168,7 +173,7 @@ Public Class GalleryForm
         ' grows. Example: 200 chars gives 200 / 49 = 4.08, converted to 4, plus 1 for the
         ' remainder 4, so 5 lines = 130 px.
         If Me.GalleryImageDescription.Text.Length > 49 * 3 Then
-            Dim len As Integer = Me.GalleryImageDescription.Text.Length / 49
+            Dim len As Integer = Me.GalleryImageDescription.Text.Length \ 49
             If Me.GalleryImageDescription.Text.Length Mod 49 <> 0 Then
                 len += 1
             End If
@@ -191,7 +196,9 @@ Public Class GalleryForm
         Dim g As Graphics = e.Graphics
         If current.IsClear = False Then
             ' Alpha 102 of 255 darkens thumbnails that are not current by about 40%.
-            g.FillRectangle(New SolidBrush(Color.FromArgb(102, Color.Black)), New Rectangle(0, 0, 50, 50))
+            Using shade As New SolidBrush(Color.FromArgb(102, Color.Black))
+                g.FillRectangle(shade, New Rectangle(0, 0, 50, 50))
+            End Using
         End If
     End Sub
 
@@ -211,6 +218,7 @@ Public Class GalleryForm
             isGalleryThumbnailOnClicked = True
         Else
             GalleryTitle.Tag = imgInfo.CurrentIndex
+            isGalleryThumbnailOnClicked = False
         End If
         Chapter.AddRbText(GalleryImageDescription, imgInfo.Description)
         AutoDescription()
@@ -226,6 +234,10 @@ Public Class GalleryForm
     Private Sub GalleryImageLoaderWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles GalleryImageLoaderWorker.DoWork
         Try
             Dim gallery As GalleryInfo = e.Argument
+            If GalleryImageLoaderWorker.CancellationPending Then
+                e.Cancel = True
+                Return
+            End If
             Dim idx As Integer = 0
             For idx = 0 To gallery.Items.Count - 1
                 Dim img = gallery.Items(idx)
@@ -255,7 +267,9 @@ Public Class GalleryForm
     End Sub
 
     Private Sub GalleryImageLoaderWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles GalleryImageLoaderWorker.RunWorkerCompleted
-        If e.Cancelled Then
+        If e.Cancelled OrElse (e.Result IsNot Nothing AndAlso e.Result IsNot galleryCount) Then
+            ' A newer gallery was stored while this load ran, so lay it out now.
+            ShowGallery(galleryCount, galleryCount.DefaultIndex)
             Return
         End If
 
@@ -289,8 +303,8 @@ Public Class GalleryForm
                 End If
             Next
             If allimagesLoaded = False Then
-                ' Starts the next one-image pass. A cancelled run returns above and does not
-                ' restart.
+                ' Starts the next one-image pass. A cancelled or superseded run lays out the newer
+                ' gallery above instead.
                 GalleryImageLoaderWorker.RunWorkerAsync(gallery)
             End If
         End If
@@ -327,7 +341,9 @@ Public Class GalleryForm
             g.Dispose()
 
             'Show the picture on the picturebox.
+            Dim oldImage As Image = GalleryPicture.Image
             GalleryPicture.Image = bmp
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -443,6 +459,8 @@ Public Class GalleryForm
                 End If
                 If Not String.IsNullOrEmpty(imgInfo.Title) Then
                     Me.GalleryTitle.Text = imgInfo.Title
+                    Me.RichTitle.SelectionAlignment = HorizontalAlignment.Center
+                    Chapter.AddRbText(Me.RichTitle, imgInfo.Title)
                 End If
                 ChangeShadow(imgInfo)
                 If isGalleryThumbnailOnClicked = True Then
@@ -461,7 +479,8 @@ Public Class GalleryForm
     End Sub
 
     ''' <summary>
-    ''' Unshades the thumbnail for imgInfo and reshades the one at GalleryTitle.Tag, so
+    ''' Unshades the thumbnail for imgInfo and reshades the current one (GalleryTitle.Tag, or Tag + 1
+    ''' while isGalleryThumbnailOnClicked is set), so
     ''' GalleryTitle.Tag must still hold the old index here. Both click handlers call this before
     ''' updating Tag. An item that is already unshaded exits before anything changes.
     ''' </summary>
@@ -475,7 +494,7 @@ Public Class GalleryForm
 
         Dim prev As ImageInfo
         Dim prevPicBox As PictureBox
-        prevPicBox = GalleryThumbnailContainer.Controls.Item(GalleryTitle.Tag)
+        prevPicBox = GalleryThumbnailContainer.Controls.Item(If(CBool(isGalleryThumbnailOnClicked), GalleryTitle.Tag + 1, GalleryTitle.Tag))
         prev = prevPicBox.Tag
         prev.IsClear = False
         prevPicBox.Invalidate()
@@ -483,7 +502,9 @@ Public Class GalleryForm
 
     Private Sub GalleryThumbnailContainer_Paint(sender As Object, e As PaintEventArgs) Handles GalleryThumbnailContainer.Paint
         Dim g As Graphics = e.Graphics
-        g.DrawLine(New Pen(Color.FromArgb(100, 100, 100)), 5, 0, 713, 0)
+        Using linePen As New Pen(Color.FromArgb(100, 100, 100))
+            g.DrawLine(linePen, 5, 0, 713, 0)
+        End Using
     End Sub
 
     Private Sub GalleryForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
