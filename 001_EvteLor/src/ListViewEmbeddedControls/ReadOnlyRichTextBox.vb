@@ -13,8 +13,8 @@ Namespace ListViewEmbeddedControls
         Private Const WM_SETFOCUS As Integer = &H7
 
         Public Sub New()
-            [ReadOnly] = True
-            TabStop = False
+            MyBase.ReadOnly = True
+            MyBase.TabStop = False
             SetStyle(ControlStyles.Selectable, False)
         End Sub
 
