@@ -171,7 +171,7 @@ Public Class LoginDialog
 
         If String.IsNullOrEmpty(txtphoneNumber.Text) Or txtphoneNumber.Text = " 请输入手机号" Then
             Error_Info("5")
-            accountNameText.Focus()
+            txtphoneNumber.Focus()
             Exit Sub
         ElseIf txtphoneNumber.Text.Length <> 11 Then
             Error_Info("6")
