@@ -58,10 +58,14 @@ Public Class MIFileModule
                 ''网络获取
                 Dim attachmentUrl As String = MssvcClient.GetAttachmentInfo(segments(segments.Length - 1).Replace(".jpg", ""))
                 DownloadImage(attachmentUrl, imageFilePath)
+                If IO.File.Exists(imageFilePath) = False Then
+                    response.StatusCode = 404
+                    Return Griffin.WebServer.Modules.ModuleResult.Stop
+                End If
             End If
 
             Dim body As Byte() = IO.File.ReadAllBytes(imageFilePath)
-            response.ContentType = "text/html"
+            response.ContentType = "image/jpeg"
             response.ContentLength = body.Length
             response.StatusCode = 200
             response.Body = New MemoryStream(body)
@@ -72,21 +76,22 @@ Public Class MIFileModule
             ''生成音频文件的图标
             Dim queryString As System.Collections.Specialized.NameValueCollection = System.Web.HttpUtility.ParseQueryString(New Uri(requestUri.ToString()).Query)
             Using bp As Bitmap = New Bitmap(240, 50)
-                Dim g As Graphics = Graphics.FromImage(bp)
-                g.FillRectangle(Brushes.White, New Rectangle(0, 0, 240, 50))
-                g.DrawRectangle(New Pen(New SolidBrush(Color.FromArgb(178, 178, 178))), New Rectangle(0, 0, 239, 49))
-                g.DrawImage(My.Resources.ReadNoteCreatePlay, New Rectangle(15, 9, 30, 30))
-                g.DrawString(queryString("title"), New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(60, 9, 170, 20))
-                If queryString("duration") Mod 60 < 10 Then
-                    g.DrawString("0" + CStr(queryString("duration") \ 60) + ":0" + CStr(queryString("duration") Mod 60), New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(60, 25, 170, 20))
-                Else
-                    g.DrawString("0" + CStr(queryString("duration") \ 60) + ":" + CStr(queryString("duration") Mod 60), New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(60, 25, 170, 20))
-                End If
+                Using g As Graphics = Graphics.FromImage(bp), borderPen As New Pen(Color.FromArgb(178, 178, 178)), textFont As New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), titleBrush As New SolidBrush(Color.FromArgb(51, 51, 51)), durationBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+                    g.FillRectangle(Brushes.White, New Rectangle(0, 0, 240, 50))
+                    g.DrawRectangle(borderPen, New Rectangle(0, 0, 239, 49))
+                    g.DrawImage(My.Resources.ReadNoteCreatePlay, New Rectangle(15, 9, 30, 30))
+                    g.DrawString(queryString("title"), textFont, titleBrush, New Rectangle(60, 9, 170, 20))
+                    If queryString("duration") Mod 60 < 10 Then
+                        g.DrawString((queryString("duration") \ 60).ToString("00") + ":0" + CStr(queryString("duration") Mod 60), textFont, durationBrush, New Rectangle(60, 25, 170, 20))
+                    Else
+                        g.DrawString((queryString("duration") \ 60).ToString("00") + ":" + CStr(queryString("duration") Mod 60), textFont, durationBrush, New Rectangle(60, 25, 170, 20))
+                    End If
+                End Using
 
                 Using ms As New IO.MemoryStream
                     bp.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
                     Dim body As Byte() = ms.ToArray()
-                    response.ContentType = "text/html"
+                    response.ContentType = "image/jpeg"
                     response.ContentLength = body.Length
                     response.StatusCode = 200
                     response.Body = New MemoryStream(body)
@@ -136,10 +141,10 @@ Public Class MIFileModule
         SyncLock books
             If Not books.ContainsKey(bookId) Then
                 Dim theBook As Book = Book.GetById(bookId)
-                books.Add(bookId, theBook)
+                If theBook IsNot Nothing Then books.Add(bookId, theBook)
             End If
 
-            foundBook = books(bookId)
+            books.TryGetValue(bookId, foundBook)
         End SyncLock
 
         If foundBook Is Nothing Then
@@ -260,11 +265,13 @@ Public Class MIFileModule
     Private Sub DownloadImage(surl As String, path As String)
         Try
             Dim request As System.Net.HttpWebRequest = System.Net.WebRequest.CreateHttp(surl)
-            Dim response As System.Net.HttpWebResponse = request.GetResponse()
-            If response.StatusCode = Net.HttpStatusCode.OK Then
-                Dim imageFile As System.Drawing.Image = System.Drawing.Image.FromStream(response.GetResponseStream())
-                imageFile.Save(path)
-            End If
+            Using response As System.Net.HttpWebResponse = request.GetResponse()
+                If response.StatusCode = Net.HttpStatusCode.OK Then
+                    Using imageFile As System.Drawing.Image = System.Drawing.Image.FromStream(response.GetResponseStream())
+                        imageFile.Save(path)
+                    End Using
+                End If
+            End Using
         Catch ex As Exception
 
         End Try
