@@ -142,7 +142,7 @@ Partial Public Class MainFormBeautiful
         LocalBookListPanel.BackColor = Color.FromArgb(250, 250, 250)
         LocalBookListPanel.Location = New Point(0, MainToolStrip.Height + 50)
         LocalBookListPanel.Width = Me.ClientSize.Width
-        LocalBookListPanel.Height = Me.ClientSize.Height - MainToolStrip.Height
+        LocalBookListPanel.Height = Me.ClientSize.Height - MainToolStrip.Height - 50
         LocalBookListPanel.Show()
         LocalBookListPanel.Select()
         Controls.Add(LocalBookListPanel)
@@ -254,7 +254,7 @@ Partial Public Class MainFormBeautiful
     Private Sub MainFormBeautiful_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged
 
         LocalBookListPanel.Width = Me.ClientSize.Width
-        LocalBookListPanel.Height = Me.ClientSize.Height - MainToolStrip.Height
+        LocalBookListPanel.Height = Me.ClientSize.Height - MainToolStrip.Height - 50
 
         CloudBookListPanel.Width = Me.ClientSize.Width
         CloudBookListPanel.Height = Me.ClientSize.Height - MainToolStrip.Height
