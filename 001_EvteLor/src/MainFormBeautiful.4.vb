@@ -264,9 +264,11 @@ Partial Public Class MainFormBeautiful
         'meta解析之后入库，update到t_file
         '章节和section在入库meta中已经处理过
         '这里再处理一遍只是为了更新和新增重复处理，零时处理方法不管
+        Dim transactionOpen As Boolean = False
         Try
             ' The chapter, section and file writes are grouped between the True and False calls.
             DBM.OpenOneTransaction(True)
+            transactionOpen = True
 
             For Each chapterItem In chapterList
                 chapterItem.Save()
@@ -294,15 +296,18 @@ Partial Public Class MainFormBeautiful
             Next
 
             DBM.OpenOneTransaction(False)
+            transactionOpen = False
 
 
             ' The reload touches the form, so it is marshalled to the UI thread with Invoke.
             Invoke(Sub() ReadLocal())
         Catch ex As Exception
+            If transactionOpen Then DBM.OpenOneTransaction(False)
             OnBookDownloadFail(targetBook)
+            Return
         End Try
 
-        ' Queued even when the import above failed, because the catch does not return.
+        ' Queued only when the import above succeeded, because the catch returns.
         ThreadPool.QueueUserWorkItem(Sub() BookStoreClient.OnBookDownloadComplete(targetBook), targetBook)
 
     End Sub
