@@ -364,11 +364,11 @@ Partial Public Class MainFormBeautiful
     Public Sub AddRePostDate() Handles MyDiscussLists.NeedGetMoreDate
         If isMineOrAll = True Then
             If DISCUSSMARK <> "0" Then
-                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, "", "", DISCUSSMARK, "", "MINE"), 2, MyForumButton.Tag)
+                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, chapterId, sectionId, DISCUSSMARK, "", "MINE"), 2, MyForumButton.Tag)
             End If
         Else
             If DISCUSSMARK <> "0" Then
-                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, "", "", DISCUSSMARK, "", ""), 2, MyForumButton.Tag)
+                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, chapterId, sectionId, DISCUSSMARK, "", ""), 2, MyForumButton.Tag)
             End If
         End If
     End Sub

@@ -72,7 +72,7 @@ Partial Public Class MainFormBeautiful
             ' With no value in MyForumButton.Tag, nothing is reloaded and the list keeps its
             ' earlier contents.
             If MyForumButton.Tag IsNot Nothing AndAlso MyForumButton.Tag <> "" Then
-                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, "", "", "", "", "MINE"), 1, MyForumButton.Tag)
+                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, chapterId, sectionId, "", "", "MINE"), 1, MyForumButton.Tag)
             End If
         Else
             _discussBookCatalog.Visible = False
@@ -83,7 +83,7 @@ Partial Public Class MainFormBeautiful
             Lab_MyDiscussLine.Visible = False
 
             If MyForumButton.Tag IsNot Nothing AndAlso MyForumButton.Tag <> "" Then
-                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, "", "", "", "", ""), 1, MyForumButton.Tag)
+                MyDiscussLists.AddRange(MssvcClient.GetPostList(False, MyForumButton.Tag, chapterId, sectionId, "", "", ""), 1, MyForumButton.Tag)
             End If
         End If
         LabelLoad()
