@@ -15,6 +15,7 @@ Partial Public Class MainFormBeautiful
         If GM.currentUser.PhoneFlag = "N" Then
             Dim f As New FormRelatedPhone()
             f.ShowDialog()
+            f.Dispose()
             Exit Sub
         End If
         ' Every breadcrumb state starts from LabelLoad and then sets all five pieces. The last
@@ -252,6 +253,7 @@ Partial Public Class MainFormBeautiful
         If GM.currentUser.PhoneFlag = "N" Then
             Dim f As New FormRelatedPhone()
             f.ShowDialog()
+            f.Dispose()
             Exit Sub
         End If
         LabelLoad()
@@ -413,8 +415,8 @@ Partial Public Class MainFormBeautiful
 #End Region
     ''窗体大小发生改变的时候
     Private Sub MainFormBeautiful_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
-        ' Layout is redone only in the Normal state; minimized and maximized resizes skip it.
-        If WindowState = FormWindowState.Normal Then
+        ' Layout is redone in the Normal and Maximized states; minimized resizes skip it.
+        If WindowState <> FormWindowState.Minimized Then
             ''发帖面板重新赋值宽度
             MyDiscussLists.RePaint()
             _discussNewMsg.ReNewMsgList()
