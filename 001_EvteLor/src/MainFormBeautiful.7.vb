@@ -72,6 +72,7 @@ Partial Public Class MainFormBeautiful
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show("请求服务器失败，请稍后再试", "网络异常", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End Try
     End Sub
 
@@ -220,7 +221,7 @@ Partial Public Class MainFormBeautiful
             Next
             Dim loggedOut As Boolean = Await MssvcClient.logout()
             If Not loggedOut Then
-                MessageBox.Show(String.Format("移除书籍 {0} 失败，请稍后再试", books(i)("TITLE")), "网络异常", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                MessageBox.Show("注销失败，请稍后再试", "网络异常", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Return
             End If
         Catch ex As Exception
