@@ -89,11 +89,13 @@ Public Class MyChapterHeadPanel
                 End If
 
                 ' A 12 character title shows its first 9 characters followed by "...".
-                If theBook.Title.Length > 9 Then
-                    g.DrawString(theBook.Title.Substring(0, 9) & "...", New Font("微软雅黑", 15, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(138, 18, 178, 20))
-                Else
-                    g.DrawString(theBook.Title, New Font("微软雅黑", 15, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(138, 18, 178, 20))
-                End If
+                Using titleFont As New Font("微软雅黑", 15, FontStyle.Regular, GraphicsUnit.Pixel), titleBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+                    If theBook.Title.Length > 9 Then
+                        g.DrawString(theBook.Title.Substring(0, 9) & "...", titleFont, titleBrush, New Rectangle(138, 18, 178, 20))
+                    Else
+                        g.DrawString(theBook.Title, titleFont, titleBrush, New Rectangle(138, 18, 178, 20))
+                    End If
+                End Using
             End If
         End If
         '判断是否免费用户就显示“获取完整版”
@@ -102,14 +104,20 @@ Public Class MyChapterHeadPanel
             ' repaint.
             Pic_GetBook.Visible = True
             Pic_GetBook.Location = New Point(138, 52)
-            g.DrawLine(New Pen(Color.FromArgb(209, 192, 165)), 20, 95, Me.Width - 20, 95)
+            Using linePen As New Pen(Color.FromArgb(209, 192, 165))
+                g.DrawLine(linePen, 20, 95, Me.Width - 20, 95)
+            End Using
         Else
             Pic_GetBook.Visible = False
         End If
 
-        g.DrawString("本书目录", New Font("微软雅黑", 18, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(140, 115, 150, 100))
+        Using headFont As New Font("微软雅黑", 18, FontStyle.Regular, GraphicsUnit.Pixel), headBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+            g.DrawString("本书目录", headFont, headBrush, New Rectangle(140, 115, 150, 100))
+        End Using
 
-        g.DrawLine(New Pen(Color.FromArgb(209, 192, 165)), Me.Width - 1, 0, Me.Width - 1, Me.Height)
+        Using edgePen As New Pen(Color.FromArgb(209, 192, 165))
+            g.DrawLine(edgePen, Me.Width - 1, 0, Me.Width - 1, Me.Height)
+        End Using
     End Sub
 
     ''' <summary>
