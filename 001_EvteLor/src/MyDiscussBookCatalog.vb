@@ -22,7 +22,7 @@ Public Class MyDiscussBookCatalog
     Public Sub AddRange(ByRef list As List(Of BookCatalog))
 
 
-        booklist.Clear()
+        If booklist IsNot list Then booklist.Clear()
         If list Is Nothing Then
             Exit Sub
         End If
@@ -53,6 +53,8 @@ Public Class MyDiscussBookCatalog
         MyBase.OnPaint(e)
 
         If booklist.Count <= 0 Then
+            postionChapter.Clear()
+            postionSecion.Clear()
             Exit Sub
         End If
         Dim postionY As Integer = 0
@@ -130,6 +132,9 @@ Public Class MyDiscussBookCatalog
             End If
 
         Next
+
+        font.Dispose()
+        sf.Dispose()
 
     End Sub
     Dim tempRe As Rectangle
@@ -228,23 +233,23 @@ Public Class MyDiscussBookCatalog
 
             Try
                 '如果是标记
-                If s = "<" AndAlso content.Substring(i, 5) = "<sub>" Then
-                    If content.Split("<").Count = content.Split("<").Count Then
+                If s = "<" AndAlso content.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
+                    If content.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = content.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
                         isSub = True
                         i = i + 4
                         Continue For
                     End If
-                ElseIf s = "<" AndAlso content.Substring(i, 6) = "</sub>" Then
+                ElseIf s = "<" AndAlso content.Substring(i).StartsWith("</sub>", StringComparison.Ordinal) Then
                     isSub = False
                     i = i + 5
                     Continue For
-                ElseIf s = "<" AndAlso content.Substring(i, 5) = "<sup>" Then
-                    If content.Split("<").Count = content.Split("<").Count Then
+                ElseIf s = "<" AndAlso content.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
+                    If content.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = content.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
                         isSup = True
                         i = i + 4
                         Continue For
                     End If
-                ElseIf s = "<" AndAlso content.Substring(i, 6) = "</sup>" Then
+                ElseIf s = "<" AndAlso content.Substring(i).StartsWith("</sup>", StringComparison.Ordinal) Then
                     isSup = False
                     i = i + 5
                     Continue For
@@ -288,8 +293,11 @@ Public Class MyDiscussBookCatalog
 
                                             Select Case name
                                                 Case "font-size"
-                                                    oldfontsize = value.Replace("px", "")
-                                                    showspanstyle = True
+                                                    Dim sizevalue As Single
+                                                    If Single.TryParse(value.Replace("px", ""), sizevalue) Then
+                                                        oldfontsize = value.Replace("px", "")
+                                                        showspanstyle = True
+                                                    End If
                                                 Case "color"
                                                     oldcolor = ColorTranslator.FromHtml(value)
                                                     showspanstyle = True
@@ -369,6 +377,7 @@ Public Class MyDiscussBookCatalog
             If left - nextline < Me.Width - linew Then
 
                 Dim currentsize As SizeF
+                Using br As New SolidBrush(oldcolor)
 
 
                 '下标
@@ -377,16 +386,17 @@ Public Class MyDiscussBookCatalog
 
                     ' Sub and superscript keep the 14 px base font and only shift the glyph 4 px
                     ' down or up. They take priority over font and span styling.
-                    g.DrawString(s, f14, New SolidBrush(oldcolor), New Rectangle(left, top + 4, 30, 30), sf)
+                    g.DrawString(s, f14, br, New Rectangle(left, top + 4, 30, 30), sf)
 
                     currentsize = g.MeasureString(s, f14, 50, sf)
 
                 ElseIf isSup Then
-                    g.DrawString(s, f14, New SolidBrush(oldcolor), New Rectangle(left, top - 4, 30, 30), sf)
+                    g.DrawString(s, f14, br, New Rectangle(left, top - 4, 30, 30), sf)
 
                     currentsize = g.MeasureString(s, f14, 50, sf)
                 ElseIf isfont Then
                     Dim nf As Font = New Font("微软雅黑", CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel)
+                    Dim pfc As System.Drawing.Text.PrivateFontCollection = Nothing
 
                     ' Fonts from a PrivateFontCollection are built without GraphicsUnit.Pixel, so
                     ' their size is in points, unlike the pixel-sized fonts elsewhere here. The
@@ -396,9 +406,11 @@ Public Class MyDiscussBookCatalog
                         Dim sjqy As String
                         sjqy = Application.StartupPath & "\sjqy.ttf"
                         Try
-                            Dim pfc As New System.Drawing.Text.PrivateFontCollection()
+                            pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(sjqy)
-                            nf = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            nf.Dispose()
+                            nf = pf
                         Catch ex As Exception
 
                         End Try
@@ -406,32 +418,40 @@ Public Class MyDiscussBookCatalog
                         Dim pinyin As String
                         pinyin = Application.StartupPath & "\pinyin.ttf"
                         Try
-                            Dim pfc As New System.Drawing.Text.PrivateFontCollection()
+                            pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(pinyin)
-                            nf = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            nf.Dispose()
+                            nf = pf
                         Catch ex As Exception
 
                         End Try
                     Else
+                        nf.Dispose()
                         nf = New Font(fontname, CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel)
                     End If
 
-                    g.DrawString(s, nf, New SolidBrush(oldcolor), New Rectangle(left, top, 30, 30), sf)
+                    g.DrawString(s, nf, br, New Rectangle(left, top, 30, 30), sf)
 
                     currentsize = g.MeasureString(s, nf, 50, sf)
+                    nf.Dispose()
+                    If pfc IsNot Nothing Then pfc.Dispose()
 
                 ElseIf showspanstyle Then
 
                     '先合并
                     Dim nf As Font = New Font(fontname, CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel)
+                    Dim pfc As System.Drawing.Text.PrivateFontCollection = Nothing
 
                     If fontname = "sjqy" Then
                         Dim sjqy As String
                         sjqy = Application.StartupPath & "\sjqy.ttf"
                         Try
-                            Dim pfc As New System.Drawing.Text.PrivateFontCollection()
+                            pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(sjqy)
-                            nf = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            nf.Dispose()
+                            nf = pf
                         Catch ex As Exception
 
                         End Try
@@ -439,27 +459,33 @@ Public Class MyDiscussBookCatalog
                         Dim pinyin As String
                         pinyin = Application.StartupPath & "\pinyin.ttf"
                         Try
-                            Dim pfc As New System.Drawing.Text.PrivateFontCollection()
+                            pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(pinyin)
-                            nf = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
+                            nf.Dispose()
+                            nf = pf
                         Catch ex As Exception
 
                         End Try
                     Else
+                        nf.Dispose()
                         nf = New Font(fontname, CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel)
                     End If
 
-                    g.DrawString(s, nf, New SolidBrush(oldcolor), New Rectangle(left, top, 30, 30), sf)
+                    g.DrawString(s, nf, br, New Rectangle(left, top, 30, 30), sf)
 
                     currentsize = g.MeasureString(s, nf, 50, sf)
+                    nf.Dispose()
+                    If pfc IsNot Nothing Then pfc.Dispose()
 
                 Else
                     '普通字符
 
-                    g.DrawString(s, f14, New SolidBrush(oldcolor), New Rectangle(left, top, 30, 30), sf)
+                    g.DrawString(s, f14, br, New Rectangle(left, top, 30, 30), sf)
 
                     currentsize = g.MeasureString(s, f14, 50, sf)
                 End If
+                End Using
 
 
                 If s = "　" Then
@@ -479,7 +505,9 @@ Public Class MyDiscussBookCatalog
                     '如果还不显示那就显示
                     doshow = True
 
-                    g.DrawString("...", f14, New SolidBrush(strColor), New Rectangle(left, top, 30, 30), sf)
+                    Using br As New SolidBrush(strColor)
+                        g.DrawString("...", f14, br, New Rectangle(left, top, 30, 30), sf)
+                    End Using
                 End If
 
 
