@@ -35,6 +35,7 @@ Public Class MyDiscussBookList
 
     Private indexNew As Integer = -1
     Private indexOld As Integer = -1
+    Private Shared ReadOnly coverLoadingImage As Image = My.Resources.coverLoading
     Protected Overrides Sub OnPaint(e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(e)
         Dim g As Graphics = e.Graphics
@@ -42,33 +43,43 @@ Public Class MyDiscussBookList
         Dim textFomat As StringFormat = New StringFormat()
         textFomat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
         textFomat.Trimming = StringTrimming.EllipsisCharacter
+        Dim rowPen As Pen = New Pen(Color.FromArgb(202, 205, 211))
+        Dim rowBrush As SolidBrush = New SolidBrush(Color.FromArgb(202, 205, 211))
+        Dim linePen As Pen = New Pen(Color.FromArgb(204, 204, 204))
+        Dim textBrush As SolidBrush = New SolidBrush(Color.FromArgb(51, 51, 51))
         g.Clear(Color.FromArgb(234, 234, 234))
         If bookList.Count > 0 Then
             Dim mh = 134
             For ii = 0 To bookList.Count - 1
                 If ii = indexNew Then
-                    g.DrawRectangle(New Pen(Color.FromArgb(202, 205, 211)), New Rectangle(0, mh * ii, 120, 134))
-                    g.FillRectangle(New SolidBrush(Color.FromArgb(202, 205, 211)), 0, mh * ii, 120, 134)
+                    g.DrawRectangle(rowPen, New Rectangle(0, mh * ii, 120, 134))
+                    g.FillRectangle(rowBrush, 0, mh * ii, 120, 134)
                 End If
                 ' The selected row uses the same fill as the hovered row, so the two look the
                 ' same.
                 If selectedBookId = bookList(ii).BookId Then
-                    g.DrawRectangle(New Pen(Color.FromArgb(202, 205, 211)), New Rectangle(0, mh * ii, 120, 134))
-                    g.FillRectangle(New SolidBrush(Color.FromArgb(202, 205, 211)), 0, mh * ii, 120, 134)
+                    g.DrawRectangle(rowPen, New Rectangle(0, mh * ii, 120, 134))
+                    g.FillRectangle(rowBrush, 0, mh * ii, 120, 134)
                 End If
-                g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 0, mh * ii, 120, mh * ii)
+                g.DrawLine(linePen, 0, mh * ii, 120, mh * ii)
 
                 Dim book As BookListForum
                 book = bookList(ii)
                 Dim image = _imageCacheCenter.GetImage(book.BookSmallImageUrl)
                 ' Covers not yet in the image cache are drawn with the loading placeholder.
-                If image Is Nothing Then image = My.Resources.coverLoading
+                If image Is Nothing Then image = coverLoadingImage
                 Dim rect As Rectangle = New Rectangle(16, mh * ii + 12, 88, 88)
                 g.DrawImage(image, rect)
 
-                g.DrawString(bookList(ii).BookName, font, New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(16, mh * ii + 12 + 88 + 7, 100, 20), textFomat)
+                g.DrawString(bookList(ii).BookName, font, textBrush, New Rectangle(16, mh * ii + 12 + 88 + 7, 100, 20), textFomat)
             Next
         End If
+        rowPen.Dispose()
+        rowBrush.Dispose()
+        linePen.Dispose()
+        textBrush.Dispose()
+        textFomat.Dispose()
+        font.Dispose()
     End Sub
 
     Private Sub MyDiscussBookList_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
@@ -96,6 +107,7 @@ Public Class MyDiscussBookList
     ''' </summary>
     Public Sub ReInvalidate()
         indexNew = -1
+        indexOld = -1
         Invalidate()
     End Sub
 End Class
