@@ -23,14 +23,18 @@ Public Class MyDiscussInvitees
 
     Dim selectedView As Boolean = False
     Public Sub ClearDate()
+        For Each item In lists
+            item.Changed = False
+        Next
         selectedList.Clear()
+        Invalidate()
     End Sub
     ''' <summary>
     ''' Switches to the selected view and drops the candidates. The height is 74 per selected
     ''' invitee, or 416 when none are selected.
     ''' </summary>
     Public Sub LookSelectInvitees()
-        lists.Clear()
+        lists = New List(Of Invitees)
         Dim ww As Integer = 416
         If selectedList.Count <> 0 Then
             ww = 74 * selectedList.Count
@@ -59,7 +63,7 @@ Public Class MyDiscussInvitees
     Public Sub AddRange(ByRef list As List(Of Invitees), ByVal teacherOrNot As Boolean)
         isTeacherOrStudent = teacherOrNot
         isClassmateType = True
-        lists.Clear()
+        lists = New List(Of Invitees)
         If list Is Nothing Then
             Me.Invalidate()
             Return
@@ -82,6 +86,9 @@ Public Class MyDiscussInvitees
     End Sub
 
     Public Event ChangSelectCount(ByVal count As String)
+    Private Shared ReadOnly checkboxYImage As Image = My.Resources.CheckboxY
+    Private Shared ReadOnly checkboxNImage As Image = My.Resources.CheckboxN
+    Private Shared ReadOnly mainQrcodeImage As Image = My.Resources.MainQrcode
     Protected Overrides Sub OnPaint(e As System.Windows.Forms.PaintEventArgs)
         ' Cleared first so rectangles from the other mode cannot catch clicks.
         postionXY.Clear()
@@ -94,29 +101,33 @@ Public Class MyDiscussInvitees
         Dim textFomat As StringFormat = New StringFormat()
         textFomat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
         textFomat.Trimming = StringTrimming.EllipsisCharacter
+        Dim blackBrush As SolidBrush = New SolidBrush(Color.Black)
+        Dim fullNameBrush As SolidBrush = New SolidBrush(Color.FromArgb(115, 115, 115))
+        Dim hintBrush As SolidBrush = New SolidBrush(Color.FromArgb(100, 100, 100))
+        Dim linePen As Pen = New Pen(Color.FromArgb(204, 204, 204))
 
         If isClassmateType = True Then
             If lists.Count > 0 Then
                 Dim fd As Integer = 15
                 For ii = 0 To lists.Count - 1
                     If lists(ii).Changed = True Then
-                        g.DrawImage(My.Resources.CheckboxY, New Rectangle(30, fd + 14, 18, 18))
+                        g.DrawImage(checkboxYImage, New Rectangle(30, fd + 14, 18, 18))
                     Else
-                        g.DrawImage(My.Resources.CheckboxN, New Rectangle(30, fd + 14, 18, 18))
+                        g.DrawImage(checkboxNImage, New Rectangle(30, fd + 14, 18, 18))
                     End If
 
                     ' Only the part of the nickname before the first full-width parenthesis is
                     ' shown.
-                    g.DrawString(lists(ii).NickName.Split("（"c)(0), font, New SolidBrush(Color.Black), New Rectangle(65, fd, 575, 20), textFomat)
+                    g.DrawString(lists(ii).NickName.Split("（"c)(0), font, blackBrush, New Rectangle(65, fd, 575, 20), textFomat)
                     ' Row layout is 15 + 20 + 4 + 20 + 15 down to the separator, then 15 more,
                     ' which makes 74 per row. This matches 74 * count in the height.
                     fd += 20 + 4
-                    g.DrawString(lists(ii).FullName, font, New SolidBrush(Color.FromArgb(115, 115, 115)), New Rectangle(65, fd, 575, 20), textFomat)
+                    g.DrawString(lists(ii).FullName, font, fullNameBrush, New Rectangle(65, fd, 575, 20), textFomat)
                     fd += 20 + 15
                     If lists.Count > 4 Then
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 7, fd, 642, fd)
+                        g.DrawLine(linePen, 7, fd, 642, fd)
                     Else
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 19, fd, 642, fd)
+                        g.DrawLine(linePen, 19, fd, 642, fd)
                     End If
                     ' The hit area is the 74 pixels ending at the separator. For the first row
                     ' this is y 0 to 74.
@@ -125,11 +136,11 @@ Public Class MyDiscussInvitees
                 Next
             Else
                 If isTeacherOrStudent = True Then
-                    g.DrawString("想邀请你的老师加入讨论吗，让老师扫一扫二维码将云班课推荐给他吧", font, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(100, 60, 575, 20), textFomat)
-                    g.DrawImage(My.Resources.MainQrcode, New Rectangle(265, 100, 120, 120))
+                    g.DrawString("想邀请你的老师加入讨论吗，让老师扫一扫二维码将云班课推荐给他吧", font, hintBrush, New Rectangle(100, 60, 575, 20), textFomat)
+                    g.DrawImage(mainQrcodeImage, New Rectangle(265, 100, 120, 120))
                 Else
-                    g.DrawString("想邀请你的同学加入讨论吗，让同学扫一扫二维码将云班课推荐给他吧", font, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(100, 60, 575, 20), textFomat)
-                    g.DrawImage(My.Resources.MainQrcode, New Rectangle(265, 100, 120, 120))
+                    g.DrawString("想邀请你的同学加入讨论吗，让同学扫一扫二维码将云班课推荐给他吧", font, hintBrush, New Rectangle(100, 60, 575, 20), textFomat)
+                    g.DrawImage(mainQrcodeImage, New Rectangle(265, 100, 120, 120))
                 End If
             End If
 
@@ -138,27 +149,33 @@ Public Class MyDiscussInvitees
                 Dim fd As Integer = 15
                 For ii = 0 To selectedList.Count - 1
                     If selectedList(ii).Changed = True Then
-                        g.DrawImage(My.Resources.CheckboxY, New Rectangle(30, fd + 14, 18, 18))
+                        g.DrawImage(checkboxYImage, New Rectangle(30, fd + 14, 18, 18))
                     Else
-                        g.DrawImage(My.Resources.CheckboxN, New Rectangle(30, fd + 14, 18, 18))
+                        g.DrawImage(checkboxNImage, New Rectangle(30, fd + 14, 18, 18))
                     End If
 
-                    g.DrawString(selectedList(ii).NickName.Split("（"c)(0), font, New SolidBrush(Color.Black), New Rectangle(65, fd, 575, 20), textFomat)
-                    g.DrawString("删除", font, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(594, fd + 12, 40, 20), textFomat)
+                    g.DrawString(selectedList(ii).NickName.Split("（"c)(0), font, blackBrush, New Rectangle(65, fd, 575, 20), textFomat)
+                    g.DrawString("删除", font, hintBrush, New Rectangle(594, fd + 12, 40, 20), textFomat)
                     ' In the selected view only the delete link is clickable.
                     postionXY.Add(New Rectangle(594, fd + 12, 40, 20), selectedList(ii))
                     fd += 20 + 4
-                    g.DrawString(selectedList(ii).FullName, font, New SolidBrush(Color.FromArgb(115, 115, 115)), New Rectangle(65, fd, 468, 20), textFomat)
+                    g.DrawString(selectedList(ii).FullName, font, fullNameBrush, New Rectangle(65, fd, 468, 20), textFomat)
                     fd += 20 + 15
                     If selectedList.Count > 4 Then
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 7, fd, 642, fd)
+                        g.DrawLine(linePen, 7, fd, 642, fd)
                     Else
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 19, fd, 642, fd)
+                        g.DrawLine(linePen, 19, fd, 642, fd)
                     End If
                     fd += 15
                 Next
             End If
         End If
+        linePen.Dispose()
+        hintBrush.Dispose()
+        fullNameBrush.Dispose()
+        blackBrush.Dispose()
+        textFomat.Dispose()
+        font.Dispose()
 
     End Sub
     Private Sub MyDiscussInvitees_MouseMove(sender As Object, e As MouseEventArgs) Handles Me.MouseMove
@@ -225,6 +242,7 @@ Public Class MyDiscussInvitees
             ' Removes the invitee under the delete link from the selection.
             For Each data As KeyValuePair(Of Rectangle, Invitees) In postionXY
                 If data.Key.Contains(e.X, e.Y) Then
+                    data.Value.Changed = False
                     selectedList.Remove(data.Value)
                     RaiseEvent ChangSelectCount(selectedList.Count)
                     Invalidate()
