@@ -80,7 +80,7 @@ Partial Public Class MyDiscussList
             If row.PostData IsNot Nothing Then
                 ' LF is turned into CRLF in the post's own Content, so later measuring sees the
                 ' same breaks.
-                row.PostData.Content = row.PostData.Content.Replace(Chr(10), vbCrLf)
+                row.PostData.Content = row.PostData.Content.Replace(vbCrLf, vbLf).Replace(Chr(10), vbCrLf)
             End If
 
             Dim rectHeight As Long = 0
@@ -213,6 +213,7 @@ Partial Public Class MyDiscussList
         Next i
 
         g.Dispose()
+        fontRegular.Dispose()
         ' The total height comes from the last row in the list plus a 20 px bottom margin, so the
         ' laid-out range has to reach the end of the list.
         _totalHeight = _postRows(_postRows.Count - 1).BoundingRect.Bottom + 20
