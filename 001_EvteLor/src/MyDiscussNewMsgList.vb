@@ -55,6 +55,9 @@ Public Class MyDiscussNewMsgList
         Dim sf As StringFormat = New StringFormat()
         sf.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
         sf.Trimming = StringTrimming.EllipsisCharacter
+        Dim grayBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+        Dim blueBrush As New SolidBrush(Color.FromArgb(39, 186, 201))
+        Dim linePen As New Pen(Color.FromArgb(204, 204, 204))
         If (listData.Count > 0) Then
             Dim ur As Integer = 0
             '每个回复的数据
@@ -64,24 +67,29 @@ Public Class MyDiscussNewMsgList
                 ur = ur + 16
                 ' Drawn 6 pixels above the row's top and 60 tall, so the summary can wrap beside
                 ' the nickname and reply lines.
-                g.DrawString(listData(i).Summary, f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(514, ur - 6, 116, 60), sf)
+                g.DrawString(listData(i).Summary, f, grayBrush, New Rectangle(514, ur - 6, 116, 60), sf)
 
-                g.DrawString(listData(i).ReplyUserNickName, f, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(20, ur, 450, 20), sf)
+                g.DrawString(listData(i).ReplyUserNickName, f, blueBrush, New Rectangle(20, ur, 450, 20), sf)
                 ur = ur + 25
-                g.DrawString(listData(i).ReplySummary, f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, ur, 450, 20), sf)
+                g.DrawString(listData(i).ReplySummary, f, grayBrush, New Rectangle(20, ur, 450, 20), sf)
                 ur = ur + 25 + 3
-                g.DrawString(listData(i).CreateTime, f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, ur, 150, 20), sf)
-                g.DrawString("回复", f, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(433, ur, 40, 20), sf)
+                g.DrawString(listData(i).CreateTime, f, grayBrush, New Rectangle(20, ur, 150, 20), sf)
+                g.DrawString("回复", f, blueBrush, New Rectangle(433, ur, 40, 20), sf)
                 dicRePostion.Add(New Rectangle(433, ur, 40, 20), listData(i))
 
-                g.DrawString("详情", f, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(514, ur, 40, 20), sf)
+                g.DrawString("详情", f, blueBrush, New Rectangle(514, ur, 40, 20), sf)
                 dicDetialPostion.Add(New Rectangle(514, ur, 40, 20), listData(i).PostId)
 
                 '画一根线 
                 ur = ur + 25 + 6
-                g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 0, ur, 642, ur)
+                g.DrawLine(linePen, 0, ur, 642, ur)
             Next
         End If
+        grayBrush.Dispose()
+        blueBrush.Dispose()
+        linePen.Dispose()
+        sf.Dispose()
+        f.Dispose()
     End Sub
 
 #Region ""
