@@ -128,18 +128,18 @@ Public Class MyDiscussNewPostList
             height = 0
             row = _postRows(i)
             If row.IsRePost = True Then
-                ' A reply row reads the row before it, so a reply row can never be first in the
-                ' list.
-                contentString = GM.currentUser.NickName + "回复" + _postRows(i - 1).PostData.ReplyUserNickName + "：" + row.Content
+                ' A reply row takes the nickname of the nearest post row above it, so a reply row can
+                ' never be first in the list.
+                contentString = GM.currentUser.NickName + "回复" + PrecedingPostNickName(i) + "：" + row.Content
 
                 textSize = g.MeasureString(contentString, f, CONTENTWIDTH, stringFormat)
 
                 ' Adds 1.5 px per 18 px of measured height. For example, one line measured at 18
-                ' gives 19.5, which is under 25, so the row gets 25. Two lines measured at 36 give
+                ' gives 19.5, which is under 25, so the row gets 20. Two lines measured at 36 give
                 ' 39, then 46 after the extra 7.
                 textSize.Height += (textSize.Height / 18 * 1.5)  '确定高度
                 If textSize.Height < 25 Then
-                    height += 25
+                    height += 20
                 Else
                     textSize.Height += 7  '确定高度
                     height += textSize.Height
@@ -183,6 +183,7 @@ Public Class MyDiscussNewPostList
         Next
 
         g.Dispose()
+        f.Dispose()
 
         ' The extra 20 leaves a margin below the last row. If everything fits, Maximum becomes 0
         ' and scrolling is disabled.
@@ -199,6 +200,14 @@ Public Class MyDiscussNewPostList
             VSBar.Maximum = maxScroll
         End If
     End Sub
+    Private Function PrecedingPostNickName(ByVal index As Integer) As String
+        For k As Integer = index - 1 To 0 Step -1
+            If Not _postRows(k).IsRePost Then
+                Return _postRows(k).PostData.ReplyUserNickName
+            End If
+        Next
+        Return ""
+    End Function
     ''' <summary>
     ''' 重绘帖子列表
     ''' </summary>
@@ -212,28 +221,35 @@ Public Class MyDiscussNewPostList
             Return
         End If
 
-        ' Drawing happens only while isRePaint is set. Every caller sets it before Invalidate, and
-        ' it is cleared at the end. A paint without it draws no rows.
-        If Me.isRePaint = True Then
+        ' Rows are drawn on every paint. Only while isRePaint is set are the labels reset first.
+        ' Every caller that changes the rows sets it before Invalidate, and it is cleared at the end.
             dicRePostion.Clear()
             dicDetialPostion.Clear()
-            Me.Panel_PostList.Focus()
+            If Me.isRePaint = True Then Me.Panel_PostList.Focus()
             MyBase.OnPaintBackground(e)
 
             Dim stringFormat As New StringFormat()
             stringFormat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
             stringFormat.Trimming = StringTrimming.EllipsisCharacter
             Dim f As New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel)
+            Dim bgPen As New Pen(Color.FromArgb(232, 235, 240))
+            Dim bgBrush As New SolidBrush(Color.FromArgb(232, 235, 240))
+            Dim linePen As New Pen(Color.FromArgb(204, 204, 204))
+            Dim grayBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+            Dim linkBrush As New SolidBrush(Color.FromArgb(39, 186, 201))
 
 
-            ' Handlers are removed from all labels before being added again only to the labels in
-            ' use, so repeated repaints never stack duplicate hover handlers.
-            For labelIndex As Integer = 1 To 40
-                Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).Visible = False
-                Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).Tag = ""
-                RemoveHandler Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).MouseEnter, AddressOf LinkLabel1_MouseEnter
-                RemoveHandler Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).MouseLeave, AddressOf LinkLabel1_MouseLeave
-            Next
+            ' On a rebuild, handlers are removed from all labels before being added again only to the
+            ' labels in use. Each label in use also drops them just before they are added, so
+            ' repeated repaints never stack duplicate hover handlers.
+            If Me.isRePaint = True Then
+                For labelIndex As Integer = 1 To 40
+                    Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).Visible = False
+                    Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).Tag = ""
+                    RemoveHandler Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).MouseEnter, AddressOf LinkLabel1_MouseEnter
+                    RemoveHandler Panel_PostList.Controls("LinkLabel" + labelIndex.ToString).MouseLeave, AddressOf LinkLabel1_MouseLeave
+                Next
+            End If
             Dim j As Integer = 0
 
             Me.VSBar.Visible = True
@@ -280,8 +296,8 @@ Public Class MyDiscussNewPostList
             rowGraphics.PageUnit = GraphicsUnit.Pixel
             rowGraphics.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
             ' Holds the nickname of the latest post row drawn in this pass, and the replies after
-            ' it use that name. If the first visible row is a reply, the name is empty.
-            Dim replyNickName As String = ""
+            ' it use that name. If the first visible row is a reply, the name comes from the post above it.
+            Dim replyNickName As String = PrecedingPostNickName(fromIndex)
             Dim contentString As String
 
             For i = fromIndex To toIndex
@@ -289,6 +305,8 @@ Public Class MyDiscussNewPostList
                 If _postRows(i).IsRePost = True Then
                     contentString = GM.currentUser.NickName + "回复" + replyNickName + "：" + row.Content
                     Dim linkLabel As LinkLabel = itemsLabel(j)
+                    RemoveHandler linkLabel.MouseEnter, AddressOf LinkLabel1_MouseEnter
+                    RemoveHandler linkLabel.MouseLeave, AddressOf LinkLabel1_MouseLeave
                     AddHandler linkLabel.MouseEnter, AddressOf LinkLabel1_MouseEnter
                     AddHandler linkLabel.MouseLeave, AddressOf LinkLabel1_MouseLeave
                     linkLabel.Links.Clear()
@@ -300,15 +318,15 @@ Public Class MyDiscussNewPostList
                     If textSize.Height < 25 Then
                         If i + 1 <= toIndex Then
                             If _postRows(i + 1).IsRePost = False Then
-                                rowGraphics.DrawRectangle(New Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, scrolltop_y, CONTENTWIDTH, 20))
-                                rowGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, scrolltop_y, CONTENTWIDTH, 20)
+                                rowGraphics.DrawRectangle(bgPen, New Rectangle(20, scrolltop_y, CONTENTWIDTH, 20))
+                                rowGraphics.FillRectangle(bgBrush, 20, scrolltop_y, CONTENTWIDTH, 20)
                             Else
-                                rowGraphics.DrawRectangle(New Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, scrolltop_y, CONTENTWIDTH, 30))
-                                rowGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, scrolltop_y, CONTENTWIDTH, 30)
+                                rowGraphics.DrawRectangle(bgPen, New Rectangle(20, scrolltop_y, CONTENTWIDTH, 30))
+                                rowGraphics.FillRectangle(bgBrush, 20, scrolltop_y, CONTENTWIDTH, 30)
                             End If
                         Else
-                            rowGraphics.DrawRectangle(New Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, scrolltop_y, CONTENTWIDTH, 20))
-                            rowGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, scrolltop_y, CONTENTWIDTH, 20)
+                            rowGraphics.DrawRectangle(bgPen, New Rectangle(20, scrolltop_y, CONTENTWIDTH, 20))
+                            rowGraphics.FillRectangle(bgBrush, 20, scrolltop_y, CONTENTWIDTH, 20)
                         End If
 
                         linkLabel.Text = contentString
@@ -329,15 +347,15 @@ Public Class MyDiscussNewPostList
                         textSize.Height += 7  '确定高度
                         If i + 1 <= toIndex Then
                             If _postRows(i + 1).IsRePost = False Then
-                                rowGraphics.DrawRectangle(New Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, scrolltop_y, CONTENTWIDTH, CInt(textSize.Height)))
-                                rowGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, scrolltop_y, CONTENTWIDTH, textSize.Height)
+                                rowGraphics.DrawRectangle(bgPen, New Rectangle(20, scrolltop_y, CONTENTWIDTH, CInt(textSize.Height)))
+                                rowGraphics.FillRectangle(bgBrush, 20, scrolltop_y, CONTENTWIDTH, textSize.Height)
                             Else
-                                rowGraphics.DrawRectangle(New Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, scrolltop_y, CONTENTWIDTH, CInt(textSize.Height + 10)))
-                                rowGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, scrolltop_y, CONTENTWIDTH, textSize.Height + 10)
+                                rowGraphics.DrawRectangle(bgPen, New Rectangle(20, scrolltop_y, CONTENTWIDTH, CInt(textSize.Height + 10)))
+                                rowGraphics.FillRectangle(bgBrush, 20, scrolltop_y, CONTENTWIDTH, textSize.Height + 10)
                             End If
                         Else
-                            rowGraphics.DrawRectangle(New Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, scrolltop_y, CONTENTWIDTH, CInt(textSize.Height + 10)))
-                            rowGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, scrolltop_y, CONTENTWIDTH, textSize.Height + 10)
+                            rowGraphics.DrawRectangle(bgPen, New Rectangle(20, scrolltop_y, CONTENTWIDTH, CInt(textSize.Height + 10)))
+                            rowGraphics.FillRectangle(bgBrush, 20, scrolltop_y, CONTENTWIDTH, textSize.Height + 10)
                         End If
 
                         linkLabel.Text = contentString
@@ -357,31 +375,31 @@ Public Class MyDiscussNewPostList
                             scrolltop_y += 5
                         Else
                             scrolltop_y += 11
-                            rowGraphics.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 0, scrolltop_y, 642, scrolltop_y)
+                            rowGraphics.DrawLine(linePen, 0, scrolltop_y, 642, scrolltop_y)
                         End If
                     Else
                         scrolltop_y += 11
-                        rowGraphics.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 0, scrolltop_y, 642, scrolltop_y)
+                        rowGraphics.DrawLine(linePen, 0, scrolltop_y, 642, scrolltop_y)
                     End If
                 Else
                     scrolltop_y += 16
                     '呈现文字
-                    rowGraphics.DrawString(row.PostData.Summary.Replace(vbLf, " "), f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(514, scrolltop_y - 6, 116, 60), stringFormat)
-                    rowGraphics.DrawString(row.PostData.ReplyUserNickName, f, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(20, scrolltop_y, 450, 20), stringFormat)
+                    rowGraphics.DrawString(row.PostData.Summary.Replace(vbLf, " "), f, grayBrush, New Rectangle(514, scrolltop_y - 6, 116, 60), stringFormat)
+                    rowGraphics.DrawString(row.PostData.ReplyUserNickName, f, linkBrush, New Rectangle(20, scrolltop_y, 450, 20), stringFormat)
                     scrolltop_y += 25
 
-                    rowGraphics.DrawString(row.PostData.ReplySummary.Replace(vbLf, vbCrLf), f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, scrolltop_y, 450, 20), stringFormat)
+                    rowGraphics.DrawString(row.PostData.ReplySummary.Replace(vbLf, vbCrLf), f, grayBrush, New Rectangle(20, scrolltop_y, 450, 20), stringFormat)
 
                     scrolltop_y = scrolltop_y + 25 + 3
 
-                    rowGraphics.DrawString(row.PostData.CreateTime, f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, scrolltop_y, 150, 20), stringFormat)
+                    rowGraphics.DrawString(row.PostData.CreateTime, f, grayBrush, New Rectangle(20, scrolltop_y, 150, 20), stringFormat)
 
-                    rowGraphics.DrawString("回复", f, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(433, scrolltop_y, 40, 20), stringFormat)
+                    rowGraphics.DrawString("回复", f, linkBrush, New Rectangle(433, scrolltop_y, 40, 20), stringFormat)
                     ' These hit rectangles are in panel coordinates for the current scroll
-                    ' position and are rebuilt on every full repaint. scrolltop_y only grows
+                    ' position and are rebuilt on every repaint. scrolltop_y only grows
                     ' within a pass, so two keys never collide.
                     dicRePostion.Add(New Rectangle(433, scrolltop_y, 40, 20), row.PostData)
-                    rowGraphics.DrawString("详情", f, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(514, scrolltop_y, 40, 20), stringFormat)
+                    rowGraphics.DrawString("详情", f, linkBrush, New Rectangle(514, scrolltop_y, 40, 20), stringFormat)
                     dicDetialPostion.Add(New Rectangle(514, scrolltop_y, 40, 20), row.PostData.PostId)
                     scrolltop_y += 20
                     replyNickName = row.PostData.ReplyUserNickName
@@ -390,15 +408,20 @@ Public Class MyDiscussNewPostList
                             scrolltop_y += 8
                         Else
                             scrolltop_y += 11
-                            rowGraphics.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 0, scrolltop_y, 642, scrolltop_y)
+                            rowGraphics.DrawLine(linePen, 0, scrolltop_y, 642, scrolltop_y)
                         End If
                     Else
                         scrolltop_y += 11
-                        rowGraphics.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 0, scrolltop_y, 642, scrolltop_y)
+                        rowGraphics.DrawLine(linePen, 0, scrolltop_y, 642, scrolltop_y)
                     End If
                 End If
             Next
-        End If
+            f.Dispose()
+            bgPen.Dispose()
+            bgBrush.Dispose()
+            linePen.Dispose()
+            grayBrush.Dispose()
+            linkBrush.Dispose()
         isRePaint = False
     End Sub
     Public Event ReplyEvent(ByVal message As MyDiscussNewMessage)
