@@ -128,34 +128,35 @@ Public Class MyNoteHeadPanel
         Dim g As Graphics = e.Graphics
         g.Clear(BackColor)
 
-        g.DrawLine(New Pen(Color.FromArgb(222, 214, 195)), 20, 219, 340, 219)
-        g.DrawString("标注", New Font("微软雅黑", 18, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(155, 120, 50, 30))
+        Using linePen As New Pen(Color.FromArgb(222, 214, 195)), titleFont As New Font("微软雅黑", 18, FontStyle.Regular, GraphicsUnit.Pixel), greyBrush As New SolidBrush(Color.FromArgb(100, 100, 100)), orangeBrush As New SolidBrush(Color.FromArgb(244, 125, 49)), afont As New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), borderPen As New Pen(Color.FromArgb(209, 192, 165))
+            g.DrawLine(linePen, 20, 219, 340, 219)
+            g.DrawString("标注", titleFont, greyBrush, New Rectangle(155, 120, 50, 30))
 
-        Dim afont As New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel)
-        If ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.Mine Then
-            g.DrawString("我的标注", afont, New SolidBrush(Color.FromArgb(244, 125, 49)), New Rectangle(40, 180, 65, 20))
-            g.DrawString("班课教师", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(120, 180, 65, 20))
-            g.DrawString("班课学生", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(200, 180, 65, 20))
-            g.DrawString("全部标注", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(280, 180, 65, 20))
-        ElseIf ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.Teacher Then
-            g.DrawString("我的标注", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(40, 180, 65, 20))
-            g.DrawString("班课教师", afont, New SolidBrush(Color.FromArgb(244, 125, 49)), New Rectangle(120, 180, 65, 20))
-            g.DrawString("班课学生", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(200, 180, 65, 20))
-            g.DrawString("全部标注", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(280, 180, 65, 20))
-        ElseIf ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.Classmate Then
-            g.DrawString("我的标注", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(40, 180, 65, 20))
-            g.DrawString("班课教师", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(120, 180, 65, 20))
-            g.DrawString("班课学生", afont, New SolidBrush(Color.FromArgb(244, 125, 49)), New Rectangle(200, 180, 65, 20))
-            g.DrawString("全部标注", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(280, 180, 65, 20))
-        ElseIf ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.All Then
-            g.DrawString("我的标注", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(40, 180, 65, 20))
-            g.DrawString("班课教师", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(120, 180, 65, 20))
-            g.DrawString("班课学生", afont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(200, 180, 65, 20))
-            g.DrawString("全部标注", afont, New SolidBrush(Color.FromArgb(244, 125, 49)), New Rectangle(280, 180, 65, 20))
-        End If
+            If ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.Mine Then
+                g.DrawString("我的标注", afont, orangeBrush, New Rectangle(40, 180, 65, 20))
+                g.DrawString("班课教师", afont, greyBrush, New Rectangle(120, 180, 65, 20))
+                g.DrawString("班课学生", afont, greyBrush, New Rectangle(200, 180, 65, 20))
+                g.DrawString("全部标注", afont, greyBrush, New Rectangle(280, 180, 65, 20))
+            ElseIf ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.Teacher Then
+                g.DrawString("我的标注", afont, greyBrush, New Rectangle(40, 180, 65, 20))
+                g.DrawString("班课教师", afont, orangeBrush, New Rectangle(120, 180, 65, 20))
+                g.DrawString("班课学生", afont, greyBrush, New Rectangle(200, 180, 65, 20))
+                g.DrawString("全部标注", afont, greyBrush, New Rectangle(280, 180, 65, 20))
+            ElseIf ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.Classmate Then
+                g.DrawString("我的标注", afont, greyBrush, New Rectangle(40, 180, 65, 20))
+                g.DrawString("班课教师", afont, greyBrush, New Rectangle(120, 180, 65, 20))
+                g.DrawString("班课学生", afont, orangeBrush, New Rectangle(200, 180, 65, 20))
+                g.DrawString("全部标注", afont, greyBrush, New Rectangle(280, 180, 65, 20))
+            ElseIf ReadForm.nQuery.MineOrOurs = NoteQuery.MineOrOursFlag.All Then
+                g.DrawString("我的标注", afont, greyBrush, New Rectangle(40, 180, 65, 20))
+                g.DrawString("班课教师", afont, greyBrush, New Rectangle(120, 180, 65, 20))
+                g.DrawString("班课学生", afont, greyBrush, New Rectangle(200, 180, 65, 20))
+                g.DrawString("全部标注", afont, orangeBrush, New Rectangle(280, 180, 65, 20))
+            End If
 
-        ' This draws a 1 px left border at x 0 over the full height.
-        g.DrawLine(New Pen(Color.FromArgb(209, 192, 165)), 0, 0, 0, Height)
+            ' This draws a 1 px left border at x 0 over the full height.
+            g.DrawLine(borderPen, 0, 0, 0, Height)
+        End Using
     End Sub
 
     ''' <summary>
