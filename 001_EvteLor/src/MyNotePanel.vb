@@ -56,6 +56,7 @@ Public Class MyNotePanel
         g.DrawArc(pen, x + width - 10, y, 10, 10, 270, 90)
         '左下角
         g.DrawArc(pen, x, y + height - 10, 10, 10, 90, 90)
+        pen.Dispose()
     End Sub
     Private Sub FillRoundRectangle(ByVal g As Graphics, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer, ByVal height As Integer, ByVal color As Color)
         Dim back As Brush = New SolidBrush(color)
@@ -73,6 +74,7 @@ Public Class MyNotePanel
         g.FillPie(back, x + width - 11, y, 11, 11, 270, 90)
         '左下角
         g.FillPie(back, x, y + height - 11, 11, 11, 90, 90)
+        back.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the rows in the walk MouseMove, Click and DoubleClick repeat, then the pager in the
@@ -222,18 +224,24 @@ Public Class MyNotePanel
             End If
             Return
         ElseIf prevRect.Contains(e.X, e.Y) Then
+            _FirstHoverIndex = -1
             If _PrevHoverIndex <> 1 Then
                 _PrevHoverIndex = 1
                 Me.Invalidate(New Rectangle(0, Me.Height - 50, Me.Width, 50))
             End If
             Return
         ElseIf nextRect.Contains(e.X, e.Y) Then
+            _FirstHoverIndex = -1
+            _PrevHoverIndex = -1
             If _NextHoverIndex <> 1 Then
                 _NextHoverIndex = 1
                 Me.Invalidate(New Rectangle(0, Me.Height - 50, Me.Width, 50))
             End If
             Return
         ElseIf endRect.Contains(e.X, e.Y) Then
+            _FirstHoverIndex = -1
+            _PrevHoverIndex = -1
+            _NextHoverIndex = -1
             If _EndHoverIndex <> 1 Then
                 _EndHoverIndex = 1
                 Me.Invalidate(New Rectangle(0, Me.Height - 50, Me.Width, 50))
