@@ -24,11 +24,15 @@ Public Class MyReadDiscussInvitees
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub ClearDate()
+        For Each item In lists
+            item.Changed = False
+        Next
         selectedList.Clear()
+        Me.Invalidate()
     End Sub
 
     Sub LookSelectInvitees()
-        lists.Clear()
+        lists = New List(Of Invitees)
         Dim height As Integer = 416
         If selectedList.Count <> 0 Then
             height = 74 * selectedList.Count
@@ -51,7 +55,7 @@ Public Class MyReadDiscussInvitees
         isClassmateType = True
         isTeacherOrStudent = teacherOrNot
 
-        lists.Clear()
+        lists = New List(Of Invitees)
 
 
         If list Is Nothing Then
@@ -83,6 +87,9 @@ Public Class MyReadDiscussInvitees
 
     End Sub
 
+    Private Shared ReadOnly checkboxYImage As Image = My.Resources.CheckboxY
+    Private Shared ReadOnly checkboxNImage As Image = My.Resources.CheckboxN
+    Private Shared ReadOnly mainQrcodeImage As Image = My.Resources.MainQrcode
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         ' Hit boxes are rebuilt on every paint, so MouseUp always tests against what was last
         ' drawn.
@@ -98,6 +105,10 @@ Public Class MyReadDiscussInvitees
         Dim sf_ As New StringFormat()
         sf_.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
         sf_.Trimming = StringTrimming.EllipsisCharacter
+        Dim blackBrush As New SolidBrush(Color.Black)
+        Dim grayBrush As New SolidBrush(Color.FromArgb(115, 115, 115))
+        Dim tipBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+        Dim linePen As New Pen(Color.FromArgb(204, 204, 204))
 
         Dim height As Integer
         Dim height2 As Integer
@@ -108,24 +119,24 @@ Public Class MyReadDiscussInvitees
                 height = 15
                 For i As Integer = 0 To lists.Count - 1
                     If CBool(lists(i).Changed) Then
-                        g.DrawImage(My.Resources.CheckboxY, New Rectangle(30, height + 14, 18, 18))
+                        g.DrawImage(checkboxYImage, New Rectangle(30, height + 14, 18, 18))
                     Else
-                        g.DrawImage(My.Resources.CheckboxN, New Rectangle(30, height + 14, 18, 18))
+                        g.DrawImage(checkboxNImage, New Rectangle(30, height + 14, 18, 18))
                     End If
 
                     ' Only the text before a full-width parenthesis is shown. A name without one
                     ' is shown whole.
-                    g.DrawString(lists(i).NickName.Split("（")(0), f, New SolidBrush(Color.Black), New Rectangle(65, height, 355, 20), sf_)
+                    g.DrawString(lists(i).NickName.Split("（")(0), f, blackBrush, New Rectangle(65, height, 355, 20), sf_)
 
                     height += 20 + 4
 
-                    g.DrawString(lists(i).FullName, f, New SolidBrush(Color.FromArgb(115, 115, 115)), New Rectangle(65, height, 355, 20), sf_)
+                    g.DrawString(lists(i).FullName, f, grayBrush, New Rectangle(65, height, 355, 20), sf_)
 
                     height += 20 + 15
                     If lists.Count > 4 Then
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 7, height, 420, height)
+                        g.DrawLine(linePen, 7, height, 420, height)
                     Else
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 19, height, 420, height)
+                        g.DrawLine(linePen, 19, height, 420, height)
                     End If
 
                     ' The hit box runs from 15 px above the name to the end of the bottom gap, so
@@ -138,13 +149,13 @@ Public Class MyReadDiscussInvitees
             Else
                 ' True shows the teacher prompt, False the classmate prompt.
                 If isTeacherOrStudent Then
-                    g.DrawString("想邀请你的老师加入讨论吗,让老师扫一扫二维", f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(75, 60, 575, 20), sf_)
-                    g.DrawString("码将云班课推荐给他吧", f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(140, 82, 575, 20), sf_)
-                    g.DrawImage(My.Resources.MainQrcode, New Rectangle(155, 120, 120, 120))
+                    g.DrawString("想邀请你的老师加入讨论吗,让老师扫一扫二维", f, tipBrush, New Rectangle(75, 60, 575, 20), sf_)
+                    g.DrawString("码将云班课推荐给他吧", f, tipBrush, New Rectangle(140, 82, 575, 20), sf_)
+                    g.DrawImage(mainQrcodeImage, New Rectangle(155, 120, 120, 120))
                 Else
-                    g.DrawString("想邀请你的同学加入讨论吗,让同学扫一扫二维", f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(75, 60, 575, 20), sf_)
-                    g.DrawString("码将云班课推荐给他吧", f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(140, 82, 575, 20), sf_)
-                    g.DrawImage(My.Resources.MainQrcode, New Rectangle(155, 120, 120, 120))
+                    g.DrawString("想邀请你的同学加入讨论吗,让同学扫一扫二维", f, tipBrush, New Rectangle(75, 60, 575, 20), sf_)
+                    g.DrawString("码将云班课推荐给他吧", f, tipBrush, New Rectangle(140, 82, 575, 20), sf_)
+                    g.DrawImage(mainQrcodeImage, New Rectangle(155, 120, 120, 120))
 
                 End If
             End If
@@ -154,25 +165,25 @@ Public Class MyReadDiscussInvitees
                 height2 = 15
                 For j = 0 To selectedList.Count - 1
                     If CBool(selectedList(j).Changed) Then
-                        g.DrawImage(My.Resources.CheckboxY, New Rectangle(30, height2 + 14, 18, 18))
+                        g.DrawImage(checkboxYImage, New Rectangle(30, height2 + 14, 18, 18))
                     Else
-                        g.DrawImage(My.Resources.CheckboxN, New Rectangle(30, height2 + 14, 18, 18))
+                        g.DrawImage(checkboxNImage, New Rectangle(30, height2 + 14, 18, 18))
                     End If
 
-                    g.DrawString(selectedList(j).NickName.Split("（")(0), f, New SolidBrush(Color.Black), New Rectangle(65, height2, 575, 20), sf_)
+                    g.DrawString(selectedList(j).NickName.Split("（")(0), f, blackBrush, New Rectangle(65, height2, 575, 20), sf_)
 
-                    g.DrawString("删除", f, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(380, height2 + 12, 40, 20), sf_)
+                    g.DrawString("删除", f, tipBrush, New Rectangle(380, height2 + 12, 40, 20), sf_)
                     ' In this view only the 删除 box is clickable, not the whole row.
                     postionXY.Add(New Rectangle(380, height2 + 12, 40, 20), selectedList(j))
                     height2 += 20 + 4
 
-                    g.DrawString(selectedList(j).FullName, f, New SolidBrush(Color.FromArgb(115, 115, 115)), New Rectangle(65, height2, 305, 20), sf_)
+                    g.DrawString(selectedList(j).FullName, f, grayBrush, New Rectangle(65, height2, 305, 20), sf_)
 
                     height2 += 20 + 15
                     If selectedList.Count > 4 Then
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 7, height2, 420, height2)
+                        g.DrawLine(linePen, 7, height2, 420, height2)
                     Else
-                        g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 19, height2, 420, height2)
+                        g.DrawLine(linePen, 19, height2, 420, height2)
                     End If
 
                     height2 += 15
@@ -182,6 +193,12 @@ Public Class MyReadDiscussInvitees
 
 
 
+        blackBrush.Dispose()
+        grayBrush.Dispose()
+        tipBrush.Dispose()
+        linePen.Dispose()
+        sf_.Dispose()
+        f.Dispose()
     End Sub
 
 
@@ -194,7 +211,7 @@ Public Class MyReadDiscussInvitees
             For Each data As KeyValuePair(Of Rectangle, Invitees) In postionXY
                 If data.Key.Contains(e.X, e.Y) Then
                     ' Nine is the cap on selectedList.
-                    If selectedList.Count >= 9 Then
+                    If selectedList.Count >= 9 AndAlso Not CBool(data.Value.Changed) Then
                         MessageBox.Show("最多选9个")
                     Else
                         For i = 0 To selectedList.Count - 1
@@ -235,6 +252,7 @@ Public Class MyReadDiscussInvitees
             For Each data As KeyValuePair(Of Rectangle, Invitees) In postionXY
                 If data.Key.Contains(e.X, e.Y) Then   '点击删除
                     ' data.Value is the selectedList entry drawn in this row.
+                    data.Value.Changed = False
                     selectedList.Remove(data.Value)
                     RaiseEvent ChangSelectCount(selectedList.Count)
                     Me.Invalidate()
