@@ -10,9 +10,9 @@ Public Class MyReadDiscussNewMsgList
     End Sub
 
     Public Sub AddDate(ByVal list As List(Of MyDiscussNewMessage))
-        ' Passing Nothing leaves an empty list. Clear also empties the list given last time, since
-        ' that list is kept, not copied.
-        listData.Clear()
+        ' Passing Nothing leaves an empty list. The list given last time is kept, not copied, so it is
+        ' replaced here rather than cleared.
+        listData = New List(Of MyDiscussNewMessage)
         If list Is Nothing Then Return
         Me.Height = 350
         listData = list
@@ -41,28 +41,36 @@ Public Class MyReadDiscussNewMsgList
         Dim testFormat As StringFormat = New StringFormat()
         testFormat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
         testFormat.Trimming = StringTrimming.EllipsisCharacter
+        Dim grayBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+        Dim blueBrush As New SolidBrush(Color.FromArgb(39, 186, 201))
+        Dim linePen As New Pen(Color.FromArgb(204, 204, 204))
 
         If listData.Count > 0 Then
             Dim c As Integer = 0
             For i As Integer = 0 To listData.Count - 1
                 ' Per row c grows by 16 + 25 + 28 + 31 = 100, the row height AddDate assumes.
                 c = c + 16
-                g.DrawString(listData(i).Summary, FontD, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(335, c - 3 - 3, 302 - 217, 60), testFormat)
-                g.DrawString(listData(i).ReplyUserNickName, FontD, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(20, c, 265, 20), testFormat)
+                g.DrawString(listData(i).Summary, FontD, grayBrush, New Rectangle(335, c - 3 - 3, 302 - 217, 60), testFormat)
+                g.DrawString(listData(i).ReplyUserNickName, FontD, blueBrush, New Rectangle(20, c, 265, 20), testFormat)
                 c = c + 25
-                g.DrawString(listData(i).ReplySummary, FontD, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, c, 265, 20), testFormat)
+                g.DrawString(listData(i).ReplySummary, FontD, grayBrush, New Rectangle(20, c, 265, 20), testFormat)
                 c = c + 25 + 3
-                g.DrawString(listData(i).CreateTime, FontD, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, c, 150, 20), testFormat)
-                g.DrawString("回复", FontD, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(335, c, 40, 20), testFormat)
+                g.DrawString(listData(i).CreateTime, FontD, grayBrush, New Rectangle(20, c, 150, 20), testFormat)
+                g.DrawString("回复", FontD, blueBrush, New Rectangle(335, c, 40, 20), testFormat)
                 ' Rectangle keys stay unique because each row sits 100 pixels further down; a
                 ' repeated key would make Add throw.
                 dicRePostion.Add(New Rectangle(335, c, 40, 20), listData(i))
-                g.DrawString("详情", FontD, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(240, c, 40, 20), testFormat)
+                g.DrawString("详情", FontD, blueBrush, New Rectangle(240, c, 40, 20), testFormat)
                 dicDetialPostion.Add(New Rectangle(240, c, 40, 20), listData(i).PostId)
                 c = c + 25 + 5 + 1
-                g.DrawLine(New Pen(Color.FromArgb(204, 204, 204)), 0, c, 285 + 300 + 57, c)
+                g.DrawLine(linePen, 0, c, 285 + 300 + 57, c)
             Next
         End If
+        linePen.Dispose()
+        blueBrush.Dispose()
+        grayBrush.Dispose()
+        testFormat.Dispose()
+        FontD.Dispose()
     End Sub
     Dim dicRePostion As New Dictionary(Of Rectangle, MyDiscussNewMessage)
     Dim dicDetialPostion As New Dictionary(Of Rectangle, String)
