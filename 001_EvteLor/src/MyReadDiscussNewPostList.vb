@@ -68,7 +68,7 @@ Public Class MyReadDiscussNewPostList
             Panel_PostList.Controls("LinkLabel" & i.ToString).Font = labelFont
             itemsLabel.Add(Panel_PostList.Controls("LinkLabel" & i.ToString))
         Next
-        ' Lets the first Paint draw.
+        ' Lets the first Paint set up the labels.
         isRePaint = True
     End Sub
     ''' <summary>
@@ -109,7 +109,7 @@ Public Class MyReadDiscussNewPostList
             Next
             RecalcRects(fromIndex, toIndex)
             isRePaint = True
-            ' Paint draws only when isRePaint is set, so the flag is set before each Invalidate.
+            ' Paint rebuilds the labels only when isRePaint is set, so the flag is set before each Invalidate.
             Panel_PostList.Invalidate()
         ElseIf type = "1" AndAlso d IsNot Nothing Then    '添加新数据
             Dim forumRow As New ForumPostRow
@@ -158,6 +158,15 @@ Public Class MyReadDiscussNewPostList
         Panel_PostList.Invalidate()
     End Sub
 
+    Private Function ReplyTargetNickName(ByVal index As Integer) As String
+        For k As Integer = index - 1 To 0 Step -1
+            If Not _postRows(k).IsRePost Then
+                Return _postRows(k).PostData.ReplyUserNickName
+            End If
+        Next
+        Return ""
+    End Function
+
     ''' <summary>
     ''' Lays out each row from fromIndex to toIndex, starting every row at the previous row's
     ''' bottom, then updates the scroll range. Rows before fromIndex must already be laid out.
@@ -181,16 +190,16 @@ Public Class MyReadDiscussNewPostList
             temp = 0
             forumRow = _postRows(i)
             If forumRow.IsRePost Then
-                forumRow.Content = forumRow.Content.Replace(vbLf, vbNewLine)
-                ' A reply row takes its nickname from the row above it. AddDate only inserts
+                forumRow.Content = forumRow.Content.Replace(vbCrLf, vbLf).Replace(vbLf, vbNewLine)
+                ' A reply row takes its nickname from the nearest message row above it. AddDate only inserts
                 ' replies after a matching row, so a reply never sits at index 0.
-                Dim text As String = GM.currentUser.NickName & "回复" & _postRows(i - 1).PostData.ReplyUserNickName & "：" & forumRow.Content
+                Dim text As String = GM.currentUser.NickName & "回复" & ReplyTargetNickName(i) & "：" & forumRow.Content
                 Dim drawDependSize As SizeF = myGraphics.MeasureString(text, labelFont, CONTENTWIDTH, noWrapStringFormat)
-                ' A one-line reply gets a fixed 25 pixels. Taller text gets its measured height
+                ' A one-line reply gets a fixed 20 pixels. Taller text gets its measured height
                 ' plus 7, e.g. 40 measured becomes 47, then 5 more if a reply follows or 11 if a
                 ' message follows.
                 If drawDependSize.Height < 25 Then
-                    temp += 25
+                    temp += 20
                 Else
                     drawDependSize.Height = drawDependSize.Height + 7
                     temp += drawDependSize.Height
@@ -231,6 +240,7 @@ Public Class MyReadDiscussNewPostList
             End If
         Next
         myGraphics.Dispose()
+        labelFont.Dispose()
 
         ' The total height is the last row's bottom plus a 20-pixel margin.
         _totalHeight = _postRows(_postRows.Count - 1).BoundingRect.Bottom + 20
@@ -255,10 +265,9 @@ Public Class MyReadDiscussNewPostList
         If (_postRows Is Nothing Or _postRows.Count = 0) Then
             Return
         End If
-        If isRePaint = True Then
             dicRePostion.Clear()
             dicDetialPostion.Clear()
-            Panel_PostList.Focus()
+            If isRePaint = True Then Panel_PostList.Focus()
 
             MyBase.OnPaintBackground(e)
 
@@ -267,17 +276,24 @@ Public Class MyReadDiscussNewPostList
             noWrapStringFormat.Trimming = StringTrimming.EllipsisCharacter
             '需要用到的到字体
             Dim labelFont As Font = New Font("微软雅黑", 14.0!, FontStyle.Regular, GraphicsUnit.Pixel)
+            Dim bgPen As New Pen(Color.FromArgb(232, 235, 240))
+            Dim bgBrush As New SolidBrush(Color.FromArgb(232, 235, 240))
+            Dim linePen As New Pen(Color.FromArgb(204, 204, 204))
+            Dim grayBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+            Dim linkBrush As New SolidBrush(Color.FromArgb(39, 186, 201))
 
             '先隐藏当前显示的Label
-            For labelIndex As Integer = 1 To 40
-                ' Every label is reset and loses its hover handlers before the visible ones are
-                ' wired again. This leaves at most one MouseEnter and one MouseLeave subscription
-                ' per label after each paint.
-                Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).Visible = False
-                Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).Tag = ""
-                RemoveHandler Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).MouseEnter, AddressOf LinkLabel1_MouseEnter
-                RemoveHandler Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).MouseLeave, AddressOf LinkLabel1_MouseLeave
-            Next
+            If isRePaint = True Then
+                For labelIndex As Integer = 1 To 40
+                    ' Every label is reset and loses its hover handlers before the visible ones are
+                    ' wired again. This leaves at most one MouseEnter and one MouseLeave subscription
+                    ' per label after each paint.
+                    Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).Visible = False
+                    Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).Tag = ""
+                    RemoveHandler Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).MouseEnter, AddressOf LinkLabel1_MouseEnter
+                    RemoveHandler Panel_PostList.Controls("LinkLabel" & labelIndex.ToString).MouseLeave, AddressOf LinkLabel1_MouseLeave
+                Next
+            End If
             Dim postLabel_Step As Integer = 0
 
             VSBar.Visible = True
@@ -325,7 +341,7 @@ Public Class MyReadDiscussNewPostList
             ' Rows are placed relative to the scroll offset. The first visible row may therefore
             ' start above the panel with a negative y.
             y = _postRows(fromIndex).BoundingRect.Top - top
-            linkText = ""
+            linkText = ReplyTargetNickName(fromIndex)
             For i = fromIndex To toIndex
                 forumRow = _postRows(i)
                 If _postRows(i).IsRePost Then
@@ -334,6 +350,8 @@ Public Class MyReadDiscussNewPostList
                     ' this paint takes the next one. A single paint can therefore show at most 39
                     ' reply rows.
                     Dim myLabel As LinkLabel = itemsLabel(postLabel_Step)
+                    RemoveHandler myLabel.MouseEnter, AddressOf LinkLabel1_MouseEnter
+                    RemoveHandler myLabel.MouseLeave, AddressOf LinkLabel1_MouseLeave
                     AddHandler myLabel.MouseEnter, AddressOf LinkLabel1_MouseEnter
                     AddHandler myLabel.MouseLeave, AddressOf LinkLabel1_MouseLeave
                     myLabel.Links.Clear() ' 清空链接集合
@@ -344,15 +362,15 @@ Public Class MyReadDiscussNewPostList
                     If drawDependSize.Height < 25 Then
                         If i + 1 <= toIndex Then
                             If _postRows(i + 1).IsRePost Then
-                                myGraphics.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, y, CONTENTWIDTH, 30))
-                                myGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, y, CONTENTWIDTH, 30)
+                                myGraphics.DrawRectangle(bgPen, New Rectangle(20, y, CONTENTWIDTH, 30))
+                                myGraphics.FillRectangle(bgBrush, 20, y, CONTENTWIDTH, 30)
                             Else
-                                myGraphics.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, y, CONTENTWIDTH, 20))
-                                myGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, y, CONTENTWIDTH, 20)
+                                myGraphics.DrawRectangle(bgPen, New Rectangle(20, y, CONTENTWIDTH, 20))
+                                myGraphics.FillRectangle(bgBrush, 20, y, CONTENTWIDTH, 20)
                             End If
                         Else
-                            myGraphics.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, y, CONTENTWIDTH, 20))
-                            myGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, y, CONTENTWIDTH, 20)
+                            myGraphics.DrawRectangle(bgPen, New Rectangle(20, y, CONTENTWIDTH, 20))
+                            myGraphics.FillRectangle(bgBrush, 20, y, CONTENTWIDTH, 20)
                         End If
 
                         myLabel.Text = text
@@ -374,15 +392,15 @@ Public Class MyReadDiscussNewPostList
                         drawDependSize.Height = drawDependSize.Height + 7
                         If i + 1 <= toIndex Then
                             If _postRows(i + 1).IsRePost Then
-                                myGraphics.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, y, CONTENTWIDTH, drawDependSize.Height + 10))
-                                myGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, y, CONTENTWIDTH, drawDependSize.Height + 10)
+                                myGraphics.DrawRectangle(bgPen, New Rectangle(20, y, CONTENTWIDTH, drawDependSize.Height + 10))
+                                myGraphics.FillRectangle(bgBrush, 20, y, CONTENTWIDTH, drawDependSize.Height + 10)
                             Else
-                                myGraphics.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, y, CONTENTWIDTH, drawDependSize.Height))
-                                myGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, y, CONTENTWIDTH, drawDependSize.Height)
+                                myGraphics.DrawRectangle(bgPen, New Rectangle(20, y, CONTENTWIDTH, drawDependSize.Height))
+                                myGraphics.FillRectangle(bgBrush, 20, y, CONTENTWIDTH, drawDependSize.Height)
                             End If
                         Else
-                            myGraphics.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(232, 235, 240)), New Rectangle(20, y, CONTENTWIDTH, drawDependSize.Height + 10))
-                            myGraphics.FillRectangle(New SolidBrush(Color.FromArgb(232, 235, 240)), 20, y, CONTENTWIDTH, drawDependSize.Height + 10)
+                            myGraphics.DrawRectangle(bgPen, New Rectangle(20, y, CONTENTWIDTH, drawDependSize.Height + 10))
+                            myGraphics.FillRectangle(bgBrush, 20, y, CONTENTWIDTH, drawDependSize.Height + 10)
                         End If
                         myLabel.Text = text
                         myLabel.Links.Add(0, GM.currentUser.NickName.Length)
@@ -400,28 +418,28 @@ Public Class MyReadDiscussNewPostList
                         y += If(_postRows(i + 1).IsRePost, 5, 11)
                         ' A divider is drawn only where a message follows or at the end of the
                         ' visible range, so a message and its replies share one section.
-                        If Not _postRows(i + 1).IsRePost Then myGraphics.DrawLine(New System.Drawing.Pen(Color.FromArgb(204, 204, 204)), New Point(0, y), New Point(642, y))
+                        If Not _postRows(i + 1).IsRePost Then myGraphics.DrawLine(linePen, New Point(0, y), New Point(642, y))
                     Else
                         y += 11
-                        myGraphics.DrawLine(New System.Drawing.Pen(Color.FromArgb(204, 204, 204)), New Point(0, y), New Point(642, y))
+                        myGraphics.DrawLine(linePen, New Point(0, y), New Point(642, y))
                     End If
                 Else
                     y = y + 16
                     ' VB strings have no escape sequences, so "\n" here is the two characters
                     ' backslash and n, not a line feed.
-                    myGraphics.DrawString(forumRow.PostData.Summary.Replace("\n", " "), labelFont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(335, y - 6, 85, 60), noWrapStringFormat)
-                    myGraphics.DrawString(forumRow.PostData.ReplyUserNickName, labelFont, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(20, y, 265, 20), noWrapStringFormat)
+                    myGraphics.DrawString(forumRow.PostData.Summary.Replace("\n", " "), labelFont, grayBrush, New Rectangle(335, y - 6, 85, 60), noWrapStringFormat)
+                    myGraphics.DrawString(forumRow.PostData.ReplyUserNickName, labelFont, linkBrush, New Rectangle(20, y, 265, 20), noWrapStringFormat)
 
                     y += 25
-                    myGraphics.DrawString(forumRow.PostData.ReplySummary.Replace(vbLf, vbNewLine), labelFont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, y, 265, 20), noWrapStringFormat)
+                    myGraphics.DrawString(forumRow.PostData.ReplySummary.Replace(vbLf, vbNewLine), labelFont, grayBrush, New Rectangle(20, y, 265, 20), noWrapStringFormat)
                     y += 25 + 3
-                    myGraphics.DrawString(forumRow.PostData.CreateTime, labelFont, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, y, 150, 20), noWrapStringFormat)
-                    myGraphics.DrawString("回复", labelFont, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(335, y, 40, 20), noWrapStringFormat)
+                    myGraphics.DrawString(forumRow.PostData.CreateTime, labelFont, grayBrush, New Rectangle(20, y, 150, 20), noWrapStringFormat)
+                    myGraphics.DrawString("回复", labelFont, linkBrush, New Rectangle(335, y, 40, 20), noWrapStringFormat)
                     ' Hit rectangles are in panel coordinates at the current scroll offset and are
-                    ' rebuilt on every full paint, so MouseUp can compare mouse coordinates
+                    ' rebuilt on every paint, so MouseUp can compare mouse coordinates
                     ' directly. y only grows during a paint, so the keys never repeat.
                     dicRePostion.Add(New Rectangle(335, y, 40, 20), forumRow.PostData)
-                    myGraphics.DrawString("详情", labelFont, New SolidBrush(Color.FromArgb(39, 186, 201)), New Rectangle(240, y, 40, 20), noWrapStringFormat)
+                    myGraphics.DrawString("详情", labelFont, linkBrush, New Rectangle(240, y, 40, 20), noWrapStringFormat)
                     dicDetialPostion.Add(New Rectangle(240, y, 40, 20), forumRow.PostData.PostId)
                     y = y + 20
                     ' Replies drawn after this message name this nickname as the one being replied
@@ -429,16 +447,21 @@ Public Class MyReadDiscussNewPostList
                     linkText = forumRow.PostData.ReplyUserNickName
                     If i + 1 <= toIndex Then
                         y += If(_postRows(i + 1).IsRePost, 8, 11)
-                        If Not _postRows(i + 1).IsRePost Then myGraphics.DrawLine(New System.Drawing.Pen(Color.FromArgb(204, 204, 204)), New Point(0, y), New Point(642, y))
+                        If Not _postRows(i + 1).IsRePost Then myGraphics.DrawLine(linePen, New Point(0, y), New Point(642, y))
                     Else
                         y += 11
-                        myGraphics.DrawLine(New System.Drawing.Pen(Color.FromArgb(204, 204, 204)), New Point(0, y), New Point(642, y))
+                        myGraphics.DrawLine(linePen, New Point(0, y), New Point(642, y))
                     End If
                 End If
             Next
-        End If
-        ' A Paint event that arrives without isRePaint set draws nothing. Every caller that wants
-        ' a redraw sets the flag before Invalidate.
+            labelFont.Dispose()
+            bgPen.Dispose()
+            bgBrush.Dispose()
+            linePen.Dispose()
+            grayBrush.Dispose()
+            linkBrush.Dispose()
+        ' A Paint event that arrives without isRePaint set redraws the rows but keeps the labels
+        ' as they are. Every caller that changes the rows sets the flag before Invalidate.
         isRePaint = False
     End Sub
 
