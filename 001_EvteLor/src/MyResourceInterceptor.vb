@@ -65,6 +65,7 @@ Public Class MyResourceInterceptor
 
                     If Not regKey Is Nothing Then
                         Dim appPath As String = regKey.GetValue(Nothing).ToString.ToLower
+                        regKey.Close()
                         If appPath.Contains(".exe") Then
                             '创建一个临时的邮件内容文件
                             Dim filePath = IO.Path.Combine(GM.dataPath, "temp", "Mail.html")
