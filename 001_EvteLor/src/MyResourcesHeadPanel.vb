@@ -73,11 +73,12 @@ Public Class MyResourcesHeadPanel
         MyBase.OnPaint(e)
         Dim g As Graphics = e.Graphics
         '-----------------------------------------------------------------
-        Dim greyPen As New Pen(Color.FromArgb(&HDE, &HD6, &HC3))
-        ' Caption and divider use fixed pixel positions, independent of Status and the panel
-        ' width.
-        g.DrawString("本章资源", New Font("微软雅黑", 18, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(130, 100, 150, 100))
-        g.DrawLine(greyPen, 20, 160, 300, 160)
+        Using greyPen As New Pen(Color.FromArgb(&HDE, &HD6, &HC3)), captionFont As New Font("微软雅黑", 18, FontStyle.Regular, GraphicsUnit.Pixel), captionBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+            ' Caption and divider use fixed pixel positions, independent of Status and the panel
+            ' width.
+            g.DrawString("本章资源", captionFont, captionBrush, New Rectangle(130, 100, 150, 100))
+            g.DrawLine(greyPen, 20, 160, 300, 160)
+        End Using
     End Sub
 
     '屏蔽
