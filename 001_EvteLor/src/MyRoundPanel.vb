@@ -108,10 +108,12 @@ Public Class MyRoundPanel
         _width = Me.Width
         _height = Me.Height
         curRadius = Me.Radius
+        Dim oldRegion As Region = Me.Region
 
         If curRadius > 0 Then
             Dim g As Graphics = Me.CreateGraphics()
             g.SmoothingMode = SmoothingMode.AntiAlias
+            g.Dispose()
 
             ' Each arc's bounding box is curRadius square, so the corner radius is half of Radius.
             ' Radius 20 gives 10-pixel corners.
@@ -135,6 +137,10 @@ Public Class MyRoundPanel
 
             Me.Region = New Region(gp)
         End If
+        If oldRegion IsNot Nothing Then
+            oldRegion.Dispose()
+        End If
+        gp.Dispose()
 
     End Sub
 
@@ -153,6 +159,13 @@ Public Class MyRoundPanel
         Round(Me.Region)
         Dim sFormat As New StringFormat()
         sFormat.Trimming = StringTrimming.EllipsisCharacter
+        Dim font16 As New System.Drawing.Font("微软雅黑", 16, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel)
+        Dim font14 As New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel)
+        Dim brush51 As New SolidBrush(Color.FromArgb(51, 51, 51))
+        Dim brush200 As New SolidBrush(Color.FromArgb(200, 200, 200))
+        Dim brush117 As New SolidBrush(Color.FromArgb(117, 91, 43))
+        Dim brush244 As New SolidBrush(Color.FromArgb(244, 241, 236))
+        Dim pen178 As New Pen(Color.FromArgb(178, 178, 178))
 
         g = e.Graphics
         g.Clear(Me.BackColor)
@@ -161,19 +174,19 @@ Public Class MyRoundPanel
         DrawRoundRectange(g, 0, 0, roundWidth - 1, Me.Height - 1)
 
         If isCreateEdit = True Then
-            g.DrawString("添加笔记", New System.Drawing.Font("微软雅黑", 16, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(10, 10, 80, 20))
+            g.DrawString("添加笔记", font16, brush51, New Rectangle(10, 10, 80, 20))
             PrivateCheckBox.Show()
         Else
             If _note.CreatorId <> "" AndAlso _note.CreatorId <> GM.currentUser.UserId Then
-                g.DrawString(_note.CreatorNickName & "的笔记", New System.Drawing.Font("微软雅黑", 16, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(10, 10, 130, 20), sFormat)
-                g.DrawString(Date.Parse(_note.SaveDate).ToString("yyyy-MM-dd"), New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(200, 200, 200)), New Rectangle(140, 12, 100, 20))
+                g.DrawString(_note.CreatorNickName & "的笔记", font16, brush51, New Rectangle(10, 10, 130, 20), sFormat)
+                g.DrawString(Date.Parse(_note.SaveDate).ToString("yyyy-MM-dd"), font14, brush200, New Rectangle(140, 12, 100, 20))
                 PrivateCheckBox.Hide()
             Else
                 ' Painting one's own note also makes it the only entry in ReadForm.nowOpengNote.
                 ReadForm.nowOpengNote.Clear()
                 ReadForm.nowOpengNote.Add(_note)
-                g.DrawString("我的笔记", New System.Drawing.Font("微软雅黑", 16, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(10, 10, 80, 20))
-                g.DrawString(Date.Parse(_note.SaveDate).ToString("yyyy-MM-dd"), New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(200, 200, 200)), New Rectangle(93, 12, 100, 20))
+                g.DrawString("我的笔记", font16, brush51, New Rectangle(10, 10, 80, 20))
+                g.DrawString(Date.Parse(_note.SaveDate).ToString("yyyy-MM-dd"), font14, brush200, New Rectangle(93, 12, 100, 20))
                 PrivateCheckBox.Show()
             End If
 
@@ -182,39 +195,47 @@ Public Class MyRoundPanel
         g.DrawImage(My.Resources.ReadCreateNoteClose, New Rectangle(roundWidth - 27, 16, 12, 12))  '绘制创建、修改关闭按钮
 
         g.FillRectangle(Brushes.White, New Rectangle(10, 40, roundWidth - 20, 420))
-        g.DrawRectangle(New Pen(New SolidBrush(Color.FromArgb(178, 178, 178))), New Rectangle(10, 40, roundWidth - 20, 420))
+        g.DrawRectangle(pen178, New Rectangle(10, 40, roundWidth - 20, 420))
 
         If _note.Id <> -1 Or isCreateEdit Then
-            g.DrawString("图片", New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(117, 91, 43)), New Rectangle(104, 470, 40, 20))
+            g.DrawString("图片", font14, brush117, New Rectangle(104, 470, 40, 20))
             If _VoiceIndex = 0 Then
                 g.DrawImage(My.Resources.ReadNoteCreateImageDisable, New Rectangle(77, 473, 24, 15))
                 g.DrawImage(My.Resources.ReadNoteRecording, New Rectangle(153, 468, 24, 24))
-                g.DrawRectangle(New Pen(New SolidBrush(Color.FromArgb(178, 178, 178))), New Rectangle(305, 467, 50, 24))
-                g.DrawString("取消", New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(315, 468, 40, 20))
+                g.DrawRectangle(pen178, New Rectangle(305, 467, 50, 24))
+                g.DrawString("取消", font14, brush51, New Rectangle(315, 468, 40, 20))
             Else
                 g.DrawImage(My.Resources.ReadNoteCreateImage, New Rectangle(77, 473, 24, 15))
                 g.DrawImage(My.Resources.ReadNoteCreateVoice, New Rectangle(153, 470, 12, 20))
-                g.DrawString("录音", New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(117, 91, 43)), New Rectangle(171, 470, 40, 20))
+                g.DrawString("录音", font14, brush117, New Rectangle(171, 470, 40, 20))
             End If
 
             If _hoverIndex = 1 Then
-                g.FillRectangle(New SolidBrush(Color.FromArgb(255, 255, 255)), New Rectangle(roundWidth - 59, 467, 50, 24))
+                g.FillRectangle(Brushes.White, New Rectangle(roundWidth - 59, 467, 50, 24))
             Else
-                g.FillRectangle(New SolidBrush(Color.FromArgb(244, 241, 236)), New Rectangle(roundWidth - 59, 467, 50, 24))
+                g.FillRectangle(brush244, New Rectangle(roundWidth - 59, 467, 50, 24))
             End If
             ' The delete button is drawn only when the current list item's Id is not -1, the same
             ' test the click handler uses.
             If _notes.Count > 0 AndAlso _notes(currentItem).Id <> -1 Then
-                g.DrawRectangle(New Pen(New SolidBrush(Color.FromArgb(178, 178, 178))), New Rectangle(roundWidth - 59 - 60, 467, 50, 24))
-                g.DrawString("删除", New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(roundWidth - 49 - 60, 468, 40, 20))
+                g.DrawRectangle(pen178, New Rectangle(roundWidth - 59 - 60, 467, 50, 24))
+                g.DrawString("删除", font14, brush51, New Rectangle(roundWidth - 49 - 60, 468, 40, 20))
             End If
             If _hoverIndex = 1 Then
-                g.FillRectangle(New SolidBrush(Color.FromArgb(255, 255, 255)), New Rectangle(roundWidth - 58, 468, 48, 22))
+                g.FillRectangle(Brushes.White, New Rectangle(roundWidth - 58, 468, 48, 22))
             End If
 
-            g.DrawRectangle(New Pen(New SolidBrush(Color.FromArgb(178, 178, 178))), New Rectangle(roundWidth - 59, 467, 50, 24))
-            g.DrawString("完成", New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(roundWidth - 49, 468, 40, 20))
+            g.DrawRectangle(pen178, New Rectangle(roundWidth - 59, 467, 50, 24))
+            g.DrawString("完成", font14, brush51, New Rectangle(roundWidth - 49, 468, 40, 20))
         End If
+        font16.Dispose()
+        font14.Dispose()
+        brush51.Dispose()
+        brush200.Dispose()
+        brush117.Dispose()
+        brush244.Dispose()
+        pen178.Dispose()
+        sFormat.Dispose()
     End Sub
 
     ''' <summary>
@@ -242,10 +263,11 @@ Public Class MyRoundPanel
         g.DrawLine(mPen, (x + 6), (y + height), (width + x - 6), (y + height))
         g.DrawLine(mPen, x, (y + 6), x, (y + height - 6))
         g.DrawLine(mPen, (x + width), (y + 6), (x + width), (y + height - 6))
-        g.DrawArc(mPen, x, y, 22, 11, 180, 90)   '绘制四角
+        g.DrawArc(mPen, x, y, 12, 12, 180, 90)   '绘制四角
         g.DrawArc(mPen, (x + width - 12), (y + height - 12), 12, 12, 360, 90)
         g.DrawArc(mPen, (x + width - 12), y, 12, 12, 270, 90)
         g.DrawArc(mPen, x, (y + height - 12), 12, 12, 90, 90)
+        mPen.Dispose()
     End Sub
 
     ''' <summary>
@@ -370,7 +392,7 @@ Public Class MyRoundPanel
                     Exit Sub
                 End If
                 Dim PictureFileDialog As New OpenFileDialog()
-                PictureFileDialog.Filter = "图片(*.jpg,*.jpeg,*.bmp,*.png)|*.JPG" '设定文件类型显示，每个可选类型必须用“|”分开
+                PictureFileDialog.Filter = "图片(*.jpg,*.jpeg,*.bmp,*.png)|*.JPG;*.JPEG;*.BMP;*.PNG" '设定文件类型显示，每个可选类型必须用“|”分开
                 PictureFileDialog.FilterIndex = 0 'FilterIndex 属性用于选择对话框的“文件类型”显示的筛选器的索引 
                 PictureFileDialog.RestoreDirectory = True '对话框在关闭前恢复当前目录
                 PictureFileDialog.Multiselect = True
@@ -432,6 +454,9 @@ Public Class MyRoundPanel
     End Sub
     Private Sub SoundRecording()
         If _VoiceIndex = 0 Then
+            If backgroundWorker.IsBusy Then
+                Exit Sub
+            End If
             ' Three seconds or less is rejected and the recording keeps running, so the user can
             ' stop it again later.
             If i2 * 60 + i3 <= 3 Then
@@ -534,11 +559,20 @@ Public Class MyRoundPanel
         ' duration in seconds. It is stored in SoundImageByte.
         Using bmpAudu As Bitmap = New Bitmap(240, 50)
             Dim bmpAu As Graphics = Graphics.FromImage(bmpAudu)
+            Dim auFont As New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel)
+            Dim auBrush51 As New SolidBrush(Color.FromArgb(51, 51, 51))
+            Dim auBrush100 As New SolidBrush(Color.FromArgb(100, 100, 100))
+            Dim auPen As New Pen(Color.FromArgb(178, 178, 178))
             bmpAu.FillRectangle(Brushes.White, New Rectangle(0, 0, 240, 50))
-            bmpAu.DrawRectangle(New Pen(New SolidBrush(Color.FromArgb(178, 178, 178))), New Rectangle(0, 0, 239, 49))
+            bmpAu.DrawRectangle(auPen, New Rectangle(0, 0, 239, 49))
             bmpAu.DrawImage(My.Resources.ReadNoteCreatePlay, New Rectangle(15, 9, 30, 30))
-            bmpAu.DrawString(attachment.AttachmentTitle, New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(51, 51, 51)), New Rectangle(60, 9, 170, 20))
-            bmpAu.DrawString(attachment.AttachmentAudioDuration, New System.Drawing.Font("微软雅黑", 14, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(60, 25, 170, 20))
+            bmpAu.DrawString(attachment.AttachmentTitle, auFont, auBrush51, New Rectangle(60, 9, 170, 20))
+            bmpAu.DrawString(attachment.AttachmentAudioDuration, auFont, auBrush100, New Rectangle(60, 25, 170, 20))
+            auFont.Dispose()
+            auBrush51.Dispose()
+            auBrush100.Dispose()
+            auPen.Dispose()
+            bmpAu.Dispose()
             Using stream As New MemoryStream()
                 bmpAudu.Save(stream, ImageFormat.Jpeg)
                 attachment.SoundImageByte = stream.ToArray()
@@ -577,9 +611,10 @@ Public Class MyRoundPanel
         Else
             timeLabel.Text = "0" + i2.ToString & ":" & i3.ToString
         End If
-        ' At exactly 300 seconds the timer stops and SoundRecording runs while _VoiceIndex is
-        ' still 0, so the recording is saved rather than dropped. 300 passes its "> 60 * 5" check.
-        If i2 * 60 + i3 = 60 * 5 Then
+        ' From 300 seconds on the timer stops and SoundRecording runs while _VoiceIndex is still 0,
+        ' with the time held at 300, so a late tick still saves the recording rather than dropping it.
+        If i2 * 60 + i3 >= 60 * 5 Then
+            i2 = 5 : i3 = 0
             timer.Enabled = False
             SoundRecording()
         End If
