@@ -120,13 +120,14 @@ Public Class MySearchHeadPanel
         MyBase.OnPaint(e)
         Dim gr As Graphics = e.Graphics
         gr.Clear(Me.BackColor)
-        Dim a As New Pen(Color.FromArgb(222, 214, 195))
-        '绘制文字
-        gr.DrawString("查找", New Font("微软雅黑", 24, System.Drawing.FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(150, 100, 150, 100))
-        '绘制线条
-        gr.DrawLine(a, 20, 160, 340, 160)
-        ' This draws a one-pixel border down the left edge for the full control height.
-        gr.DrawLine(New Pen(Color.FromArgb(209, 192, 165)), 0, 0, 0, Me.Height)
+        Using a As New Pen(Color.FromArgb(222, 214, 195)), f As New Font("微软雅黑", 24, System.Drawing.FontStyle.Regular, GraphicsUnit.Pixel), b As New SolidBrush(Color.FromArgb(100, 100, 100)), p As New Pen(Color.FromArgb(209, 192, 165))
+            '绘制文字
+            gr.DrawString("查找", f, b, New Rectangle(150, 100, 150, 100))
+            '绘制线条
+            gr.DrawLine(a, 20, 160, 340, 160)
+            ' This draws a one-pixel border down the left edge for the full control height.
+            gr.DrawLine(p, 0, 0, 0, Me.Height)
+        End Using
 
     End Sub
     ''' <summary>
