@@ -62,9 +62,9 @@ Public Class MySearchPanel
             End If
             Return
         End If
-        ' With no current-page matches, only the not-found message is drawn and the method
-        ' returns, so _searchList entries are not painted.
-        If _searchs.Count = 0 Then
+        ' With no current-page matches and no _searchList entries, only the not-found message
+        ' is drawn and the method returns.
+        If _searchs.Count = 0 AndAlso _searchList.Count = 0 Then
             '未找到
             Dim disText As String = searchText
             ' Terms over 11 characters show their first 10 plus "...": a 12-character term becomes
@@ -122,6 +122,11 @@ Public Class MySearchPanel
             g.DrawLine(New Pen(Color.FromArgb(&HDE, &HD6, &HC3)), 20, sPx, 340, sPx)
         End If
     End Sub
+    Private Shared Sub ReplaceFont(ByRef target As Font, value As Font)
+        Dim old As Font = target
+        target = value
+        old.Dispose()
+    End Sub
     ''' <summary>
     ''' Draws a title one character at a time, honouring &lt;sub&gt;, &lt;sup&gt;, &lt;span
     ''' style='...'&gt;, &lt;font face='...'&gt;, their closing tags and five entities. Each
@@ -142,29 +147,29 @@ Public Class MySearchPanel
         ' The loop counter is moved forward inside the body to skip over tags and entities.
         For i As Integer = 0 To temp.Length - 1
             Dim str = temp.Substring(i, 1)
-            ' Near the end of the string, Substring throws when fewer characters remain than a tag
-            ' needs. The catch falls through and the "<" is drawn as a literal character.
+            ' StartsWith does not throw near the end of the string, so a short tag there, such as
+            ' "</b>", is handled by the general tag branch below.
             Try
                 ' Sub and sup shift the glyph 4 px down or up and always use the base font,
                 ' ignoring span and font settings.
-                If str = "<" AndAlso temp.Substring(i, 5) = "<sub>" Then
-                    If temp.Split("<"c).Count <> temp.Split("<"c).Count Then Exit Try
+                If str = "<" AndAlso temp.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
+                    If temp.Split(New String() {"<sub>"}, StringSplitOptions.None).Length <> temp.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then Exit Try
                     subBelow = True
                     i += 4
                     Continue For
                 End If
-                If str = "<" AndAlso temp.Substring(i, 6) = "</sub>" Then
+                If str = "<" AndAlso temp.Substring(i).StartsWith("</sub>", StringComparison.Ordinal) Then
                     subBelow = False
                     i += 5
                     Continue For
                 End If
-                If str = "<" AndAlso temp.Substring(i, 5) = "<sup>" Then
-                    If temp.Split("<"c).Count <> temp.Split("<"c).Count Then Exit Try
+                If str = "<" AndAlso temp.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
+                    If temp.Split(New String() {"<sup>"}, StringSplitOptions.None).Length <> temp.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then Exit Try
                     subAbove = True
                     i += 4
                     Continue For
                 End If
-                If str = "<" AndAlso temp.Substring(i, 6) = "</sup>" Then
+                If str = "<" AndAlso temp.Substring(i).StartsWith("</sup>", StringComparison.Ordinal) Then
                     subAbove = False
                     i += 5
                     Continue For
@@ -209,6 +214,8 @@ Public Class MySearchPanel
                                             Dim t1 = temps(j).Split(":"c)(1)
                                             Select Case t0
                                                 Case "font-size"
+                                                    Dim sizeValue As Single
+                                                    If Not Single.TryParse(t1.Replace("px", ""), sizeValue) Then Continue For
                                                     fontSize = t1.Replace("px", "")
                                                     spanFlag = True
                                                     Continue For
@@ -248,19 +255,19 @@ Public Class MySearchPanel
             End Try
             ' Any other "&" is drawn as is.
             If str = "&" Then
-                If temp.Substring(i, 4) = "&lt;" Then
+                If temp.Substring(i).StartsWith("&lt;", StringComparison.Ordinal) Then
                     str = "<"
                     i += 3
-                ElseIf temp.Substring(i, 4) = "&gt;" Then
+                ElseIf temp.Substring(i).StartsWith("&gt;", StringComparison.Ordinal) Then
                     str = ">"
                     i += 3
-                ElseIf temp.Substring(i, 5) = "&amp;" Then
+                ElseIf temp.Substring(i).StartsWith("&amp;", StringComparison.Ordinal) Then
                     str = "&"
                     i += 4
-                ElseIf temp.Substring(i, 6) = "&nbsp;" Then
+                ElseIf temp.Substring(i).StartsWith("&nbsp;", StringComparison.Ordinal) Then
                     str = " "
                     i += 5
-                ElseIf temp.Substring(i, 6) = "&quot;" Then
+                ElseIf temp.Substring(i).StartsWith("&quot;", StringComparison.Ordinal) Then
                     str = """"
                     i += 5
                 End If
@@ -268,10 +275,14 @@ Public Class MySearchPanel
             ' Past 150 px, "..." is drawn once (subFlag) and the remaining characters are dropped.
             If x - startX < 150 Then
                 If subBelow Then
-                    g.DrawString(str, f14, New SolidBrush(fontColor), New Rectangle(x, y + 4, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(str, f14, br, New Rectangle(x, y + 4, 30, 30), sf)
+                    End Using
                     charSize = g.MeasureString(str, f14, 50, sf)
                 ElseIf subAbove Then
-                    g.DrawString(str, f14, New SolidBrush(fontColor), New Rectangle(x, y - 4, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(str, f14, br, New Rectangle(x, y - 4, 30, 30), sf)
+                    End Using
                     charSize = g.MeasureString(str, f14, 50, sf)
                 ElseIf fontFlag Then
                     ' The font style takes precedence over span, but the size still comes from the
@@ -285,7 +296,7 @@ Public Class MySearchPanel
                             ' points, rather than pixels.
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            drawFont = New Font(pfc.Families(0), CSng(fontSize))
+                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     ElseIf fontFace = "pinyin" Then
@@ -293,14 +304,17 @@ Public Class MySearchPanel
                         Try
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            drawFont = New Font(pfc.Families(0), CSng(fontSize))
+                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     Else
-                        drawFont = New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel)
+                        ReplaceFont(drawFont, New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
-                    g.DrawString(str, drawFont, New SolidBrush(fontColor), New Rectangle(x, y, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(str, drawFont, br, New Rectangle(x, y, 30, 30), sf)
+                    End Using
                     charSize = g.MeasureString(str, drawFont, 50, sf)
+                    drawFont.Dispose()
                 ElseIf spanFlag Then
                     Dim drawFont As Font = New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel)
                     If fontFace = "sjqy" Then
@@ -308,7 +322,7 @@ Public Class MySearchPanel
                         Try
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            drawFont = New Font(pfc.Families(0), CSng(fontSize))
+                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     ElseIf fontFace = "pinyin" Then
@@ -316,16 +330,21 @@ Public Class MySearchPanel
                         Try
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            drawFont = New Font(pfc.Families(0), CSng(fontSize))
+                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     Else
-                        drawFont = New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel)
+                        ReplaceFont(drawFont, New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
-                    g.DrawString(str, drawFont, New SolidBrush(fontColor), New Rectangle(x, y, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(str, drawFont, br, New Rectangle(x, y, 30, 30), sf)
+                    End Using
                     charSize = g.MeasureString(str, drawFont, 50, sf)
+                    drawFont.Dispose()
                 Else
-                    g.DrawString(str, f14, New SolidBrush(fontColor), New Rectangle(x, y, 30, 30), sf)
+                    Using br As New SolidBrush(fontColor)
+                        g.DrawString(str, f14, br, New Rectangle(x, y, 30, 30), sf)
+                    End Using
                     charSize = g.MeasureString(str, f14, 50, sf)
                 End If
                 ' MeasureString ignores trailing spaces by default, so a lone space measures near
@@ -342,7 +361,9 @@ Public Class MySearchPanel
             Else
                 If Not subFlag Then
                     subFlag = True
-                    g.DrawString("...", f14, New SolidBrush(strColor), New Rectangle(x, y, 30, 30), sf)
+                    Using br As New SolidBrush(strColor)
+                        g.DrawString("...", f14, br, New Rectangle(x, y, 30, 30), sf)
+                    End Using
                 End If
             End If
         Next
@@ -394,6 +415,7 @@ Public Class MySearchPanel
         End If
         If _searchs.Count > 0 Then
             For i As Integer = 0 To _searchs.Count - 1
+                If _searchs(i).IndexOf(searchText) < 0 Then Continue For
                 tmpRec.Location = New Point(20, sPx + 20)
                 If tmpRec.Contains(e.X, e.Y) Then
                     RaiseEvent LoadSearchResultOnClick(Me, i)
@@ -402,7 +424,7 @@ Public Class MySearchPanel
                 sPx += 60
             Next
             '或者更多
-            sPx += 60
+            If sPx <> 60 Then sPx += 60
         End If
         If _searchList.Count > 0 Then
             For i As Integer = 0 To _searchList.Count - 1
