@@ -381,6 +381,7 @@ Public Class Note
         dict.TryGetValue("START_PATH", objNote.StartPath)
         dict.TryGetValue("END_PATH", objNote.EndPath)
         dict.TryGetValue("SAVE_DATE", objNote.SaveDate)
+        dict.TryGetValue("IS_DELETE", objNote.IsDelete)
         dict.TryGetValue("IS_PUBLIC", objNote.IsPublic)
         dict.TryGetValue("SELECTED_CONTENT", objNote.SelectionContent)
         dict.TryGetValue("FILE_URL", objNote.FileUrl)
@@ -477,14 +478,14 @@ Public Class Note
         ' The creator is taken to be the note's user_id.
         objNote.CreatorId = jobj("user_id").ToString()
         ' nick_name is optional; without it the nickname set at construction stays.
-        If jobj.ToString().Contains("nick_name") Then
+        If jobj("nick_name") IsNot Nothing Then
             objNote.CreatorNickName = jobj("nick_name").ToString()
         End If
 
         ' Absent counts default to 0. IIf evaluates both branches, which does no harm here because
         ' indexing a missing key returns Nothing rather than throwing.
-        objNote.ImageCount = IIf(jobj.ToString().Contains("image_count"), jobj("image_count"), 0)
-        objNote.AudioCount = IIf(jobj.ToString().Contains("audio_count"), jobj("audio_count"), 0)
+        objNote.ImageCount = IIf(jobj("image_count") IsNot Nothing, jobj("image_count"), 0)
+        objNote.AudioCount = IIf(jobj("audio_count") IsNot Nothing, jobj("audio_count"), 0)
         ''读取附件
         tokens = jobj("attachments")
 
