@@ -233,11 +233,13 @@ Public Class NoteImageForm
         Else
             Return
         End If
+        Dim oldImage As Image = img_ori
         img_ori = Image.FromFile(IO.Path.Combine(GM.userDataPath, Me.currentBook.BookId, "imagefile", "IMAGE", uuidArray(index) + ".jpg"))
         pictureBox.Tag = index.ToString()
         Me.pageLabel.Text = (index + 1) & "/" & uuidArray.Count
         zoomtime = 0
         ZoomPicture()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     Private Sub pictureBox_MouseUp(sender As Object, e As MouseEventArgs)
@@ -247,5 +249,13 @@ Public Class NoteImageForm
     Private Sub pictureBox_MouseEnter(sender As Object, e As EventArgs) Handles pictureBox.MouseEnter
         pictureBox.Focus()
         OperateClass.resetPic(pictureBox)
+    End Sub
+
+    Private Sub NoteImageForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        pictureBox.Image = Nothing
+        If img_ori IsNot Nothing Then
+            img_ori.Dispose()
+            img_ori = Nothing
+        End If
     End Sub
 End Class
