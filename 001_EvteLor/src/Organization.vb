@@ -37,14 +37,12 @@ Public Class Organization
     End Property
 
     ''' <summary>
-    ''' Deletes every row before inserting, so the table keeps at most this one organization. Any
+    ''' Inserts the row, then deletes every other row, so the table keeps at most this one organization. Any
     ''' exception is discarded, so callers cannot tell whether the row was written.
     ''' </summary>
     Public Shared Sub SaveOrg(ByVal AccessSecret As String, ByVal AccessId As String, ByVal Org_ID As String)
         Try
-            Dim sqlstring = "Delete from T_ORGANIZATION where 1=1"
-            DBM.DBQuery(DBM.GetConnection("DS_MBP"), sqlstring)
-            sqlstring = "INSERT INTO T_ORGANIZATION" _
+            Dim sqlstring = "INSERT INTO T_ORGANIZATION" _
                 & "(ORGANIZATION_ID,ACCESS_ID,ACCESS_SECRET " & _
                 ")  VALUES( :Orj_ID, :accessId, :accessSecret)"
             ' The keys must match the named placeholders in the INSERT text.
@@ -53,6 +51,8 @@ Public Class Organization
             args("accessId") = AccessId
             args("accessSecret") = AccessSecret
             DBM.DBUpdate(DBM.GetConnection("DS_MBP"), sqlstring, args)
+            sqlstring = "Delete from T_ORGANIZATION where ID <> (SELECT MAX(ID) FROM T_ORGANIZATION)"
+            DBM.DBQuery(DBM.GetConnection("DS_MBP"), sqlstring)
         Catch ex As Exception
         End Try
     End Sub
