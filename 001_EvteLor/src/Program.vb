@@ -4,7 +4,7 @@ Imports Awesomium.Core
 
 Module Program
 
-    Private Declare Auto Function EnumChildWindows Lib "user32.dll" (ByVal hWndParent As IntPtr, ByVal lpEnumFunc As EnumWindowsProc, ByVal lParam As Integer) As Boolean
+    Private Declare Auto Function EnumChildWindows Lib "user32.dll" (ByVal hWndParent As IntPtr, ByVal lpEnumFunc As EnumWindowsProc, ByVal lParam As IntPtr) As Boolean
     Private Delegate Function EnumWindowsProc(ByVal hWnd As IntPtr, ByVal lParam As IntPtr) As Boolean
 
     ''' <summary>
@@ -18,10 +18,14 @@ Module Program
             ' Ignore the current process 
             If process.Id <> current.Id Then
                 ' Make sure that the process is running from the exe file. 
-                If Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\\") = current.MainModule.FileName Then
-                    ' Return the other process instance. 
-                    Return process
-                End If
+                Try
+                    If Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\\") = process.MainModule.FileName Then
+                        ' Return the other process instance. 
+                        Return process
+                    End If
+                Catch ex As Exception
+                    ' Another user's or an elevated process: its modules can't be read, so it isn't this session's instance.
+                End Try
             End If
         Next
         ' No other instance was found, return null. 
@@ -188,6 +192,7 @@ Module Program
 
                     ' This blocks until the main form closes. Everything below runs after exit.
                     Application.Run(New MainFormBeautiful)
+                    GC.KeepAlive(mutex)
 
 
                     ' Progress and reading time are uploaded one item at a time, and only if the
