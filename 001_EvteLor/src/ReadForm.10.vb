@@ -28,6 +28,11 @@ Partial Public Class ReadForm
 
         '判断播放器是否打开 需要保存的时候，创建视频资料
         Try
+            ' In the content view, ids the link lacks are taken from the current page.
+            If Me.ViewStatus = ViewOnResult.ContentResult Then
+                If mediaUrl.SectionId Is Nothing AndAlso currentSection.SectionId <> "" Then mediaUrl.SectionId = currentSection.SectionId
+                If mediaUrl.FileId Is Nothing AndAlso Me.currentFileId <> "" Then mediaUrl.FileId = Me.currentFileId
+            End If
             ' A video record is built only when both ids are present. If it cannot be built, for
             ' example with no current chapter, the video still plays without saving.
             If mediaUrl.SectionId IsNot Nothing AndAlso mediaUrl.FileId IsNot Nothing Then
@@ -107,11 +112,6 @@ Partial Public Class ReadForm
 
         End If
 
-        ' The section and file ids are copied into mediaUrl only in the content view.
-        If Me.ViewStatus = ViewOnResult.ContentResult Then
-            mediaUrl.SectionId = currentSection.SectionId
-            mediaUrl.FileId = Me.currentFileId
-        End If
     End Sub
 
 
@@ -248,10 +248,9 @@ Partial Public Class ReadForm
                 currentNote = Nothing
             End If
         Catch ex As Exception
-
+            Return Nothing
         End Try
-        ' If parsing throws, the partly filled note is still returned. Only the empty-result and
-        ' "-1" cases return Nothing.
+        ' If parsing throws, Nothing is returned, as in the empty-result and "-1" cases.
         Return tmpNote
     End Function
 
