@@ -41,9 +41,10 @@ Partial Public Class ReadForm
             ListBlackLabel.Left = ContentBrowser.Left + ShadeDisplayPanel.Width + 22
 
             '清除还没消失的Panel的所有图片
-            For i As Integer = 0 To ImagePanel.Controls.Count - 1
+            For i As Integer = ImagePanel.Controls.Count - 1 To 0 Step -1
                 Dim pic As PictureBox = ImagePanel.Controls(i)
                 RemoveHandler pic.Click, AddressOf BlackThumbnailOnClick
+                pic.Dispose()
             Next
             ImagePanel.Controls.Clear()
 
@@ -88,9 +89,10 @@ Partial Public Class ReadForm
             Dim tempWidth As Integer = 72
             Dim tempMargin As Integer = 20
             Dim total As Integer = (tempWidth + tempMargin) * currentBlacks.Count - tempMargin
-            ' Thumbnails from index blackScroll onward are laid out again from x=0 at a pitch of
+            ' Thumbnails are laid out again so that index blackScroll sits at x=0, at a pitch of
             ' 72+20=92 pixels.
-            For i As Integer = blackScroll To ImagePanel.Controls.Count - 1
+            tempLeft -= blackScroll * (tempWidth + tempMargin)
+            For i As Integer = 0 To ImagePanel.Controls.Count - 1
                 Dim pic As PictureBox = ImagePanel.Controls(i)
                 pic.Left = tempLeft
                 tempLeft += tempWidth + tempMargin
@@ -109,7 +111,8 @@ Partial Public Class ReadForm
             Dim tempWidth As Integer = 72
             Dim tempMargin As Integer = 20
             Dim total As Integer = (tempWidth + tempMargin) * currentBlacks.Count - tempMargin
-            For i As Integer = blackScroll To ImagePanel.Controls.Count - 1
+            tempLeft -= blackScroll * (tempWidth + tempMargin)
+            For i As Integer = 0 To ImagePanel.Controls.Count - 1
                 Dim pic As PictureBox = ImagePanel.Controls(i)
                 pic.Left = tempLeft
                 tempLeft += tempWidth + tempMargin
@@ -135,8 +138,9 @@ Partial Public Class ReadForm
     Private Sub ListPicPanel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ListPicPanel.Paint
 
         Dim Des As Graphics = e.Graphics
-        Dim PenOrg As New Pen(Color.FromArgb(235, 235, 235))
-        Des.DrawLine(PenOrg, 0, 40, Me.Width, 40)
+        Using PenOrg As New Pen(Color.FromArgb(235, 235, 235))
+            Des.DrawLine(PenOrg, 0, 40, Me.Width, 40)
+        End Using
 
     End Sub
 
@@ -144,7 +148,9 @@ Partial Public Class ReadForm
     Private Sub NoteInfoListFocusPanel_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs)
 
         Dim Des As Graphics = e.Graphics
-        Des.DrawRectangle(New Pen(New SolidBrush(Color.FromArgb(178, 178, 178))), New Rectangle(0, 0, 293, 461))
+        Using br As New SolidBrush(Color.FromArgb(178, 178, 178)), pn As New Pen(br)
+            Des.DrawRectangle(pn, New Rectangle(0, 0, 293, 461))
+        End Using
 
     End Sub
 
@@ -207,7 +213,9 @@ Partial Public Class ReadForm
     '在资源容器panel左边绘制分隔线
     Private Sub ResourceFocusPanel_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles ResourceFocusPanel.Paint
 
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(209, 192, 165)), 0, 0, 0, Me.Height)
+        Using pn As New Pen(Color.FromArgb(209, 192, 165))
+            e.Graphics.DrawLine(pn, 0, 0, 0, Me.Height)
+        End Using
 
     End Sub
 
@@ -655,7 +663,8 @@ Partial Public Class ReadForm
         End If
 
         '录音时长达到300秒则停止录音
-        If (minTime * 60 + sedTime) = 300 Then
+        If (minTime * 60 + sedTime) >= 300 Then
+            minTime = 5 : sedTime = 0
             TimerRecord.Enabled = False
             SoundRecording()
         End If
