@@ -261,22 +261,24 @@ Partial Public Class ReadForm
         g = e.Graphics
         g.Clear(Color.FromArgb(225, 225, 225))
         ' The layout here must stay in step with the hit areas in RecordPanel_Click.
-        If _VoiceIndex = 0 Then
-            g.DrawImage(My.Resources.ReadNoteRecording, New Rectangle(44, 8, 24, 24))
-            g.DrawString("正在录音", New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(117, 91, 43)), New Rectangle(75, 10, 80, 20))
+        Using f14 As New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), br As New SolidBrush(Color.FromArgb(117, 91, 43)), pn As New Pen(Color.FromArgb(117, 91, 43))
+            If _VoiceIndex = 0 Then
+                g.DrawImage(My.Resources.ReadNoteRecording, New Rectangle(44, 8, 24, 24))
+                g.DrawString("正在录音", f14, br, New Rectangle(75, 10, 80, 20))
 
-            g.DrawRectangle(New System.Drawing.Pen(New SolidBrush(Color.FromArgb(117, 91, 43))), New Rectangle(RecordPanel.Width - 175, 9, 50, 24))
-            g.DrawString("取消", New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(117, 91, 43)), New Rectangle(RecordPanel.Width - 165, 10, 40, 20))
+                g.DrawRectangle(pn, New Rectangle(RecordPanel.Width - 175, 9, 50, 24))
+                g.DrawString("取消", f14, br, New Rectangle(RecordPanel.Width - 165, 10, 40, 20))
 
-            g.DrawRectangle(New System.Drawing.Pen(New SolidBrush(Color.FromArgb(117, 91, 43))), New Rectangle(RecordPanel.Width - 115, 9, 50, 24))
-            g.DrawString("完成", New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(117, 91, 43)), New Rectangle(RecordPanel.Width - 105, 10, 40, 20))
-        Else
-            g.DrawRectangle(New System.Drawing.Pen(New SolidBrush(Color.FromArgb(117, 91, 43))), New Rectangle(RecordPanel.Width - 115, 9, 50, 24))
-            g.DrawString("取消", New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(117, 91, 43)), New Rectangle(RecordPanel.Width - 105, 10, 40, 20))
+                g.DrawRectangle(pn, New Rectangle(RecordPanel.Width - 115, 9, 50, 24))
+                g.DrawString("完成", f14, br, New Rectangle(RecordPanel.Width - 105, 10, 40, 20))
+            Else
+                g.DrawRectangle(pn, New Rectangle(RecordPanel.Width - 115, 9, 50, 24))
+                g.DrawString("取消", f14, br, New Rectangle(RecordPanel.Width - 105, 10, 40, 20))
 
-            g.DrawImage(My.Resources.ReadNoteCreateVoice, New Rectangle(50, 10, 12, 20))
-            g.DrawString("录音", New Font("微软雅黑", 14, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Color.FromArgb(117, 91, 43)), New Rectangle(75, 10, 40, 20))
-        End If
+                g.DrawImage(My.Resources.ReadNoteCreateVoice, New Rectangle(50, 10, 12, 20))
+                g.DrawString("录音", f14, br, New Rectangle(75, 10, 40, 20))
+            End If
+        End Using
     End Sub
 
     ''' <summary>
@@ -289,10 +291,10 @@ Partial Public Class ReadForm
         Dim rect1 As New Rectangle(45, 8, 75, 35)
 
         ' Matches the cancel box drawn at Width - 175 while recording.
-        Dim rect2 As New Rectangle(RecordPanel.Width - 170, 9, 50, 24)
-        ' Matches the box drawn at Width - 115 in both states; for a panel 400 wide the box spans
-        ' x 285 to 335 and the hit area spans 290 to 340.
-        Dim rect3 As New Rectangle(RecordPanel.Width - 110, 9, 50, 24)
+        Dim rect2 As New Rectangle(RecordPanel.Width - 175, 9, 50, 24)
+        ' Matches the box drawn at Width - 115 in both states; for a panel 400 wide the box and
+        ' the hit area both span x 285 to 335.
+        Dim rect3 As New Rectangle(RecordPanel.Width - 115, 9, 50, 24)
         If rect1.Contains(e.X, e.Y) Then
             SoundRecording()
         ElseIf _VoiceIndex = 0 AndAlso rect3.Contains(e.X, e.Y) Then
