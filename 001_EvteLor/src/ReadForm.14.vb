@@ -43,9 +43,8 @@ Partial Public Class ReadForm
         Else
             '处理用户选择的颜色标记
             Try
-                ' newNote stays an empty Note if no branch below assigns it, such as a highlight
-                ' that isn't fully selected when Panel_MoreLight.Tag is Nothing. Any exception in
-                ' this branch is swallowed and the editor doesn't open.
+                ' Every branch below that goes on to the editor assigns newNote. Any exception in
+                ' this branch shows a message and the editor doesn't open.
                 Dim newNote As New Note
                 If currentNote IsNot Nothing AndAlso currentNote.Id = -1 Then
                     ContentBrowser.ExecuteJavascript(String.Format("MIMarkManager.deleteMark('{0}')", currentNote.MarkId))
@@ -64,8 +63,9 @@ Partial Public Class ReadForm
 
                 ElseIf Panel_Note.Tag IsNot Nothing Then
                     Dim existNote As Note = Panel_Note.Tag
-                    ' A highlight ("H") becomes a note. Its own range is kept only when the whole
-                    ' highlight was selected. Otherwise the range comes from Panel_MoreLight.Tag.
+                    ' A highlight ("H") becomes a note. Its own range is kept when the whole
+                    ' highlight was selected or Panel_MoreLight.Tag is empty. Otherwise the range
+                    ' comes from Panel_MoreLight.Tag.
                     If existNote.NoteType = "H" Then
                         ContentBrowser.ExecuteJavascriptWithResult(String.Format("MIMarkManager.deleteMark('{0}')", existNote.MarkId))
                         If existNote.IsSelectAllHighlight = True Then
@@ -73,6 +73,8 @@ Partial Public Class ReadForm
                         ElseIf Panel_MoreLight.Tag IsNot Nothing Then
                             Dim MoreLight As Dictionary(Of String, Object) = Panel_MoreLight.Tag
                             newNote = CreateNote(MoreLight("startOffset"), MoreLight("endOffset"), "N", False)
+                        Else
+                            newNote = CreateNote(existNote.StartPath, existNote.EndPath, "N", False)
                         End If
                     Else
                         ' Here Panel_Menu.Tag is read as a dictionary with startOffset and
@@ -108,6 +110,8 @@ Partial Public Class ReadForm
                 _noteCreatePanel.CreateNotes(ContentBrowser.Width - ShadeDisplayPanel.Width - SystemInformation.VerticalScrollBarWidth - 18,
                                              True, currentBook.BookId, 0, newNote, Nothing)
             Catch ex As Exception
+                _noteCreatePanel.Hide()
+                MessageBox.Show("打开笔记编辑失败", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 
