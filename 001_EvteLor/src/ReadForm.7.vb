@@ -181,7 +181,7 @@ Partial Public Class ReadForm
 
     Private Sub OnMIBAudioRecordCallback(ByVal urlstring As String)
         Dim a() As String = urlstring.Split("&")
-        contentid = a(1)
+        If a.Length > 1 Then contentid = a(1)
 
         Dim uri As New Uri(urlstring)
         Dim queryString As NameValueCollection = HttpUtility.ParseQueryString(uri.Query)
@@ -240,7 +240,7 @@ Partial Public Class ReadForm
         Dim title = queryString("androidZoomLevel")
         Dim theUri As String
 
-        theUri = String.Format("{0}/{1}/location?lat={2}&lng={3}&title={4}&androidZoomLevel={5}", GM.theServerPrefix, GetCurrentBookId(), sectionCode, fileDescName, thepageno, title)
+        theUri = New Uri(String.Format("{0}/{1}/location?lat={2}&lng={3}&title={4}&androidZoomLevel={5}", GM.theServerPrefix, GetCurrentBookId(), Uri.EscapeDataString(sectionCode & ""), Uri.EscapeDataString(fileDescName & ""), Uri.EscapeDataString(thepageno & ""), Uri.EscapeDataString(title & ""))).ToString()
         ' When a "_blank" page is already open in the sub browser, the map opens in its own
         ' browser so that page is kept.
         If SubContentBrowser.Visible Then
@@ -496,6 +496,12 @@ Partial Public Class ReadForm
                 documentAndJSObjectReady = 2
             ElseIf str = "_self" Then
 
+                If href.IndexOf("/") = -1 Then
+                    path1 = href.Split("s")
+                    href = "/" & path1(0) & "/" & path(0)
+                ElseIf Not href.StartsWith("/") Then
+                    href = "/" & href
+                End If
                 theurl = String.Format("/{0}{1}", currentBook.BookId, href)
                 realUrl = New Uri(ContentBrowser.Source, theurl).ToString
                 ' The current page is captured before navigation replaces it.
