@@ -240,25 +240,24 @@ Partial Public Class ReadForm
         richText.Clear()
         For i As Integer = 0 To straS.Length - 1
             str = straS.Substring(i, 1)
-            ' A Substring that would run past the end of the title throws here and is swallowed. A
-            ' "<" too near the end, or one with no later ">", therefore falls through and is
-            ' written as a literal character.
+            ' A "<" with no later ">" falls through and is written as a literal character. A short
+            ' tag near the end, such as "</b>", is consumed like any other tag.
             Try
                 ' Each tag is consumed by moving i onto its last character, and the loop's own
                 ' step then lands just past it, so "<sub>" (5 characters) needs i + 4.
-                If str = "<" AndAlso straS.Substring(i, 5) = "<sub>" AndAlso straS.Split("<").Count = straS.Split("<").Count Then
+                If str = "<" AndAlso straS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) AndAlso straS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
                     isSub = True
                     i = i + 4
                     Continue For
-                ElseIf str = "<" AndAlso straS.Substring(i, 6) = "</sub>" Then
+                ElseIf str = "<" AndAlso straS.Substring(i).StartsWith("</sub>", StringComparison.Ordinal) Then
                     isSub = False
                     i = i + 5
                     Continue For
-                ElseIf str = "<" AndAlso straS.Substring(i, 5) = "<sup>" AndAlso straS.Split("<").Count = straS.Split("<").Count Then
+                ElseIf str = "<" AndAlso straS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) AndAlso straS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
                     isSup = True
                     i = i + 4
                     Continue For
-                ElseIf str = "<" AndAlso straS.Substring(i, 6) = "</sup>" Then
+                ElseIf str = "<" AndAlso straS.Substring(i).StartsWith("</sup>", StringComparison.Ordinal) Then
                     isSup = False
                     i = i + 5
                     Continue For
@@ -379,19 +378,19 @@ Partial Public Class ReadForm
             ' Entities are decoded one at a time, with the index moved onto the entity's last
             ' character; for example, "&amp;" advances by 4.
             If str = "&" Then
-                If straS.Substring(i, 4) = "&lt;" Then
+                If straS.Substring(i).StartsWith("&lt;", StringComparison.Ordinal) Then
                     str = "<"
                     i = i + 3
-                ElseIf straS.Substring(i, 4) = "&gt;" Then
+                ElseIf straS.Substring(i).StartsWith("&gt;", StringComparison.Ordinal) Then
                     str = ">"
                     i = i + 3
-                ElseIf straS.Substring(i, 5) = "&amp;" Then
+                ElseIf straS.Substring(i).StartsWith("&amp;", StringComparison.Ordinal) Then
                     str = "&"
                     i = i + 4
-                ElseIf straS.Substring(i, 6) = "&nbsp;" Then
+                ElseIf straS.Substring(i).StartsWith("&nbsp;", StringComparison.Ordinal) Then
                     str = " "
                     i = i + 5
-                ElseIf straS.Substring(i, 6) = "&quot;" Then
+                ElseIf straS.Substring(i).StartsWith("&quot;", StringComparison.Ordinal) Then
                     str = """"
                     i = i + 5
                 End If
