@@ -538,10 +538,10 @@ Partial Public Class ReadForm
         ' text column becomes 800, then 17 is added for the scrollbar, so 977 goes back to 817.
         ShadeWidth = ShadeWidth - ShadeWidth / 6
         ShadeDisplayPanel.Width = ShadeDisplayPanel.Width - ShadeDisplayPanel.Width / 6
-        ' The fixed 17 is added back in place of the scrollbar width.
-        ContentBrowser.Width = (ContentBrowserWidth - ContentBrowserWidth / 6) + 17
+        ' The scrollbar width is added back.
+        ContentBrowser.Width = (ContentBrowserWidth - ContentBrowserWidth / 6) + SystemInformation.VerticalScrollBarWidth
 
-        ResourcesContentBrowser.Width = (ResourcesContentBrowserWidth - ResourcesContentBrowserWidth / 6) + 17
+        ResourcesContentBrowser.Width = (ResourcesContentBrowserWidth - ResourcesContentBrowserWidth / 6) + SystemInformation.VerticalScrollBarWidth
         _ResourcesHeadPanel.Width = ResourcesContentBrowser.Width
         ResourceFocusPanel.Width = ResourcesContentBrowser.Width + 1
 
