@@ -127,9 +127,9 @@ Public Class ReadProgress
         Dim prg = GetById(Me.Id)
         If prg Is Nothing Then
             sql = "INSERT INTO T_READ_PROGRESS(ID,BOOK_ID,CHAPTER_ID,SECTION_ID,FILE_ID,FILE_URL,LAST_EXIT_PERCENT,SYNC_FLAG,SYNC_TIME) VALUES(:id,:bookid,:chapterId,:sectionId,:fileId,:fileUrl,:lastExitPercent,:SyncFlag,:SyncTime)"
-        ElseIf Me.LastExitPercent > prg.LastExitPercent Then
+        ElseIf Val(Me.LastExitPercent) > Val(prg.LastExitPercent) Then
             ' The update runs only when the new LastExitPercent compares greater than the stored
-            ' one as a String. An equal or smaller value leaves sql empty, and nothing is written.
+            ' one as a number. An equal or smaller value leaves sql empty, and nothing is written.
             sql = "UPDATE T_READ_PROGRESS SET ID= :id,BOOK_ID= :bookid,CHAPTER_ID= :chapterId,SECTION_ID= :sectionId,FILE_ID= :fileId,FILE_URL= :fileUrl,LAST_EXIT_PERCENT= :lastExitPercent,SYNC_FLAG= :SyncFlag,SYNC_TIME= :SyncTime WHERE ID= :id "
         End If
         If Not sql = "" Then
