@@ -103,6 +103,7 @@ Public Class Section
         Dim sql As String = "SELECT SECTION_ID FROM T_SECTION WHERE CHAPTER_ID = ? " _
                             & "AND FILE_URL = ?"
         dictSection = DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), sql, New Object() {chapterId, fileUrl})
+        If dictSection Is Nothing Then Return Nothing
         Return dictSection("SECTION_ID").ToString
     End Function
 
@@ -110,6 +111,7 @@ Public Class Section
         Dim dictSection As IDictionary(Of String, Object) = Nothing
         Dim sql As String = "SELECT FILE_URL FROM T_FILE WHERE FILE_ID = ?"
         dictSection = DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), sql, New Object() {fileId})
+        If dictSection Is Nothing Then Return Nothing
         Return dictSection("FILE_URL").ToString
     End Function
 
