@@ -16,7 +16,7 @@ Public Class UserBehavior
         End If
         Dim existingDict = GetByDataId(FileId)
         Dim sql = ""
-        If existingDict.Count = 0 Then
+        If existingDict Is Nothing OrElse existingDict.Count = 0 Then
             sql = "INSERT INTO T_USER_BEHAVIOR" _
                 + "(USER_ID,BOOK_ID,CHAPTER_ID,SECTION_ID,FILE_ID,DEVICE_CODE,DATA_TYPE,DATA_CONTENT,ACTIVITY_TYPE,ACTIVITY_TITLE,ACTIVITY_SCORE,IS_SYNC,IS_DELETE,SYNC_FLAG,PROGRESS,DURATION,BEHAVIOR_TYPE,ENTER_TIME,EXIT_TIME,CREATE_TIME,LAST_UPDATE_TIME,FILE_URL,RESERVED_FLAG,RESERVED_TYPE)" _
                 + "VALUES(" _
