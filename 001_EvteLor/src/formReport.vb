@@ -84,6 +84,10 @@ Public Class FormReport
         mh.SetHook()
     End Sub
 
+    Private Sub FormReport_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        mh.UnHook()
+    End Sub
+
     Private Sub pane_Head_MouseDown(sender As Object, e As MouseEventArgs)
         bFormDragging = True
         oPointClicked = New Point(e.X, e.Y)
