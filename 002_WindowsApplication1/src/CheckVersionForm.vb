@@ -89,8 +89,8 @@ Public Class CheckVersionForm
 
 
     Private Sub CanceBtn_Click(sender As Object, e As EventArgs) Handles CanceBtn.Click
-        DownloadCenter.Instance.CancelTask()
         Me.Close()
+        If Not Me.Visible Then DownloadCenter.Instance.CancelTask()
     End Sub
 
     Private Sub StartBtn_Click(sender As Object, e As EventArgs) Handles StartBtn.Click
