@@ -41,7 +41,9 @@ Public Class DownloadCenter
         SyncLock _tasks
             _isRunning = False
             _tasks.Clear()
-            _downloadingTasks.Clear()
+            SyncLock _downloadingTasks
+                _downloadingTasks.Clear()
+            End SyncLock
             Monitor.PulseAll(_tasks)
         End SyncLock
     End Sub
@@ -74,7 +76,9 @@ Public Class DownloadCenter
         End SyncLock
         SyncLock _downloadingTasks
             For Each item In _downloadingTasks
-                item.Status = DownloadTaskInfo.StatusCode.Cancelled
+                SyncLock item
+                    item.Status = DownloadTaskInfo.StatusCode.Cancelled
+                End SyncLock
                 RaiseEvent DownloadStatusChangeEvent(Me, item)
             Next
         End SyncLock
@@ -90,16 +94,18 @@ Public Class DownloadCenter
                 Return
             End If
             SyncLock _tasks
-                If _tasks.Count = 0 Then
+                While _tasks.Count = 0 AndAlso _isRunning
                     ' Wait releases the lock on _tasks until AddTask or StopAll pulses it.
                     Monitor.Wait(_tasks)
-                End If
+                End While
                 ' StopAll clears the queue and pulses every waiter, so the flag must be read again
                 ' after waking before a task is taken.
                 If _isRunning = False Then Exit Do
                 item = _tasks(0)
                 _tasks.RemoveAt(0)
-                _downloadingTasks.Add(item)
+                SyncLock _downloadingTasks
+                    _downloadingTasks.Add(item)
+                End SyncLock
             End SyncLock
 
             stm_src = Nothing
@@ -107,7 +113,7 @@ Public Class DownloadCenter
             req = Nothing
             resp = Nothing
             Try
-                item.Status = DownloadTaskInfo.StatusCode.Init
+                SetStatusUnlessCancelled(item, DownloadTaskInfo.StatusCode.Init)
                 RaiseEvent DownloadStatusChangeEvent(Me, item)
                 Dim orgLen As Long = 0
                 req = CType(WebRequest.Create(item.FileUrlString), HttpWebRequest)
@@ -140,7 +146,8 @@ Public Class DownloadCenter
 
                 resp = CType(req.GetResponse(), HttpWebResponse)
                 If (resp.StatusCode = HttpStatusCode.OK) Or (resp.StatusCode = HttpStatusCode.PartialContent) Then
-                    item.Status = DownloadTaskInfo.StatusCode.TotalLengthDetected
+                    If resp.StatusCode = HttpStatusCode.OK Then orgLen = 0
+                    SetStatusUnlessCancelled(item, DownloadTaskInfo.StatusCode.TotalLengthDetected)
                     ' With 4,000 bytes on disk and a ContentLength of 6,000, TotalLength is 10,000
                     ' and DownloadedLength starts at 4,000.
                     item.TotalLength = resp.ContentLength + orgLen
@@ -154,7 +161,7 @@ Public Class DownloadCenter
                 End If
 
                 stm_src = resp.GetResponseStream()
-                If File.Exists(item.TargetFileName) Then
+                If orgLen > 0 Then
                     ' OpenWrite keeps the existing bytes. The seek places new data after them, at
                     ' the same offset the range request asked for.
                     stm_target = File.OpenWrite(item.TargetFileName)
@@ -168,7 +175,7 @@ Public Class DownloadCenter
                 Dim loop_len As Integer = 0
                 Dim tickspeed As Long = My.Computer.Clock.TickCount
                 Dim tickold As Long = My.Computer.Clock.TickCount
-                item.Status = DownloadTaskInfo.StatusCode.DownloadedLengthChanged
+                SetStatusUnlessCancelled(item, DownloadTaskInfo.StatusCode.DownloadedLengthChanged)
                 Do
                     Application.DoEvents()
                     ' CancelTask's Cancelled status stops this loop before the next read. Bytes
@@ -239,6 +246,9 @@ Public Class DownloadCenter
                 If (resp IsNot Nothing) Then
                     resp.Close()
                 End If
+                SyncLock _downloadingTasks
+                    _downloadingTasks.Remove(item)
+                End SyncLock
             End Try
 
         Loop
@@ -255,7 +265,8 @@ Public Class DownloadCenter
             req.Method = "HEAD"
             resp = CType(req.GetResponse(), HttpWebResponse)
             If resp.StatusCode = HttpStatusCode.OK Then
-                resp.Close() : Return resp.ContentLength
+                Dim contentLen As Long = resp.ContentLength
+                resp.Close() : Return contentLen
             Else
                 resp.Close() : Return -1
             End If
@@ -265,6 +276,14 @@ Public Class DownloadCenter
         End Try
 
     End Function
+
+    Private Sub SetStatusUnlessCancelled(item As DownloadTaskInfo, status As DownloadTaskInfo.StatusCode)
+        SyncLock item
+            If item.Status <> DownloadTaskInfo.StatusCode.Cancelled Then
+                item.Status = status
+            End If
+        End SyncLock
+    End Sub
 End Class
 
 
