@@ -66,6 +66,7 @@ Public Class UnzipCenter
                     End If
                 ElseIf currentEntry.IsFile Then
                     ' FileMode.Create overwrites any existing file with the same path.
+                    System.IO.Directory.CreateDirectory(Path.GetDirectoryName(fileNameInZip))
                     currentStream = New FileStream(fileNameInZip, FileMode.Create)
 
                     Do
@@ -86,6 +87,7 @@ Public Class UnzipCenter
             RaiseEvent UnzipTaskStatusChangeEvent(Me, task)
         Catch ex As Exception
             task.Status = UnzipTaskInfo.TaskStatus.Fail
+            task.FailMessage = ex.Message
             RaiseEvent UnzipTaskStatusChangeEvent(Me, task)
         Finally
             If zipStream IsNot Nothing Then zipStream.Close()
