@@ -36,6 +36,7 @@ Partial Public Class MyDiscussList
         If currentUser.PhoneFlag = "N" Then
             Dim frp As New FormRelatedPhone
             frp.ShowDialog()
+            frp.Dispose()
             Exit Sub
         End If
         Dim link As LinkLabel = DiscussPanel.Controls.Item(sender.Name)
@@ -225,6 +226,7 @@ Partial Public Class MyDiscussList
                     If currentUser.PhoneFlag = "N" Then
                         Dim frp As New FormRelatedPhone
                         frp.ShowDialog()
+                        frp.Dispose()
                         Exit Sub
                     Else
                         If Me.CONTENTWIDTH = 550 Then

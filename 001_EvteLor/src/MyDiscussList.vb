@@ -400,6 +400,7 @@ Partial Public Class MyDiscussList
         If GM.currentUser.PhoneFlag = "N" Then
             Dim relatedPhoneForm As New FormRelatedPhone()
             relatedPhoneForm.ShowDialog()
+            relatedPhoneForm.Dispose()
 
         End If
     End Sub

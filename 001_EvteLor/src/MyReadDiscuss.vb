@@ -416,6 +416,7 @@ Public Class MyReadDiscuss
         If GM.currentUser.PhoneFlag = "N" Then
             Dim formPhone As New FormRelatedPhone
             formPhone.ShowDialog()
+            formPhone.Dispose()
             Return
         End If
         Dim height As Integer = Me.Height - 550
@@ -455,6 +456,7 @@ Public Class MyReadDiscuss
         If GM.currentUser.PhoneFlag = "N" Then
             Dim formPhone As New FormRelatedPhone
             formPhone.ShowDialog()
+            formPhone.Dispose()
             Return
         End If
         Dim height As Integer = Me.Height - 550
