@@ -346,9 +346,8 @@ Public Class MyReadDiscuss
             Lab_MyDiscussLine.Visible = True
             Lab_AllPost.ForeColor = Color.Black
             Lab_AllDiscussLine.Visible = False
-            ' Str(0) yields " 0" with a leading space, and that is what gets passed as the section
-            ' filter. The stored chapterId and sectionId are left unchanged here.
-            MyDiscussList1.AddRange(MssvcClient.GetPostList(True, bookId, "", Str(0), "", "", "MINE"), 1, bookId)
+            ' The stored chapterId and sectionId filter the reload, as they filter each later page.
+            MyDiscussList1.AddRange(MssvcClient.GetPostList(True, bookId, chapterId, sectionId, "", "", "MINE"), 1, bookId)
         Else
             isMineOrAll = False
             '1.隐藏目录图标更新
@@ -358,7 +357,7 @@ Public Class MyReadDiscuss
             Lab_AllDiscussLine.Visible = True
             Lab_MinePost.ForeColor = Color.Black
             Lab_MyDiscussLine.Visible = False
-            MyDiscussList1.AddRange(MssvcClient.GetPostList(True, bookId, "", Str(0), "", "", ""), 1, bookId)
+            MyDiscussList1.AddRange(MssvcClient.GetPostList(True, bookId, chapterId, sectionId, "", "", ""), 1, bookId)
         End If
         MyDiscussList1.Focus()
         MyDiscussList1.RePaint()
@@ -367,7 +366,7 @@ Public Class MyReadDiscuss
         ' A DISCUSSMARK of "0" means there is nothing more to load. Other values go in as the
         ' fifth GetPostList argument.
         If ReadForm.DISCUSSMARK <> "0" Then
-            MyDiscussList1.AddRange(MssvcClient.GetPostList(True, bookId, "", "", ReadForm.DISCUSSMARK, "", ""), 2, bookId)
+            MyDiscussList1.AddRange(MssvcClient.GetPostList(True, bookId, chapterId, sectionId, ReadForm.DISCUSSMARK, "", If(isMineOrAll, "MINE", "")), 2, bookId)
         End If
     End Sub
     Public Sub NewMsgEvent(list As List(Of MyDiscussNewMessage)) Handles MyDiscussList1.HaveNewMsgEvent
