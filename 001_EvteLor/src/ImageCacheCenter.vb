@@ -98,10 +98,15 @@ Public Class ImageCacheCenter
     Private Sub DownloadImage(surl As String)
         Try
             Dim request = System.Net.WebRequest.CreateHttp(surl)
-            Dim response As HttpWebResponse = request.GetResponse()
-            If response.StatusCode = HttpStatusCode.OK Then
-                Dim img = New Bitmap(Image.FromStream(response.GetResponseStream()))
-                response.Close()
+            Dim img As Bitmap = Nothing
+            Using response As HttpWebResponse = request.GetResponse()
+                If response.StatusCode = HttpStatusCode.OK Then
+                    Using src As Image = Image.FromStream(response.GetResponseStream())
+                        img = New Bitmap(src)
+                    End Using
+                End If
+            End Using
+            If img IsNot Nothing Then
 
                 SyncLock _images
                     If Not _images.ContainsKey(surl) Then

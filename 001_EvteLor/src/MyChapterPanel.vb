@@ -85,7 +85,9 @@ Public Class MyChapterPanel
                         lastChapterHeight = _chapter(i - 1).Sections.Count * 60 + 60 + lastChapterHeight
                     End If
                     '绘制分隔符题目 Sp title
-                    g.DrawString(curChapter.Title, fontSP, New SolidBrush(Color.FromArgb(100, 100, 100)), New Rectangle(20, lastChapterHeight + 20, 320, 25), forMat0)
+                    Using spBrush As New SolidBrush(Color.FromArgb(100, 100, 100))
+                        g.DrawString(curChapter.Title, fontSP, spBrush, New Rectangle(20, lastChapterHeight + 20, 320, 25), forMat0)
+                    End Using
                     '绘制线
                     g.DrawLine(_pen, 20, lastChapterHeight + 60, 340, lastChapterHeight + 60)
                 Else
@@ -127,8 +129,10 @@ Public Class MyChapterPanel
                         'start point 上，最粗4，图片到摘要 8
 
                         ' set style
-                        g.FillRectangle(New SolidBrush(Color.FromArgb(225, 225, 225)), New Rectangle(LEFT_SECTION, lastChapterHeight + 47, 235, 3))
-                        g.FillRectangle(New SolidBrush(Color.FromArgb(0, 120, 133)), New Rectangle(LEFT_SECTION, lastChapterHeight + 47, wid, 3))
+                        Using backBrush As New SolidBrush(Color.FromArgb(225, 225, 225)), barBrush As New SolidBrush(Color.FromArgb(0, 120, 133))
+                            g.FillRectangle(backBrush, New Rectangle(LEFT_SECTION, lastChapterHeight + 47, 235, 3))
+                            g.FillRectangle(barBrush, New Rectangle(LEFT_SECTION, lastChapterHeight + 47, wid, 3))
+                        End Using
                         ' end style
                     ElseIf curChapter.IsUnzipping Then
 
@@ -205,6 +209,11 @@ Public Class MyChapterPanel
                 Me.Invalidate()
             End If
         End If
+        forMat0.Dispose()
+        forMat1.Dispose()
+        fontChapter.Dispose()
+        fontSP.Dispose()
+        _pen.Dispose()
     End Sub
 
     Public Sub AddChapter(ByRef newChapter As Chapter)

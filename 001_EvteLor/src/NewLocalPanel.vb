@@ -78,7 +78,9 @@ Public Class NewLocalPanel
         If _books.Count > 0 Then
             ' 画标题
             g.DrawImage(My.Resources.read_title, New Rectangle(0, 0, Me.Width, 38))
-            g.DrawString("本地", title, New SolidBrush(Color.FromArgb(51, 51, 3)), New Rectangle(HPAD, 8, 60, CIRCLE_RADIUS))
+            Using titleBrush As New SolidBrush(Color.FromArgb(51, 51, 3))
+                g.DrawString("本地", title, titleBrush, New Rectangle(HPAD, 8, 60, CIRCLE_RADIUS))
+            End Using
         End If
         ' 画格子
 
@@ -168,7 +170,9 @@ Public Class NewLocalPanel
         ' at the top.
         cloudHeight = IIf(_books.Count > 0, CType((_books.Count - 1) \ ITEMS_PER_ROW + 1, Integer) * ROW_HEIGHT + 78, 0)
         g.DrawImage(My.Resources.read_title, New Rectangle(0, cloudHeight, Me.Width, 38))
-        g.DrawString("云端", title, New SolidBrush(Color.FromArgb(51, 51, 3)), New Rectangle(HPAD, cloudHeight + 8, 60, CIRCLE_RADIUS))
+        Using titleBrush As New SolidBrush(Color.FromArgb(51, 51, 3))
+            g.DrawString("云端", title, titleBrush, New Rectangle(HPAD, cloudHeight + 8, 60, CIRCLE_RADIUS))
+        End Using
 
         If _cloudBooks.Count = 0 Then
             ' A non-empty search text other than the box's hint text means the empty cloud list is
@@ -239,11 +243,11 @@ Public Class NewLocalPanel
                                 ' of 12000 gives 25%.
                                 Dim percent As Integer = (CType(c.MetaFileDownloadedLength * 100, Long) / c.MetaFileLength)
                                 g.DrawImage(My.Resources.cloud_downloade, New Rectangle(colIndex * COL_WIDTH + HPAD + 90 + 50, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 152 - 12, 60, 60))
-                                g.DrawString(percent & "%", title, New SolidBrush(Color.White), New Rectangle(colIndex * COL_WIDTH + HPAD + 110 + 50 - 4, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
+                                g.DrawString(percent & "%", title, Brushes.White, New Rectangle(colIndex * COL_WIDTH + HPAD + 110 + 50 - 4, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
                             End If
                         ElseIf c.IsUnzipping Then
                             g.DrawImage(My.Resources.cloud_downloade, New Rectangle(colIndex * COL_WIDTH + HPAD + 90 + 50, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 152 - 12, 60, 60))
-                            g.DrawString("处理中", title, New SolidBrush(Color.White), New Rectangle(colIndex * COL_WIDTH + HPAD + 100 + 50 - 1, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
+                            g.DrawString("处理中", title, Brushes.White, New Rectangle(colIndex * COL_WIDTH + HPAD + 100 + 50 - 1, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
                         End If
                     ElseIf c.Synchronizable Then
                         If c.HasSyncedToLocal Then
@@ -264,11 +268,11 @@ Public Class NewLocalPanel
                             If c.MetaFileLength > 0 Then
                                 Dim percent As Integer = (CType(c.MetaFileDownloadedLength * 100, Long) / c.MetaFileLength)
                                 g.DrawImage(My.Resources.cloud_downloade, New Rectangle(colIndex * COL_WIDTH + HPAD + 90 + 50, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 152 - 12, 60, 60))
-                                g.DrawString(percent & "%", title, New SolidBrush(Color.White), New Rectangle(colIndex * COL_WIDTH + HPAD + 110 + 50 - 4, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
+                                g.DrawString(percent & "%", title, Brushes.White, New Rectangle(colIndex * COL_WIDTH + HPAD + 110 + 50 - 4, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
                             End If
                         ElseIf c.IsUnzipping Then
                             g.DrawImage(My.Resources.cloud_downloade, New Rectangle(colIndex * COL_WIDTH + HPAD + 90 + 50, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 152 - 12, 60, 60))
-                            g.DrawString("处理中", title, New SolidBrush(Color.White), New Rectangle(colIndex * COL_WIDTH + HPAD + 100 + 50 - 1, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
+                            g.DrawString("处理中", title, Brushes.White, New Rectangle(colIndex * COL_WIDTH + HPAD + 100 + 50 - 1, cloudHeight + rowIndex * ROW_HEIGHT + VPAD + 38 + 178 - 12, 60, CIRCLE_RADIUS))
                         End If
                     ElseIf c.Synchronizable Then
                         If c.HasSyncedToLocal Then
@@ -281,6 +285,9 @@ Public Class NewLocalPanel
                 End If
             Next
         End If
+        ffont.Dispose()
+        title.Dispose()
+        font1.Dispose()
 
     End Sub
 
