@@ -159,7 +159,7 @@ Public Class MyChapterHeadPanel
     End Sub
 
     Private Sub Pic_GetBook_Click(sender As Object, e As EventArgs) Handles Pic_GetBook.Click
-        ' Issue 1-7 获取完整版时，当网络不可用时，进行提示
+        ' 获取完整版时，当网络不可用时，进行提示
         If Not My.Computer.Network.IsAvailable Then
             Dim thisMessage = "获取完整版需要具备网络环境，请检查你的网络，确保网络通畅后再次运行"
             MessageBox.Show(thisMessage, "网络不可用", MessageBoxButtons.OK, MessageBoxIcon.Error)
