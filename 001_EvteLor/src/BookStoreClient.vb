@@ -4,7 +4,7 @@
 Public Class BookStoreClient
 
     ''' <summary>
-    ''' Called on a pool thread once a book's META-INF is unpacked (MainFormBeautiful.4.vb): the
+    ''' Called on a pool thread once a book's META-INF is unpacked (MainFormBeautiful.BookEvents.vb): the
     ''' chapters' pay status is fetched and the free chapters are downloaded.
     ''' </summary>
     Public Shared Sub OnBookDownloadComplete(ByVal book As Book)
