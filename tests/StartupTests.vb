@@ -31,7 +31,7 @@ Public Class StartupTests
         ' As Program's start: the chosen data folder, the base database beside the exe, its upgrade.
         Global.EvteLor.My.MySettings.Default.DataDir = dataDir
         GM.InitCheckBooks()
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "001_EvteLor", "src", "mbp.db3"), Path.Combine(dataDir, "mbp.db3"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "EvteLor", "src", "mbp.db3"), Path.Combine(dataDir, "mbp.db3"))
         If String.IsNullOrEmpty(Global.EvteLor.My.MySettings.Default.PublicKey) Then UM.InitRSAKeysBC()
         GM.CheckEdition()
         GM.currentUser = User.GetCurrentUser()
