@@ -8,7 +8,7 @@ Imports Xunit
 Imports EvteLor
 
 ''' <summary>
-''' The discussion forum (issue 8) through its own controls and MssvcClient, against the server
+''' The discussion forum through its own controls and MssvcClient, against the server
 ''' replacement (stubs/Mssvc) started in-process with its own data folder.
 ''' </summary>
 <Collection("Mssvc")>
