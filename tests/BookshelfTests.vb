@@ -151,6 +151,17 @@ Public Class BookshelfTests
         If t.Status = DownloadTaskInfo.StatusCode.TotalLengthDetected Then resumedFrom = t.DownloadedLength
     End Sub
 
+    Private cancelled As DownloadTaskInfo
+    Private cancelSent As Boolean
+
+    ''' <summary>Cancels the task when it reports Init, as a click on its pause would.</summary>
+    Private Sub CancelOnInit(sender As Object, ByRef t As DownloadTaskInfo)
+        If t Is cancelled AndAlso t.Status = DownloadTaskInfo.StatusCode.Init Then
+            DownloadCenter.Instance.CancelTask(t.TaskType, t.ChapterId)
+            cancelSent = True
+        End If
+    End Sub
+
     Private Sub OnUnzip(sender As Object, t As UnzipTaskInfo)
         If t.BookId = "b1002" AndAlso t.Status = UnzipTaskInfo.TaskStatus.Fail Then unzipFailed = True
     End Sub
@@ -269,6 +280,21 @@ Public Class BookshelfTests
         ' The first bytes reported are the cached half: the server sent only the rest.
         Assert.Equal(CLng(whole.Length \ 2), resumedFrom)
         Assert.Equal(whole, File.ReadAllBytes(target))
+
+        ' A cancel made while the task reports Init ends it Cancelled, with nothing moved in place.
+        cancelled = New DownloadTaskInfo With {.BookId = "b1001", .ChapterId = "c1001", .TaskType = DownloadTaskInfo.EnumTaskType.ClazzCourseFile,
+            .FileUrlString = info.DataFileUrl, .TargetFileName = Path.Combine(GM.tempPath, "cancelled", "c1001.zip")}
+        AddHandler DownloadCenter.Instance.DownloadStatusChangeEvent, AddressOf CancelOnInit
+        Try
+            DownloadCenter.Instance.AddTask(cancelled)
+            ' Until OK, or until its worker is done with it.
+            Dim running = CType(Member(DownloadCenter.Instance, "_downloadingTasks"), IList)
+            WaitFor(Function() cancelled.Status = DownloadTaskInfo.StatusCode.OK OrElse (cancelSent AndAlso Not running.Contains(cancelled)))
+        Finally
+            RemoveHandler DownloadCenter.Instance.DownloadStatusChangeEvent, AddressOf CancelOnInit
+        End Try
+        Assert.Equal(DownloadTaskInfo.StatusCode.Cancelled, cancelled.Status)
+        Assert.False(File.Exists(cancelled.TargetFileName))
     End Sub
 
     <Fact>

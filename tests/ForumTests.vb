@@ -122,6 +122,25 @@ Public Class ForumTests
         Assert.Equal(Mssvc.Server.ForumPageSize + 2, CType(Field(panel.MyDiscussList1, "_postRows"), IList).Count)
         panel.MyDiscussList1.MyVScrollBar.Value = panel.MyDiscussList1.MyVScrollBar.Maximum
         Assert.Equal("第1个问题的内容", Texts(panel.MyDiscussList1).Last())
+
+        ' The main window's list filtered to a chapter appends only that chapter's next page, and a
+        ' post's line break stays one CRLF.
+        For i = 1 To Mssvc.Server.ForumPageSize + 1
+            MssvcClient.SaveForum(New BookForum With {.BookId = Book, .ChapterId = "c1", .SectionId = "", .Content = "第一章第" & i & "个问题" & If(i > 1, vbLf & "第二行", ""), .ReplyToId = "", .InviteeIds = ""})
+        Next
+        Dim main As New MainFormBeautiful()
+        Try
+            main.Show()
+            main.MyForumButton.PerformClick()
+            main.ChangeDiscussChapter(Nothing, "c1,第一章")
+            main.MyDiscussLists.MyVScrollBar.Value = main.MyDiscussLists.MyVScrollBar.Maximum
+            Dim posts = CType(Field(main.MyDiscussLists, "_postRows"), IList).Cast(Of Object)().Select(Function(r) CType(r.GetType().GetProperty("PostData").GetValue(r), DiscussList).Content).ToList()
+            Assert.Equal(Mssvc.Server.ForumPageSize + 1, posts.Count)
+            Assert.Equal("第一章第1个问题", posts.Last())
+            Assert.Equal("第一章第11个问题" & vbCrLf & "第二行", posts.First())
+        Finally
+            main.Dispose()
+        End Try
     End Sub
 
     <Fact>

@@ -87,6 +87,16 @@ Public Class MssvcTests
             Assert.Null(ReadTime.GetAsyncTime())
             Assert.Null(UserBehavior.GetAsyncBehavior())
             Assert.Equal("42", MssvcClient.userBehaviorDataGetSingle("f1", "ANSWER").DataContent)
+            ' A later, larger progress replaces the kept one: 10 after 9.
+            For Each percent In {"9", "10"}
+                Dim p As New ReadProgress With {.Id = "f2", .BookId = "b1", .FileId = "f2", .LastExitPercent = percent, .SyncFlag = "0"}
+                p.Save()
+            Next
+            Assert.Equal("10", ReadProgress.GetById("f2").LastExitPercent)
+            ' A behaviour with no file id is still kept for the sync.
+            Dim noFile As New UserBehavior With {.UserId = "u1", .BookId = "b1", .FileId = "", .BehaviorType = "READ", .SyncFlag = "N"}
+            noFile.Save()
+            Assert.Single(UserBehavior.GetAsyncBehavior())
         Finally
             DBM.Cleanup()
         End Try

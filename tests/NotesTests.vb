@@ -148,6 +148,11 @@ Public Class NotesTests
                 Dim inked = Enumerable.Range(60, 140).Sum(Function(y) Enumerable.Range(80, 200).Count(Function(x) bmp.GetPixel(x, y).ToArgb() <> panel.BackColor.ToArgb()))
                 Assert.True(inked > 0)
             End Using
+            ' From "首页" straight onto "下页", with no move off the pager between.
+            CallPrivate(panel, "MyNoetPanel_MouseMove", Nothing, New MouseEventArgs(MouseButtons.None, 0, 200, panel.Height - 30, 0))
+            CallPrivate(panel, "MyNoetPanel_Click", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 200, panel.Height - 30, 0))
+            WaitFor(Function() shown().Count = 2)
+            Assert.Equal(2, ReadForm.nQuery.PageIndex)
             ' "我的标注" lists the local notes with the search box's text.
             ReadForm.nQuery.SearchContent = "原文"
             CallPrivate(Member(form, "_headNotePanel"), "MyNoetTypePanel_Click", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 50, 185, 0))

@@ -161,6 +161,19 @@ Public Class ReaderTests
         Assert.EndsWith("#p_2", Browser().Source.ToString())
         Assert.Equal("2 / 3", form.BarValueLabel.Text)
 
+        ' Dragging the thumb to the left end gives the slider's Minimum, page 1. MouseDown tests the
+        ' screen pointer, and moving that makes Mono's X11 driver hang now and then: the press on the
+        ' thumb, 5 px into it, is set as MouseDown sets it.
+        Dim pressed = Sub(field As String, value As Object) GetType(CustomControls.TrackBar).GetField(field, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(form.trackBar, value)
+        pressed("moThumbDown", True)
+        pressed("nClickPoint", 5)
+        For Each x In {200, 0}
+            Raise(form.trackBar, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, x, 5, 0))
+        Next
+        Raise(form.trackBar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 5, 0))
+        Assert.Equal("1 / 3", form.BarValueLabel.Text)
+        Assert.EndsWith("#p_1", Browser().Source.ToString())
+
         ' As the page's neighbours set it once it is ready.
         form.NextBtn.Tag = GM.theServerPrefix & "/RB1/c1/s1.html?sectionId=S1"
         form.NextBtn.AccessibleDescription = "F1"
@@ -187,6 +200,11 @@ Public Class ReaderTests
         Dim found = CType(Member(results, "_searchList"), IList(Of IDictionary(Of String, Object)))
         Assert.Equal(2, found.Count)
         Assert.Equal("中找到 2 个结果", found.Single(Function(r) r("FILE_ID").ToString = "F2")("SEARCH_COUNT"))
+        ' With no match on the page itself, the other files' rows are still drawn.
+        Using bmp As New Drawing.Bitmap(results.Width, results.Height)
+            results.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, bmp.Width, bmp.Height))
+            Assert.True(Enumerable.Range(80, 20).Any(Function(y) Enumerable.Range(20, 300).Any(Function(x) bmp.GetPixel(x, y).ToArgb() <> results.BackColor.ToArgb())))
+        End Using
         head.Search_Click()
         Assert.Single(DBM.DBQueryV(DBM.GetConnection(DBM.DS_MBP), "SELECT * FROM T_SEARCH WHERE BOOK_ID=?", ReaderBook.BookId))
 
@@ -208,6 +226,14 @@ Public Class ReaderTests
         Dim ping = Threading.Tasks.Task.Run(Function() Fetch(form.AddSignature(GM.theServerPrefix & "/RB1/c1/pageDidPrepared/dummy.png")))
         WaitFor(Function() box.Text = "光合作用")
         ping.Wait(5000)
+
+        ' A found file titled with "&" and a span sized in pt is drawn.
+        DBM.DBUpdateV(DBM.GetConnection(DBM.DS_MBP), "INSERT INTO T_FILE(BOOK_ID, CHAPTER_ID, SECTION_ID, FILE_ID, FILE_URL, TITLE, TEXT_CONTENT) VALUES(?, 'C1', 'S2', 'F9', '/c1/s2.html', ?, '光合作用')",
+                      ReaderBook.BookId, "<span style='font-size:12pt'>Q&A</span> Q&A")
+        head.Search_Click()
+        Using bmp As New Drawing.Bitmap(results.Width, results.Height)
+            results.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, bmp.Width, bmp.Height))
+        End Using
     End Sub
 
     <Fact>
@@ -236,9 +262,12 @@ Public Class ReaderTests
         Dim gallery As GalleryForm = Nothing
         Dim closer As New Timer With {.Interval = 50}
         AddHandler closer.Tick, Sub()
-                                    gallery = Application.OpenForms.OfType(Of GalleryForm)().FirstOrDefault()
+                                    gallery = Application.OpenForms.OfType(Of GalleryForm)().FirstOrDefault(Function(f) f.Visible)
                                     If gallery IsNot Nothing Then closer.Stop() : gallery.Close()
                                 End Sub
+        closer.Start()
+        Assert.True(interceptor.OnFilterNavigation(New NavigationRequest(New Uri(prefix & "/gallery?title=None&imgCount=0"))))
+        Assert.Empty(gallery.galleryCount.Items)
         closer.Start()
         Assert.True(interceptor.OnFilterNavigation(New NavigationRequest(New Uri(prefix & "/gallery?title=Cells&imgCount=2&index=1&title0=a&imgSrc0=/c1/a.jpg&desc0=A&title1=b&imgSrc1=/c1/b.jpg&desc1=B"))))
         Assert.Equal(2, gallery.galleryCount.Items.Count)
@@ -257,7 +286,15 @@ Public Class ReaderTests
         Assert.True(map.Visible)
         Assert.StartsWith(prefix & "/RB1/location?lat=30.5", map.Source.ToString())
         Assert.Equal("location", form.BlackLabel.Tag)
+        ' A title with Chinese, a space and "&" reaches the map whole, in a URL the page server serves.
+        Assert.True(interceptor.OnFilterNavigation(New NavigationRequest(New Uri(prefix & "/location?lat=30.5&lng=114.3&title=" & Uri.EscapeDataString("实验室 A&B") & "&androidZoomLevel=12"))))
+        Dim shown = CType(Member(form, "MapSubContentBrowser"), Awesomium.Windows.Forms.WebControl).Source
+        Assert.Equal("实验室 A&B", Uri.UnescapeDataString(shown.Query.Split("&"c).Single(Function(q) q.StartsWith("title=")).Substring(6)))
+        Dim served = Threading.Tasks.Task.Run(Function() Fetch(shown.AbsoluteUri))
+        WaitFor(Function() served.IsCompleted)
+        Assert.Equal(HttpStatusCode.OK, served.Result)
 
+        Assert.True(interceptor.OnFilterNavigation(New NavigationRequest(New Uri(prefix & "/audioRecord?contentId=R1"))))
         Assert.True(interceptor.OnFilterNavigation(New NavigationRequest(New Uri(prefix & "/audioRecord?contentId=R1&fileId=F1"))))
         Assert.True(form.RecordPanel.Visible)
 

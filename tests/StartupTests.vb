@@ -50,6 +50,13 @@ Public Class StartupTests
         Assert.Equal(13L, DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), "SELECT NUMBER FROM T_EDITION")("NUMBER"))
         ' A fresh database has no user, so the main window asks for a log-in.
         Assert.Null(GM.currentUser)
+        ' A base database that already has one of the first upgrade's columns is lifted all the way.
+        DBM.CloseContent(DBM.DS_MBP)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "EvteLor", "src", "mbp.db3"), Path.Combine(dataDir, "mbp.db3"), True)
+        DBM.DBUpdate(DBM.GetConnection("DS_MBP"), "ALTER TABLE T_USER ADD IS_DELETE VARCHAR(40)")
+        GM.CheckEdition()
+        Assert.Equal(13L, DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), "SELECT NUMBER FROM T_EDITION")("NUMBER"))
+        Assert.NotNull(DBM.DBQueryVForOneRow(DBM.GetConnection("DS_MBP"), "SELECT name FROM sqlite_master WHERE name='T_READ_PROGRESS'"))
     End Sub
 
     <Fact>

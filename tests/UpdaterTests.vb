@@ -32,13 +32,18 @@ Public Class UpdaterTests
                 data = data.Concat(Text.Encoding.UTF8.GetBytes("<version>2</version>")).ToArray()
                 zip.Write(data, 0, data.Length)
                 zip.CloseEntry()
+                ' A file in a folder the zip has no entry of its own for.
+                zip.PutNextEntry(New ZipEntry("x/a.txt"))
+                zip.Write({65}, 0, 1)
+                zip.CloseEntry()
             End Using
             Return ms.ToArray()
         End Using
     End Function
 
-    ' Serves one byte array on 127.0.0.1, honouring HEAD and "Range: bytes=N-"; records the ranges asked.
-    Private Shared Function Serve(body As Byte(), ranges As List(Of String)) As HttpListener
+    ' Serves one byte array on 127.0.0.1, honouring HEAD and "Range: bytes=N-" (unless told to answer
+    ' 200 with the whole body); records the ranges asked.
+    Private Shared Function Serve(body As Byte(), ranges As List(Of String), Optional ignoreRange As Boolean = False) As HttpListener
         Dim port As Integer
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
         probe.Start() : port = CType(probe.LocalEndpoint, IPEndPoint).Port : probe.Stop()
@@ -51,7 +56,7 @@ Public Class UpdaterTests
                                         Dim ctx = listener.GetContext()
                                         Dim range As String = ctx.Request.Headers("Range")
                                         Dim start As Integer = 0
-                                        If range IsNot Nothing Then
+                                        If range IsNot Nothing AndAlso Not ignoreRange Then
                                             SyncLock ranges : ranges.Add(range) : End SyncLock
                                             start = CInt(range.Substring(6).TrimEnd("-"c))
                                             ctx.Response.StatusCode = 206
@@ -108,6 +113,7 @@ Public Class UpdaterTests
             RemoveHandler UnzipCenter.Instance.UnzipTaskStatusChangeEvent, handler
             Assert.Equal(UnzipTaskInfo.TaskStatus.OK, status)
             Assert.EndsWith("<version>2</version>", Text.Encoding.UTF8.GetString(File.ReadAllBytes(Path.Combine(dir, "EvteLor.xml"))))
+            Assert.Equal("A", File.ReadAllText(Path.Combine(dir, "x", "a.txt")))
         Finally
             listener.Stop()
             Directory.Delete(dir, True)
@@ -127,6 +133,13 @@ Public Class UpdaterTests
             Assert.Equal(DownloadTaskInfo.StatusCode.OK, Download(listener.Prefixes.First() & "EvteLor.zip", target))
             Assert.Equal(zip, File.ReadAllBytes(target))
             Assert.Equal({"bytes=1000-"}, ranges.ToArray())
+
+            ' A server that ignores the range and sends the whole file: it replaces the partial one.
+            listener.Stop()
+            listener = Serve(zip, ranges, ignoreRange:=True)
+            File.WriteAllBytes(target, zip.Take(1000).ToArray())
+            Assert.Equal(DownloadTaskInfo.StatusCode.OK, Download(listener.Prefixes.First() & "EvteLor.zip", target))
+            Assert.Equal(zip, File.ReadAllBytes(target))
         Finally
             listener.Stop()
             Directory.Delete(dir, True)
