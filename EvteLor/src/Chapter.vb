@@ -343,11 +343,17 @@ Public Class Chapter
         Me.BookId, Me.ChapterId, Me.Title, Me.FreeFlag)
     End Function
 
-    Private Shared Sub ReplaceFont(ByRef target As Font, value As Font)
+    ''' <summary>Puts value in target and disposes the font target held.</summary>
+    Friend Shared Sub ReplaceFont(ByRef target As Font, value As Font)
         Dim old As Font = target
         target = value
         old.Dispose()
     End Sub
+
+    ''' <summary>True when text holds as many &lt;tag&gt; as &lt;/tag&gt;, for example tag "sub".</summary>
+    Friend Shared Function TagsPaired(text As String, tag As String) As Boolean
+        Return text.Split(New String() {"<" & tag & ">"}, StringSplitOptions.None).Length = text.Split(New String() {"</" & tag & ">"}, StringSplitOptions.None).Length
+    End Function
 
 
     ''' <summary>
@@ -380,7 +386,7 @@ Public Class Chapter
                 ' short tag there, such as "</b>", is handled by the general tag branch below.
                 If chr = "<" AndAlso strS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
                     '检查是否有两组<sub>标签
-                    If strS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = strS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
+                    If TagsPaired(strS, "sub") Then
                         isSub = True
                         i += 4
                         Continue For
@@ -393,7 +399,7 @@ Public Class Chapter
                     Continue For
                 ElseIf chr = "<" AndAlso strS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
                     '检查是否有两组<sup>标签
-                    If strS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = strS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
+                    If TagsPaired(strS, "sup") Then
                         isSup = True
                         i += 4
                         Continue For
@@ -650,7 +656,7 @@ loopEnd:
             Try
                 If chr = "<" AndAlso straS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
                     '检查是否有两组<sub>标签
-                    If straS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
+                    If TagsPaired(straS, "sub") Then
                         ss = True
                         i += 4
                         Continue For
@@ -663,7 +669,7 @@ loopEnd:
                     Continue For
                 ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
                     '检查是否有两组<sup>标签
-                    If straS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
+                    If TagsPaired(straS, "sup") Then
                         xb = True
                         i += 4
                         Continue For
@@ -841,7 +847,7 @@ loopEnd:
             Try
                 If chr = "<" AndAlso straS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
                     '检查是否有两组<sub>标签
-                    If straS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
+                    If TagsPaired(straS, "sub") Then
                         ss = True
                         i += 4
                         Continue For
@@ -854,7 +860,7 @@ loopEnd:
                     Continue For
                 ElseIf chr = "<" AndAlso straS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
                     '检查是否有两组<sup>标签
-                    If straS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
+                    If TagsPaired(straS, "sup") Then
                         xb = True
                         i += 4
                         Continue For

@@ -191,7 +191,6 @@ Public Class FormRelatedPhone
     End Sub
 
     Private Sub Lab_Close_Click(sender As Object, e As EventArgs) Handles Panel_Close.Click, Lab_Close.Click
-        mh.UnHook()
         Me.Close()
     End Sub
 

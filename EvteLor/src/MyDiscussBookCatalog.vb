@@ -234,7 +234,7 @@ Public Class MyDiscussBookCatalog
             Try
                 '如果是标记
                 If s = "<" AndAlso content.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
-                    If content.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = content.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
+                    If Chapter.TagsPaired(content, "sub") Then
                         isSub = True
                         i = i + 4
                         Continue For
@@ -244,7 +244,7 @@ Public Class MyDiscussBookCatalog
                     i = i + 5
                     Continue For
                 ElseIf s = "<" AndAlso content.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
-                    If content.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = content.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
+                    If Chapter.TagsPaired(content, "sup") Then
                         isSup = True
                         i = i + 4
                         Continue For
@@ -408,9 +408,7 @@ Public Class MyDiscussBookCatalog
                         Try
                             pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(sjqy)
-                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
-                            nf.Dispose()
-                            nf = pf
+                            Chapter.ReplaceFont(nf, New Font(pfc.Families(0), CType(oldfontsize, Single)))
                         Catch ex As Exception
 
                         End Try
@@ -420,15 +418,12 @@ Public Class MyDiscussBookCatalog
                         Try
                             pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(pinyin)
-                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
-                            nf.Dispose()
-                            nf = pf
+                            Chapter.ReplaceFont(nf, New Font(pfc.Families(0), CType(oldfontsize, Single)))
                         Catch ex As Exception
 
                         End Try
                     Else
-                        nf.Dispose()
-                        nf = New Font(fontname, CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel)
+                        Chapter.ReplaceFont(nf, New Font(fontname, CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
 
                     g.DrawString(s, nf, br, New Rectangle(left, top, 30, 30), sf)
@@ -449,9 +444,7 @@ Public Class MyDiscussBookCatalog
                         Try
                             pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(sjqy)
-                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
-                            nf.Dispose()
-                            nf = pf
+                            Chapter.ReplaceFont(nf, New Font(pfc.Families(0), CType(oldfontsize, Single)))
                         Catch ex As Exception
 
                         End Try
@@ -461,15 +454,12 @@ Public Class MyDiscussBookCatalog
                         Try
                             pfc = New System.Drawing.Text.PrivateFontCollection()
                             pfc.AddFontFile(pinyin)
-                            Dim pf As Font = New Font(pfc.Families(0), CType(oldfontsize, Single))
-                            nf.Dispose()
-                            nf = pf
+                            Chapter.ReplaceFont(nf, New Font(pfc.Families(0), CType(oldfontsize, Single)))
                         Catch ex As Exception
 
                         End Try
                     Else
-                        nf.Dispose()
-                        nf = New Font(fontname, CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel)
+                        Chapter.ReplaceFont(nf, New Font(fontname, CType(oldfontsize, Single), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
 
                     g.DrawString(s, nf, br, New Rectangle(left, top, 30, 30), sf)

@@ -35,7 +35,7 @@ Public Class MyDiscussBookList
 
     Private indexNew As Integer = -1
     Private indexOld As Integer = -1
-    Private Shared ReadOnly coverLoadingImage As Image = My.Resources.coverLoading
+    Friend Shared ReadOnly coverLoadingImage As Image = My.Resources.coverLoading
     Protected Overrides Sub OnPaint(e As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaint(e)
         Dim g As Graphics = e.Graphics

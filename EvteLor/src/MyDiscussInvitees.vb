@@ -86,9 +86,9 @@ Public Class MyDiscussInvitees
     End Sub
 
     Public Event ChangSelectCount(ByVal count As String)
-    Private Shared ReadOnly checkboxYImage As Image = My.Resources.CheckboxY
-    Private Shared ReadOnly checkboxNImage As Image = My.Resources.CheckboxN
-    Private Shared ReadOnly mainQrcodeImage As Image = My.Resources.MainQrcode
+    Friend Shared ReadOnly checkboxYImage As Image = My.Resources.CheckboxY
+    Friend Shared ReadOnly checkboxNImage As Image = My.Resources.CheckboxN
+    Friend Shared ReadOnly mainQrcodeImage As Image = My.Resources.MainQrcode
     Protected Overrides Sub OnPaint(e As System.Windows.Forms.PaintEventArgs)
         ' Cleared first so rectangles from the other mode cannot catch clicks.
         postionXY.Clear()

@@ -68,7 +68,6 @@ Partial Public Class MyDiscussList
         jSRichTextBoxn.Height = e.NewRectangle.Height
     End Sub
 
-    Private Shared ReadOnly coverLoadingImage As Image = My.Resources.coverLoading
     ''' <summary>
     ''' Draws the rows RecalcRects laid out, from the scroll position down: a topic is a 28 px
     ''' header (author, time), its text in one of RichTextBox1..20, the 112 px picture strip and the
@@ -137,7 +136,7 @@ Partial Public Class MyDiscussList
                     For n As Integer = 0 To post.Attachments.Count - 1
                         Dim rect As New Rectangle(left + n * 110, yy + 6, 100, 100)
                         Dim thumb As Image = _imageCacheCenter.GetImage(post.Attachments(n).ImageUrl)
-                        g.DrawImage(If(thumb, coverLoadingImage), rect)
+                        g.DrawImage(If(thumb, MyDiscussBookList.coverLoadingImage), rect)
                         imgPositionXY(rect) = post.Attachments(n).ImageId & "|" & ids
                     Next
                     yy += 112

@@ -87,9 +87,6 @@ Public Class MyReadDiscussInvitees
 
     End Sub
 
-    Private Shared ReadOnly checkboxYImage As Image = My.Resources.CheckboxY
-    Private Shared ReadOnly checkboxNImage As Image = My.Resources.CheckboxN
-    Private Shared ReadOnly mainQrcodeImage As Image = My.Resources.MainQrcode
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         ' Hit boxes are rebuilt on every paint, so MouseUp always tests against what was last
         ' drawn.
@@ -119,9 +116,9 @@ Public Class MyReadDiscussInvitees
                 height = 15
                 For i As Integer = 0 To lists.Count - 1
                     If CBool(lists(i).Changed) Then
-                        g.DrawImage(checkboxYImage, New Rectangle(30, height + 14, 18, 18))
+                        g.DrawImage(MyDiscussInvitees.checkboxYImage, New Rectangle(30, height + 14, 18, 18))
                     Else
-                        g.DrawImage(checkboxNImage, New Rectangle(30, height + 14, 18, 18))
+                        g.DrawImage(MyDiscussInvitees.checkboxNImage, New Rectangle(30, height + 14, 18, 18))
                     End If
 
                     ' Only the text before a full-width parenthesis is shown. A name without one
@@ -151,11 +148,11 @@ Public Class MyReadDiscussInvitees
                 If isTeacherOrStudent Then
                     g.DrawString("想邀请你的老师加入讨论吗,让老师扫一扫二维", f, tipBrush, New Rectangle(75, 60, 575, 20), sf_)
                     g.DrawString("码将云班课推荐给他吧", f, tipBrush, New Rectangle(140, 82, 575, 20), sf_)
-                    g.DrawImage(mainQrcodeImage, New Rectangle(155, 120, 120, 120))
+                    g.DrawImage(MyDiscussInvitees.mainQrcodeImage, New Rectangle(155, 120, 120, 120))
                 Else
                     g.DrawString("想邀请你的同学加入讨论吗,让同学扫一扫二维", f, tipBrush, New Rectangle(75, 60, 575, 20), sf_)
                     g.DrawString("码将云班课推荐给他吧", f, tipBrush, New Rectangle(140, 82, 575, 20), sf_)
-                    g.DrawImage(mainQrcodeImage, New Rectangle(155, 120, 120, 120))
+                    g.DrawImage(MyDiscussInvitees.mainQrcodeImage, New Rectangle(155, 120, 120, 120))
 
                 End If
             End If
@@ -165,9 +162,9 @@ Public Class MyReadDiscussInvitees
                 height2 = 15
                 For j = 0 To selectedList.Count - 1
                     If CBool(selectedList(j).Changed) Then
-                        g.DrawImage(checkboxYImage, New Rectangle(30, height2 + 14, 18, 18))
+                        g.DrawImage(MyDiscussInvitees.checkboxYImage, New Rectangle(30, height2 + 14, 18, 18))
                     Else
-                        g.DrawImage(checkboxNImage, New Rectangle(30, height2 + 14, 18, 18))
+                        g.DrawImage(MyDiscussInvitees.checkboxNImage, New Rectangle(30, height2 + 14, 18, 18))
                     End If
 
                     g.DrawString(selectedList(j).NickName.Split("（")(0), f, blackBrush, New Rectangle(65, height2, 575, 20), sf_)

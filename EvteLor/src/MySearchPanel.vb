@@ -122,11 +122,6 @@ Public Class MySearchPanel
             g.DrawLine(New Pen(Color.FromArgb(&HDE, &HD6, &HC3)), 20, sPx, 340, sPx)
         End If
     End Sub
-    Private Shared Sub ReplaceFont(ByRef target As Font, value As Font)
-        Dim old As Font = target
-        target = value
-        old.Dispose()
-    End Sub
     ''' <summary>
     ''' Draws a title one character at a time, honouring &lt;sub&gt;, &lt;sup&gt;, &lt;span
     ''' style='...'&gt;, &lt;font face='...'&gt;, their closing tags and five entities. Each
@@ -153,7 +148,7 @@ Public Class MySearchPanel
                 ' Sub and sup shift the glyph 4 px down or up and always use the base font,
                 ' ignoring span and font settings.
                 If str = "<" AndAlso temp.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) Then
-                    If temp.Split(New String() {"<sub>"}, StringSplitOptions.None).Length <> temp.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then Exit Try
+                    If Not Chapter.TagsPaired(temp, "sub") Then Exit Try
                     subBelow = True
                     i += 4
                     Continue For
@@ -164,7 +159,7 @@ Public Class MySearchPanel
                     Continue For
                 End If
                 If str = "<" AndAlso temp.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) Then
-                    If temp.Split(New String() {"<sup>"}, StringSplitOptions.None).Length <> temp.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then Exit Try
+                    If Not Chapter.TagsPaired(temp, "sup") Then Exit Try
                     subAbove = True
                     i += 4
                     Continue For
@@ -296,7 +291,7 @@ Public Class MySearchPanel
                             ' points, rather than pixels.
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
+                            Chapter.ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     ElseIf fontFace = "pinyin" Then
@@ -304,11 +299,11 @@ Public Class MySearchPanel
                         Try
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
+                            Chapter.ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     Else
-                        ReplaceFont(drawFont, New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
+                        Chapter.ReplaceFont(drawFont, New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
                     Using br As New SolidBrush(fontColor)
                         g.DrawString(str, drawFont, br, New Rectangle(x, y, 30, 30), sf)
@@ -322,7 +317,7 @@ Public Class MySearchPanel
                         Try
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
+                            Chapter.ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     ElseIf fontFace = "pinyin" Then
@@ -330,11 +325,11 @@ Public Class MySearchPanel
                         Try
                             Dim pfc As New System.Drawing.Text.PrivateFontCollection
                             pfc.AddFontFile(fi)
-                            ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
+                            Chapter.ReplaceFont(drawFont, New Font(pfc.Families(0), CSng(fontSize)))
                         Catch ex As Exception
                         End Try
                     Else
-                        ReplaceFont(drawFont, New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
+                        Chapter.ReplaceFont(drawFont, New Font(fontFace, CSng(fontSize), FontStyle.Regular, GraphicsUnit.Pixel))
                     End If
                     Using br As New SolidBrush(fontColor)
                         g.DrawString(str, drawFont, br, New Rectangle(x, y, 30, 30), sf)

@@ -245,7 +245,7 @@ Partial Public Class ReadForm
             Try
                 ' Each tag is consumed by moving i onto its last character, and the loop's own
                 ' step then lands just past it, so "<sub>" (5 characters) needs i + 4.
-                If str = "<" AndAlso straS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) AndAlso straS.Split(New String() {"<sub>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sub>"}, StringSplitOptions.None).Length Then
+                If str = "<" AndAlso straS.Substring(i).StartsWith("<sub>", StringComparison.Ordinal) AndAlso Chapter.TagsPaired(straS, "sub") Then
                     isSub = True
                     i = i + 4
                     Continue For
@@ -253,7 +253,7 @@ Partial Public Class ReadForm
                     isSub = False
                     i = i + 5
                     Continue For
-                ElseIf str = "<" AndAlso straS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) AndAlso straS.Split(New String() {"<sup>"}, StringSplitOptions.None).Length = straS.Split(New String() {"</sup>"}, StringSplitOptions.None).Length Then
+                ElseIf str = "<" AndAlso straS.Substring(i).StartsWith("<sup>", StringComparison.Ordinal) AndAlso Chapter.TagsPaired(straS, "sup") Then
                     isSup = True
                     i = i + 4
                     Continue For
