@@ -14,7 +14,7 @@ Public Class Chapter
         DownloadCompleted = 3           '下载完成
         Unzipping = 4                   '正在解压
         UnzipCompleted = 5              '解压完成
-        Fail = 5                        '失败
+        Fail = 8                        '失败
         Ready = 6                       '可以阅读
         DownloadPreparing = 7           '准备下载
     End Enum
