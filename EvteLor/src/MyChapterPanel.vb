@@ -220,18 +220,21 @@ Public Class MyChapterPanel
         If newChapter Is Nothing Then
             Return
         End If
-        _chapter.Add(newChapter)
-        RecalcHeight()
+        ' The list overload adds the chapter's loading icon, which OnPaint looks up by index.
+        AddChapter(New List(Of Chapter) From {newChapter})
     End Sub
 
     Public Sub AddChapter(ByRef newChapter As List(Of Chapter))
         If newChapter Is Nothing Then
             Return
         End If
-        _chapter.AddRange(newChapter)
         Dim lastChapterHeight As Integer
-        ' Offsets here start at 0 for the first chapter of the passed list. Each icon sits at x
-        ' 326, y offset+40, inside the 16 pixel button square drawn at 324.
+        ' Offsets start below the chapters already listed (at 0 after ClearAllChapter). Each icon
+        ' sits at x 326, y offset+40, inside the 16 pixel button square drawn at 324.
+        For Each listed As Chapter In _chapter
+            lastChapterHeight = listed.Sections.Count * 60 + lastChapterHeight + 60
+        Next
+        _chapter.AddRange(newChapter)
         For i As Integer = 0 To newChapter.Count - 1
             If i <> 0 Then
                 lastChapterHeight = newChapter(i - 1).Sections.Count * 60 + lastChapterHeight + 60
