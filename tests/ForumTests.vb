@@ -141,6 +141,12 @@ Public Class ForumTests
         Finally
             main.Dispose()
         End Try
+        ' The reader's list opened again after its mine tab shows everyone's posts, as its all tab says.
+        LogIn("u2", "李四")
+        Raise(panel.Lab_MinePost, "OnClick", EventArgs.Empty)
+        panel.AddDate(Book, "物理")
+        panel.ChangeDiscussChapter(Nothing, "c1,第一章")
+        Assert.Equal(Mssvc.Server.ForumPageSize, CType(Field(panel.MyDiscussList1, "_postRows"), IList).Count)
     End Sub
 
     <Fact>

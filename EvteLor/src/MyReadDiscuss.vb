@@ -18,12 +18,13 @@ Public Class MyReadDiscuss
     Public chapterId As String = "" '当前章节
     Public sectionId As String = "" '当前小节
     ''' <summary>
-    ''' Resets both filters and hides every overlay before loading the unfiltered list for the new
-    ''' book.
+    ''' Resets both filters and the all tab and hides every overlay before loading the unfiltered
+    ''' list for the new book.
     ''' </summary>
     Public Sub AddDate(bid As String, bName As String)
         chapterId = ""
         sectionId = ""
+        isMineOrAll = False
         _discussNewMsg.Visible = False
         _discussSavePost.Visible = False
         picBoxZ.Visible = False
