@@ -337,8 +337,14 @@ Public Class BookshelfTests
     Public Sub Deleting_a_book_removes_it_from_the_shelf_and_releases_it_on_the_server()
         Downloaded("b1002", "c2001")
         Assert.Contains("b1002", File.ReadAllText(Path.Combine(f.ServerDir, "bindings.json")))
+        Dim panel As NewLocalPanel = Member(f.Form, "_localPanel")
+        ' The pointer rests on the book's cover while DeleteBook takes it off the panel, and a
+        ' double-click there then opens nothing.
         f.Ui(Sub()
                  f.Form.MyLocalButton.PerformClick()
+                 CallPrivate(panel, "NewLocalPanel_MouseMove", panel, New MouseEventArgs(MouseButtons.None, 0, 150, 168, 0))
+                 panel.RemoveBook("b1002")
+                 CallPrivate(panel, "NewLocalPanel_DoubleClick", panel, New MouseEventArgs(MouseButtons.Left, 2, 150, 168, 0))
                  f.Form.DeleteBookWorker.RunWorkerAsync("b1002")
              End Sub)
         WaitFor(Function() Not f.Form.DeleteBookWorker.IsBusy AndAlso Not CType(Member(f.Form, "localBooks"), List(Of Book)).Any(Function(b) b.BookId = "b1002"))

@@ -319,6 +319,7 @@ Public Class NewLocalPanel
         Dim index = _books.IndexOf(New Book With {.BookId = bookId})
         If index = -1 Then Return
         _books.RemoveAt(index)
+        _hoverIndex = -1
 
         RecalcHeight()
     End Sub
@@ -572,6 +573,7 @@ Public Class NewLocalPanel
 
     Public Sub ClearAllBooks()
         _books.Clear()
+        _hoverIndex = -1
         _cloudBooks.Clear()
         ' After clearing, the panel is given a fixed height of 100 regardless of the row layout.
         Me.Height = 100
