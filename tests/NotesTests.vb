@@ -153,6 +153,13 @@ Public Class NotesTests
             CallPrivate(panel, "MyNoetPanel_Click", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 200, panel.Height - 30, 0))
             WaitFor(Function() shown().Count = 2)
             Assert.Equal(2, ReadForm.nQuery.PageIndex)
+            ' A search of the class's notes starts on its first page, and "下页" brings its second.
+            CallPrivate(form, "SearchButtonOnClick", Nothing, "段")
+            WaitFor(Function() shown().Count = 10)
+            CallPrivate(panel, "MyNoetPanel_MouseMove", Nothing, New MouseEventArgs(MouseButtons.None, 0, 200, panel.Height - 30, 0))
+            CallPrivate(panel, "MyNoetPanel_Click", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 200, panel.Height - 30, 0))
+            WaitFor(Function() shown().Count = 2)
+            Assert.Equal(2, ReadForm.nQuery.PageIndex)
             ' "我的标注" lists the local notes with the search box's text.
             ReadForm.nQuery.SearchContent = "原文"
             CallPrivate(Member(form, "_headNotePanel"), "MyNoetTypePanel_Click", Nothing, New MouseEventArgs(MouseButtons.Left, 1, 50, 185, 0))

@@ -82,8 +82,9 @@ Partial Public Class ReadForm
         Else
             nQuery.QueryFileId = Nothing
             nQuery.QueryCreators = creators
-            If nQuery.SearchContent <> "" Then
-                nQuery.PageIndex = 0
+            ' A new search (page index 0) starts from its first page; the pager then moves on.
+            If nQuery.SearchContent <> "" AndAlso nQuery.PageIndex = 0 Then
+                nQuery.PageStatus = NoteQuery.PageFlag.First
             End If
             Select Case nQuery.PageStatus
                 Case NoteQuery.PageFlag.First
