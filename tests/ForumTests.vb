@@ -188,6 +188,43 @@ Public Class ForumTests
         Assert.Equal("张三", notice.ReplyUserNickName)
         Assert.Equal(saved.DiscussListId, notice.PostId)
         Assert.Equal("0", MssvcClient.GetNewMessageCount(Book))
+
+        ' A chapter then a section files a post under the section alone, and an invitee confirmed and
+        ' then deselected, or dropped by the picker's cancel, is not sent: in the main window's
+        ' editor, then twice in the reader's.
+        LogIn("u1", "张三")
+        editor.AddBookDate(Book, "", "")
+        editor.SelectChapter(Nothing, "c1,第一章")
+        editor.SelectSection(Nothing, "s1,1.1")
+        Dim chosen = CType(editor.MyDiscussInvitees1.GetSelectInvitees(), List(Of Invitees))
+        chosen.Add(classmates.Single())
+        Raise(editor.PictBox_OK, "OnClick", EventArgs.Empty)
+        chosen.Clear()
+        Raise(editor.PictBox_OK, "OnClick", EventArgs.Empty)
+        editor.TextBox1.Text = "这一节的受力怎么分析"
+        Raise(editor.PictBox_Save, "OnClick", EventArgs.Empty)
+        ReadForm.discussBookId = Book
+        Dim reader = Shown(New MyReadSavePost())
+        Dim readerChosen = CType(reader.MyReadDiscussInvitees1.GetSelectInvitees(), List(Of Invitees))
+        For Each cancelled In {False, True}
+            reader.AddBookDate(Book, "", "")
+            reader.SelectChapter(Nothing, "c1,第一章")
+            reader.SelectSection(Nothing, "s1,1.1")
+            readerChosen.Add(classmates.Single())
+            Raise(reader.PictBox_OK, "OnClick", EventArgs.Empty)
+            If cancelled Then
+                Raise(reader.PictBox_Cancel, "OnClick", EventArgs.Empty)
+            Else
+                readerChosen.Clear()
+                Raise(reader.PictBox_OK, "OnClick", EventArgs.Empty)
+            End If
+            reader.TextBox1.Text = "阅读时想到的一个问题"
+            Raise(reader.PictBox_Save, "OnClick", EventArgs.Empty)
+        Next
+        Assert.Equal(3, MssvcClient.GetPostList(False, Book, "", "s1", "", "", "").Count)
+        Assert.Single(MssvcClient.GetPostList(False, Book, "c1", "", "", "", ""))
+        LogIn("u2", "李四")
+        Assert.Equal("0", MssvcClient.GetNewMessageCount(Book))
     End Sub
 
     <Fact>

@@ -152,6 +152,7 @@ Public Class MyDiscussSavePost
         PanelBCatalog.Visible = False
         Dim chapterArry() As String = b.Split(","c)
         chapterId = chapterArry(0)
+        sectionId = ""
         Lab_BookCatalog.Text = "[" + chapterArry(1).ToString() + "]"
         Chapter.AddRbTextForDiscuss(RichTextBoxBookName, "[" + chapterArry(1).ToString() + "]", Color.FromArgb(115, 115, 115))
         PicBoxBookCatalog.Image = My.Resources.opened
@@ -161,6 +162,7 @@ Public Class MyDiscussSavePost
         PanelBCatalog.Visible = False
         Dim sectionArry() As String = b.Split(","c)
         sectionId = sectionArry(0)
+        chapterId = ""
         Lab_BookCatalog.Text = "[" + sectionArry(1).ToString() + "]"
         Chapter.AddRbTextForDiscuss(RichTextBoxBookName, "[" + sectionArry(1).ToString() + "]", Color.FromArgb(115, 115, 115))
         PicBoxBookCatalog.Image = My.Resources.opened
@@ -394,10 +396,10 @@ Public Class MyDiscussSavePost
         PanelA.Visible = True
         PanelA.Location = New Point(0, 0)
         currentList = MyDiscussInvitees1.GetSelectInvitees()
+        inviteesStr = ""
         ' The Count > 0 guard keeps Substring from getting a length of -1 when there is no
         ' trailing comma to trim.
         If currentList.Count > 0 Then
-            inviteesStr = ""
             For i As Integer = 0 To currentList.Count - 1
                 inviteesStr += currentList(i).InviteesId + ","
             Next
@@ -561,8 +563,8 @@ Public Class MyDiscussSavePost
         PanelA.Visible = True
         PanelA.Location = New Point(0, 0)
         currentList = MyDiscussInvitees1.GetSelectInvitees()
+        inviteesStr = ""
         If currentList.Count > 0 Then
-            inviteesStr = ""
             For i As Integer = 0 To currentList.Count - 1
                 inviteesStr += currentList(i).InviteesId + ","
             Next
@@ -580,6 +582,7 @@ Public Class MyDiscussSavePost
         PanelA.Visible = True
         PanelA.Location = New Point(0, 0)
         MyDiscussInvitees1.ClearDate()
+        inviteesStr = ""
         Lab_PeopleNumber.Text = "邀请参与讨论的人（0）"
         Label7.Text = "最多可选择9人"
         Lab_SelectedInvitees.Text = "已选0人"
@@ -593,6 +596,7 @@ Public Class MyDiscussSavePost
         PanelA.Visible = True
         PanelA.Location = New Point(0, 0)
         MyDiscussInvitees1.ClearDate()
+        inviteesStr = ""
         Lab_PeopleNumber.Text = "邀请参与讨论的人（0）"
         Lab_SelectedInvitees.Text = "已选0人"
         MyDiscussInvitees1.LookSelectInvitees()

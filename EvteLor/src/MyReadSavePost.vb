@@ -126,6 +126,7 @@ Public Class MyReadSavePost
         ' b is split on commas: element 0 is the id and element 1 is the title shown in brackets.
         Dim tmp() As String = b.Split(",")
         chapterId = tmp(0)
+        sectionId = ""
         Lab_BookCatalog.Text = "[" & tmp(1).ToString & "]"
         Chapter.AddRbTextForDiscuss(RichTextBoxBookName, "[" & tmp(1).ToString & "]", Color.FromArgb(115, 115, 115))
         PicBoxBookCatalog.Image = My.Resources.opened
@@ -134,6 +135,7 @@ Public Class MyReadSavePost
         PanelBCatalog.Visible = False
         Dim tmp() As String = b.Split(",")
         sectionId = tmp(0)
+        chapterId = ""
         Lab_BookCatalog.Text = "[" & tmp(1).ToString & "]"
         Chapter.AddRbTextForDiscuss(RichTextBoxBookName, "[" & tmp(1).ToString & "]", Color.FromArgb(115, 115, 115))
         PicBoxBookCatalog.Image = My.Resources.opened
@@ -345,8 +347,8 @@ Public Class MyReadSavePost
         PanelA.Visible = True
         PanelA.Location = New Point(0, 0)
         currentList = MyReadDiscussInvitees1.GetSelectInvitees()
+        inviteesStr = ""
         If currentList.Count > 0 Then
-            inviteesStr = ""
             For i As Integer = 0 To currentList.Count - 1
                 inviteesStr = inviteesStr + currentList(i).InviteesId & ","
             Next
@@ -481,8 +483,8 @@ Public Class MyReadSavePost
         PanelA.Location = New Point(0, 0)
 
         currentList = MyReadDiscussInvitees1.GetSelectInvitees()
+        inviteesStr = ""
         If currentList.Count > 0 Then
-            inviteesStr = ""
             For i As Integer = 0 To currentList.Count - 1
                 ' Selected invitee ids are joined the same way, e.g. 7 and 12 give "7,12".
                 inviteesStr = inviteesStr + currentList(i).InviteesId & ","
@@ -499,6 +501,7 @@ Public Class MyReadSavePost
         ' Cancel clears the whole selection in the picker, not just the changes made since the
         ' page opened.
         currentList.Clear()
+        inviteesStr = ""
         MyReadDiscussInvitees1.ClearDate()
         RaiseEvent CancleInviteEvent()
         Lab_PeopleNumber.Text = "邀请参与讨论的人（0）"
