@@ -14,7 +14,7 @@ Partial Public Class ReadForm
 
     ''' <summary>
     ''' Saving reads the editor HTML and the attachment list from NoteBrowser, rejects an empty
-    ''' note, replaces the note being edited, enforces the picture and audio limits, then stores
+    ''' note, enforces the picture and audio limits, replaces the note being edited, then stores
     ''' locally before sending to the server.
     ''' </summary>
     Private Sub plButtonNoteSave_Click_1(sender As Object, e As EventArgs) Handles plButtonNoteSave.Click
@@ -43,6 +43,21 @@ Partial Public Class ReadForm
                 Return
             End If
 
+            ' The limits are checked before an edited note is deleted below.
+            '验证图片个数
+            '验证图片个数
+            Dim listPic = json.Where(Function(t) t("type") = "image" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
+            If listPic.Count > 20 Then
+                MessageBox.Show("笔记图片不能超过20张", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Return
+            End If
+            '验证音频个数
+            Dim listMp3 = json.Where(Function(t) t("type") = "audio" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
+            If listMp3.Count > 20 Then
+                MessageBox.Show("笔记音频不能超过20个", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Return
+            End If
+
             '如果是修改，先删除原来的笔记
             If Panel_Note.Tag IsNot Nothing Then
                 Dim noteTmp As Note = Panel_Note.Tag
@@ -57,20 +72,6 @@ Partial Public Class ReadForm
             currentNote.IsSync = Note.IsSyncFlag.No
 
             If json IsNot Nothing AndAlso json.Count > 0 Then
-                '验证图片个数
-                '验证图片个数
-                Dim listPic = json.Where(Function(t) t("type") = "image" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
-                If listPic.Count > 20 Then
-                    MessageBox.Show("笔记图片不能超过20张", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    Return
-                End If
-                '验证音频个数
-                Dim listMp3 = json.Where(Function(t) t("type") = "audio" And t("id") IsNot Nothing).Select(Of JToken)(Function(t) t("id"))
-                If listMp3.Count > 20 Then
-                    MessageBox.Show("笔记音频不能超过20个", "提示", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    Return
-                End If
-
                 ' Attachments already stored under this MarkId are compared with the editor's
                 ' list: new ids are saved and sent to the server, and missing ids are deleted.
                 Dim listAttachment As List(Of Attachment) = Attachment.ListByNoteId(currentNote.MarkId)
@@ -124,6 +125,7 @@ Partial Public Class ReadForm
             End If
 
         Catch ex As Exception
+            MessageBox.Show("笔记保存失败，请稍后重试", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
