@@ -220,20 +220,21 @@ Public Class ReadProgress
     End Function
 
     ''' <summary>
-    ''' ChapterId, SectionId and SyncTime are always empty. A missing key makes ToString fail on
-    ''' Nothing, and the whole parse throws.
+    ''' The keys are those MssvcClient.saveReadProgress sends. ChapterId, SectionId and SyncTime
+    ''' are always empty, and a record read from JSON counts as synced. A missing key makes
+    ''' ToString fail on Nothing, and the whole parse throws.
     ''' </summary>
     Public Shared Function CreateFromJSONString(jstring As String) As ReadProgress
         Dim json As JObject = JObject.Parse(jstring)
         Dim result = New ReadProgress()
         result.Id = json("id").ToString
-        result.BookId = json("status").ToString
+        result.BookId = json("book_id").ToString
         result.ChapterId = ""
         result.SectionId = ""
-        result.FileId = json("invitation_code").ToString
-        result.FileUrl = json("learning_requirements").ToString
-        result.LastExitPercent = json("teaching_schedule").ToString
-        result.SyncFlag = json("digital_book_id").ToString
+        result.FileId = json("file_id").ToString
+        result.FileUrl = json("file_url").ToString
+        result.LastExitPercent = json("last_exit_percent").ToString
+        result.SyncFlag = CStr(1)
         result.SyncTime = ""
         Return result
 

@@ -216,17 +216,17 @@ Public Class ReadTime
     Public Shared Function CreateFromJSONString(jstring As String) As ReadTime
         Dim json As JObject = JObject.Parse(jstring)
         Dim result = New ReadTime()
-        ' ChapterId, SectionId and SyncTime are always empty, and a missing "id" or "status" key
-        ' throws.
+        ' The keys are those MssvcClient.saveReadTime sends. ChapterId, SectionId and SyncTime are
+        ' always empty, a record read from JSON counts as synced, and a missing key throws.
         result.Id = json("id").ToString
-        result.BookId = json("status").ToString
+        result.BookId = json("book_id").ToString
         result.ChapterId = ""
         result.SectionId = ""
-        result.FileId = json("").ToString
-        result.FileUrl = json("").ToString
-        result.EnterTime = json("").ToString
-        result.ExitTime = json("").ToString
-        result.SyncFlag = json("").ToString
+        result.FileId = json("file_id").ToString
+        result.FileUrl = json("file_url").ToString
+        result.EnterTime = json("enter_time").ToString
+        result.ExitTime = json("exit_time").ToString
+        result.SyncFlag = CStr(1)
         result.SyncTime = ""
         Return result
 
