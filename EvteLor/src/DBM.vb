@@ -223,8 +223,7 @@ Module DBM
 
     ''' <summary>
     ''' True begins a transaction on the library connection and stores it in GM.transaction. False
-    ''' commits that stored transaction. Exceptions from either step are caught and dropped, so the
-    ''' caller gets no failure signal.
+    ''' commits that stored transaction. An exception from either step reaches the caller.
     ''' </summary>
     Public Sub OpenOneTransaction(BeginOrEnd As Boolean)
         Try
@@ -234,6 +233,7 @@ Module DBM
                 GM.transaction.Commit()
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

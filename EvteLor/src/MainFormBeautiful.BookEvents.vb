@@ -295,8 +295,9 @@ Partial Public Class MainFormBeautiful
                 DBM.DBUpdate(db, updateSQL, fileList(j))
             Next
 
-            DBM.OpenOneTransaction(False)
+            ' A commit that fails is not tried again in the Catch.
             transactionOpen = False
+            DBM.OpenOneTransaction(False)
 
 
             ' The reload touches the form, so it is marshalled to the UI thread with Invoke.
