@@ -255,10 +255,17 @@ Partial Public Class ReadForm
         ' builds. Copying is skipped when both paths are equal, but the chapter is still marked
         ' Ready and saved.
         Dim tmpChapter As Chapter = e.Argument
-        If tmpChapter.SrcPath = tmpChapter.AimPath Then
-        Else
-            CopyDir(tmpChapter.SrcPath, tmpChapter.AimPath)
-        End If
+        Try
+            If tmpChapter.SrcPath = tmpChapter.AimPath Then
+            Else
+                CopyDir(tmpChapter.SrcPath, tmpChapter.AimPath)
+            End If
+        Catch ex As Exception
+            ' A failed copy leaves the chapter as it was, so a later click copies it again.
+            tmpChapter.isCopying = False
+            _chapterPanel.Invalidate()
+            Return
+        End Try
         tmpChapter.isCopying = False
         tmpChapter.Status = Chapter.ChapterStatus.Ready
         tmpChapter.TotalLength = -1
@@ -269,7 +276,7 @@ Partial Public Class ReadForm
 
     ''' <summary>
     ''' Copies srcPath into aimPath recursively, overwriting existing files. An exception stops the
-    ''' copy where it is, leaves files already copied in place, and is not rethrown.
+    ''' copy where it is, leaves files already copied in place, and reaches the caller.
     ''' </summary>
     Public Sub CopyDir(ByVal srcPath As String, ByVal aimPath As String)
         Try
@@ -298,7 +305,7 @@ Partial Public Class ReadForm
                 Next
             End SyncLock
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     ''' <summary>
